@@ -6,6 +6,13 @@ Imports CSDevClassLib
 
 Public Class ClassDB
 
+    ''' <summary>
+    ''' 設定マスタを読む検索モード（ClassConfig.ConfigSelect の R_Mode）
+    ''' </summary>
+    Public Enum DB_Kind
+        DB_Kind_ExecPersonMDB = 14
+    End Enum
+
     Public Function DB_Connect(ByRef retCnn As ADODB.Connection, ByRef retHiKg As String,
                                  ByRef retHiKan As String, Optional mdbNameOption As String = "") As Boolean
 
@@ -156,9 +163,28 @@ Public Class ClassDB
 
         Ado_Connect = 0
 
+        _cnn = New ADODB.Connection
         _cnn.ConnectionString = ConnectSTRING
         _cnn.Open()
 
+    End Function
+
+
+    ''' <summary>
+    ''' ? の順に値を渡すコマンドを作る（文字列は adVarWChar、それ以外は adInteger）。
+    ''' </summary>
+    Friend Function NewCommand(ByVal _cnn As ADODB.Connection, ByVal sql As String, ByVal ParamArray values() As Object) As ADODB.Command
+        Dim cmd As New ADODB.Command
+        cmd.ActiveConnection = _cnn
+        cmd.CommandText = sql
+        For Each value As Object In values
+            If TypeOf value Is String Then
+                cmd.Parameters.Append(cmd.CreateParameter("", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Math.Max(1, Len(value)), value))
+            Else
+                cmd.Parameters.Append(cmd.CreateParameter("", ADODB.DataTypeEnum.adInteger, ADODB.ParameterDirectionEnum.adParamInput, 0, value))
+            End If
+        Next
+        Return cmd
     End Function
 
 

@@ -361,7 +361,7 @@ Partial Public Class ClassExcel
                             End If
                         Else
                             '詳細行貼付
-                            bu = ConvertToLetter(x + 2)
+                            bu = ConToLet(x + 2)
                             ' The range stops one row short of the last data row, so only detail
                             ' rows get this format. With Midasi_Gyo 2 and 10 grid rows, data is
                             ' rows 3 to 12, this pastes rows 3 to 11, row 12 is the total row and
@@ -383,7 +383,7 @@ Partial Public Class ClassExcel
                         End If
 
                         If KeisNmb_flg = True Then
-                            bu = ConvertToLetter(x + 2)
+                            bu = ConToLet(x + 2)
                             For y As Integer = Midasi_Gyo + 1 To DataGridView.Rows.Count + Midasi_Gyo - 1
                                 If Trim(objSheet.Cells(y, x + 2).Value).StartsWith("(0)") = True Then      '[0]の場合
                                     objSheet.Range("B" & DataGridView.Rows.Count + Midasi_Gyo + 1).Select()
@@ -423,7 +423,7 @@ Partial Public Class ClassExcel
                             objSheet.Range("A" & DataGridView.Rows.Count + Midasi_Gyo + 1).Select()
                             objExcel.Selection.Copy()
 
-                            bu = ConvertToLetter(x + 2)
+                            bu = ConToLet(x + 2)
                             objSheet.Range(bu & DataGridView.Rows.Count + Midasi_Gyo).Select()
                             objExcel.Selection.PasteSpecial(Paste:=12, Operation:=4, SkipBlanks:=False, Transpose:=False)
                         End If
@@ -446,7 +446,7 @@ Partial Public Class ClassExcel
                         End If
                         If KeisNmb_flg = True Then
                             '詳細行貼付
-                            bu = ConvertToLetter(x + 2)
+                            bu = ConToLet(x + 2)
                             objSheet.Range(bu & Midasi_Gyo + 1 & ":" & bu & DataGridView.Rows.Count + Midasi_Gyo - 1).Select()
                             objExcel.Selection.PasteSpecial(Paste:=12, Operation:=4, SkipBlanks:=False, Transpose:=False)
                         End If
@@ -476,7 +476,7 @@ Partial Public Class ClassExcel
                                 objExcel.Selection.Copy()
                             End If
 
-                            bu = ConvertToLetter(x + 2)
+                            bu = ConToLet(x + 2)
                             objSheet.Range(bu & DataGridView.Rows.Count + Midasi_Gyo).Select()
                             objExcel.Selection.PasteSpecial(Paste:=12, Operation:=4, SkipBlanks:=False, Transpose:=False)
                         End If
@@ -495,7 +495,7 @@ Partial Public Class ClassExcel
                         ' data row.
                         If Trim(column.HeaderText) = "台数" Or Trim(column.HeaderText) = "金額" Then
 
-                            bu = ConvertToLetter(x + 2)
+                            bu = ConToLet(x + 2)
                             objSheet.Range(bu & Midasi_Gyo + 1 & ":" & bu & DataGridView.Rows.Count + Midasi_Gyo).Select()
                             objExcel.Selection.PasteSpecial(Paste:=12, Operation:=4, SkipBlanks:=False, Transpose:=False)
                         End If

@@ -46,10 +46,10 @@ Partial Public Class ClassExcel
     '----------------------------------------------------------------------------------
     '   Excel アイコン凡例_Add
     '----------------------------------------------------------------------------------
-    Private Sub Icon_Add(ByVal TargetIcon As CSDevClassLib.ClassConfig.TYPE_Config(), ByVal TargetIcon_cnt As Integer _
+    Private Sub Icon_Add(ByVal TargetIcon As ClassConfig.TYPE_Config(), ByVal TargetIcon_cnt As Integer _
                                , ByVal PrintPos As Integer)
 #Disable Warning IDE0090 ' 'New CSDevClassLib.ClassConfig()' は簡略化できます
-        Dim iconConfig As New CSDevClassLib.ClassConfig
+        Dim iconConfig As New ClassConfig
 #Enable Warning IDE0090 ' 'New CSDevClassLib.ClassConfig()' は簡略化できます
         Dim wSheet As Integer
         Dim wRetu As Integer
@@ -172,7 +172,7 @@ Partial Public Class ClassExcel
         ' the Excel work ends without an exception, even if nothing was printed.
         Excel_UsageGuidePrint = "NG"
 #Disable Warning IDE0090 ' 'New CSDevClassLib.ClassConfig()' は簡略化できます
-        Dim usageConfig As New CSDevClassLib.ClassConfig
+        Dim usageConfig As New ClassConfig
 #Enable Warning IDE0090 ' 'New CSDevClassLib.ClassConfig()' は簡略化できます
         Dim ExecFlg As String
         Dim Target_FileName As String

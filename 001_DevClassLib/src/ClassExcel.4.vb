@@ -13,7 +13,7 @@ Partial Public Class ClassExcel
     ''' <param name="Item_Cnt"></param>
     ''' <param name="wDeviceInf"></param>
     ''' <remarks></remarks>
-    Private Sub Pf_Icon_InfSet(ByVal Icon_Row As Integer, ByVal Item_Cnt As Integer, ByVal wDeviceInf As CSDevClassLib.ClassConfig.TYPE_Config)
+    Private Sub Pf_Icon_InfSet(ByVal Icon_Row As Integer, ByVal Item_Cnt As Integer, ByVal wDeviceInf As ClassConfig.TYPE_Config)
         Dim Icon_Col() As String
 
         Select Case Item_Cnt

@@ -540,3 +540,11 @@ EndProc:
 
     End Function
 End Class
+
+''' <summary>
+''' テンプレートの検索モード（ClassTemplate.TemplateSelect の R_Mode）
+''' </summary>
+Public Enum Item_ID
+    M91_CONFIGNAME = 14     'configname 指定 number順
+    M91_CONFIG = 15         'configname（＋devicechange）指定
+End Enum
