@@ -493,7 +493,7 @@ Public Class ColorDialog2
         Return wy - wc
     End Function
 
-    Function GetCaptionColor(Source As Color) As Color
+    Shared Function GetCaptionColor(Source As Color) As Color
         ' Weighted brightness with weights 0.299/0.587/0.114. Yellow (255,255,0) gives (76245 +
         ' 149685) / 1000 = 225.9, which is above 127.5, so black caption text is used.
         Dim SPrev As Single = Source.R * 299 + Source.G * 587 + Source.B * 114

@@ -1,6 +1,6 @@
 Option Explicit On
 
-Imports DevDefine.PubConst
+Imports DevClassLib.ClassCommon
 Imports DevClassLib
 
 Partial Public Class PersonWorkInput3D

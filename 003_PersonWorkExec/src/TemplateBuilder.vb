@@ -77,7 +77,6 @@ Partial Public Class TemplateBuilder
     Private BaseTabPage As TabPage
 
     Private Const YobiOtherCnt As Integer = 27
-    Private Const YobiOtherStart As Integer = 24
     Private CtrlArrange() As CtrlArrange_Type
     Private SelectedCtrl() As Integer
     Private Const MIN_CtrlWidth = 10
