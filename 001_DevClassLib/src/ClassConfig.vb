@@ -263,59 +263,66 @@ EndProc:
     End Sub
 
     ''' <summary>
-    ''' 項目名の行（value が itemName の行）の yobi1～yobi45 を、列番号 1～45 の文字列として返す。
-    ''' 該当行が無いときは全部 ""。
+    ''' 列設定の読出し。0 行目は全体の設定で、1～rowCnt 行目が 1 列ずつの設定になっている。
+    ''' result(i) に i 行目の itemName の値を入れる（result(0) と result(rowCnt + 1) は空）。
+    ''' 項目名と列："No"→number、"Col"→yobi1、"Wd"→yobi2、"使用"→yobi3、"Ttl"→yobi4、"値"→yobi5、
+    ''' "入力"→yobi6、"配置"→yobi7。
     ''' </summary>
     Public Sub Row_ConfigStr(ByVal configName As String, ByVal rowCnt As Integer, ByVal rows() As TYPE_Config,
                              ByVal itemName As String, ByRef result() As String, Optional ByVal blankValue As String = "")
-        ReDim result(45)
-        For i As Integer = 0 To 45
+        ReDim result(rowCnt + 1)
+        For i As Integer = 0 To rowCnt + 1
             result(i) = blankValue
         Next
-        For r As Integer = 0 To rowCnt
-            If rows(r).M90_value.Trim = itemName Then
-                For i As Integer = 1 To 45
-                    Dim w_value As String = CStr(GetType(TYPE_Config).GetField("M90_yobi" & i).GetValue(rows(r)))
-                    If w_value.Trim <> "" Then result(i) = w_value
-                Next
-                Exit For
-            End If
+        For i As Integer = 1 To rowCnt
+            Dim w_value As String = ""
+            Select Case itemName
+                Case "No" : w_value = rows(i).M90_number
+                Case "Col" : w_value = rows(i).M90_yobi1
+                Case "Wd" : w_value = rows(i).M90_yobi2
+                Case "使用" : w_value = rows(i).M90_yobi3
+                Case "Ttl" : w_value = rows(i).M90_yobi4
+                Case "値" : w_value = rows(i).M90_yobi5
+                Case "入力" : w_value = rows(i).M90_yobi6
+                Case "配置" : w_value = rows(i).M90_yobi7
+            End Select
+            If w_value.Trim <> "" Then result(i) = w_value
         Next
     End Sub
 
     ''' <summary>
-    ''' Row_ConfigStr と同じ行を整数にして返す。空欄は blankValue。
+    ''' Row_ConfigStr と同じ値を整数で返す。空欄は blankValue。
     ''' </summary>
     Public Sub Row_ConfigInt(ByVal configName As String, ByVal rowCnt As Integer, ByVal rows() As TYPE_Config,
                              ByVal itemName As String, ByRef result() As Integer, Optional ByVal blankValue As Integer = 0)
         Dim w_str() As String = Nothing
         Row_ConfigStr(configName, rowCnt, rows, itemName, w_str, CStr(blankValue))
-        ReDim result(45)
-        For i As Integer = 0 To 45
+        ReDim result(rowCnt + 1)
+        For i As Integer = 0 To rowCnt + 1
             result(i) = CInt(Val(w_str(i)))
         Next
     End Sub
 
     ''' <summary>
-    ''' Row_ConfigInt の値を、列番号ではなく各列の位置（positions の値）の添字に置いて返す。
+    ''' Row_ConfigInt の値を、行番号ではなく各行の列位置（positions(i)）の添字に置いて返す。
     ''' </summary>
     Public Sub Row_ConfigIntCol(ByVal configName As String, ByVal rowCnt As Integer, ByVal rows() As TYPE_Config,
                                 ByVal itemName As String, ByVal positions() As Integer, ByRef result() As Integer)
         Dim w_int() As Integer = Nothing
         Row_ConfigInt(configName, rowCnt, rows, itemName, w_int)
-        ReDim result(45)
-        For i As Integer = 1 To 45
-            If positions(i) >= 0 AndAlso positions(i) <= 45 Then result(positions(i)) = w_int(i)
+        ReDim result(Math.Max(rowCnt + 1, positions.Max))
+        For i As Integer = 1 To rowCnt
+            If positions(i) >= 0 Then result(positions(i)) = w_int(i)
         Next
     End Sub
 
     ''' <summary>
-    ''' 使用（uses = 1）で位置のある列の数を返す。
+    ''' 使用（uses(i) = 1）の列の数を返す。
     ''' </summary>
     Public Function Row_Count(ByVal uses() As Integer, ByVal positions() As Integer, ByVal rowCnt As Integer) As Integer
         Row_Count = 0
-        For i As Integer = 1 To Math.Min(rowCnt + 1, 45)
-            If uses(i) = 1 AndAlso positions(i) > 0 Then Row_Count += 1
+        For i As Integer = 1 To rowCnt + 1
+            If uses(i) = 1 Then Row_Count += 1
         Next
     End Function
 

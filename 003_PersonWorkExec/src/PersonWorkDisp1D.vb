@@ -66,8 +66,6 @@ Public Class PersonWorkDisp1D
     Private StartFrm As PersonWorkStart
 
     Private bmp As System.Drawing.Bitmap
-    Private Declare Function PrintWindow Lib "User32.dll" Alias "PrintWindow" (ByVal hwnd As IntPtr, _
-    ByVal hDC As IntPtr, ByVal nFlags As Integer) As Boolean
 
     '更新済みラベル管理用Hashtable
     Private Ht_UpdLbl As New Hashtable
@@ -1335,16 +1333,10 @@ Public Class PersonWorkDisp1D
         Cursor.Current = Cursors.Default
     End Sub
     Private Sub Screen_Caputure(ByRef R_MyImage As System.Drawing.Bitmap)
-        ' The bitmap is sized to the whole window, since PrintWindow with flag 0 also draws the
-        ' title bar and border. The caller owns and disposes it.
+        ' The bitmap is sized to the whole window. The caller owns and disposes it.
         R_MyImage = New System.Drawing.Bitmap(Me.Width, Me.Height)
 
-        Dim g As Graphics = Graphics.FromImage(R_MyImage)
-        Dim dc As IntPtr = g.GetHdc()
-        PrintWindow(Me.Handle, dc, 0)
-        ' The DC must be released before the Graphics is disposed or the bitmap is used.
-        g.ReleaseHdc(dc)
-        g.Dispose()
+        Me.DrawToBitmap(R_MyImage, New Rectangle(0, 0, Me.Width, Me.Height))
 
     End Sub
     Private Sub Select_Config_MenuBtn()

@@ -124,8 +124,6 @@ Public Class PersonWorkReport
     Dim R_StartDate As Date
     Dim R_ShiftCode As String
     Dim rSmallRitu As Decimal
-    Private Declare Function MoveWindow Lib "User32.dll" (ByVal hWnd As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal nWidth As Integer, ByVal nHeight As Integer, ByVal bRepaint As Boolean) As Boolean
-    Private Declare Function PrintWindow Lib "User32.dll" (ByVal hwnd As IntPtr, ByVal hDC As IntPtr, ByVal nFlags As Integer) As Boolean
 
     Private r_ColumnPos As Integer
 
@@ -1553,19 +1551,14 @@ Public Class PersonWorkReport
         End If
 
         ' 位置，サイズを設定
-        MoveWindow(Me.Handle, rect.X, rect.Y, rect.Width, rect.Height, True)
+        Me.SetBounds(rect.X, rect.Y, rect.Width, rect.Height)
 
         Me.UpdateBounds()
     End Sub
 
     Private Sub Screen_Caputure(ByRef R_MyImage As Bitmap)
         Dim MyImage = New Bitmap(Me.Width, Me.Height)
-        Dim MyGraphics As Graphics = Graphics.FromImage(MyImage)
-        Dim MyHdc As IntPtr = MyGraphics.GetHdc()
-
-        Dim BRC As Boolean = PrintWindow(Me.Handle, MyHdc, 0)
-        MyGraphics.ReleaseHdc(MyHdc)
-        MyGraphics.Dispose()
+        Me.DrawToBitmap(MyImage, New Rectangle(0, 0, Me.Width, Me.Height))
         R_MyImage = MyImage
     End Sub
 

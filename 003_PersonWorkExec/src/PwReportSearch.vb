@@ -2108,8 +2108,8 @@ Label_Exit:
     End Sub
 
     ''' <summary>
-    ''' Raises each MaximumSize dimension below the target before MoveWindow sets the window
-    ''' directly. UpdateBounds then brings the form's Bounds in line with the window.
+    ''' Raises each MaximumSize dimension below the target before SetBounds sets the window.
+    ''' UpdateBounds then brings the form's Bounds in line with the window.
     ''' </summary>
     Public Sub SetWindowBounds(ByVal rect As Rectangle)
         If rect.Width > Me.MaximumSize.Width Then
@@ -2118,43 +2118,25 @@ Label_Exit:
         If rect.Height > Me.MaximumSize.Height Then
             Me.MaximumSize = New System.Drawing.Size(Me.MaximumSize.Width, rect.Height)
         End If
-        MoveWindow(Me.Handle, rect.X, rect.Y, rect.Width, rect.Height, True)
+        Me.SetBounds(rect.X, rect.Y, rect.Width, rect.Height)
         Me.UpdateBounds()
     End Sub
-
-    <System.Runtime.InteropServices.DllImport("User32.dll")>
-    Private Shared Function MoveWindow(
-        ByVal hWnd As System.IntPtr,
-        ByVal X As Integer,
-        ByVal Y As Integer,
-        ByVal nWidth As Integer,
-        ByVal nHeight As Integer,
-        ByVal bRepaint As Boolean) As Boolean
-    End Function
 
 
     'ハードコピー作成
     Dim bmp As Bitmap
 
     ''' <summary>
-    ''' PrintWindow with flags 0 renders the whole window, borders and title included, into a bitmap
-    ''' of the form's outer size. The HDC is released before the Graphics is disposed, and the
-    ''' result is returned through the ByRef argument.
+    ''' Renders the whole window into a bitmap of the form's outer size, returned through the
+    ''' ByRef argument.
     ''' </summary>
     Private Sub Screen_Caputure(ByRef R_MyImage As Bitmap)
         '画面のイメージを取得
         R_MyImage = New Bitmap(Me.Width, Me.Height)
-        Dim g As Graphics = Graphics.FromImage(R_MyImage)
-        Dim hdc As IntPtr = g.GetHdc()
-        PrintWindow(Me.Handle, hdc, 0)
-        g.ReleaseHdc(hdc)
-        g.Dispose()
+        Me.DrawToBitmap(R_MyImage, New Rectangle(0, 0, Me.Width, Me.Height))
 
     End Sub
 
 
-    <System.Runtime.InteropServices.DllImport("User32.dll")>
-    Private Shared Function PrintWindow(hwnd As IntPtr, hDC As IntPtr, nFlags As Integer) As Boolean
-    End Function
 
 End Class
