@@ -1325,7 +1325,7 @@ Public Class PersonWorkDisp1D
 
         Screen_Caputure(bmp)
         ' Passing True keeps the image on the clipboard after this process exits.
-        Clipboard.SetDataObject(bmp, True)
+        Clipboard.SetDataObject(New Bitmap(bmp), True)  '複製を渡す（Monoのクリップボードは渡した画像そのものを持ち続ける）
         bmp.Dispose()
 
         cls.Excel_PersonWork("1D", "XslPath", LblDate.Text, Nothing, -1, Nothing, "Meiryo UI", 10, Nothing, Nothing, Nothing, 5, Nothing, Nothing, Nothing, "当直", 1, "日勤", 0)

@@ -663,7 +663,8 @@ Public Class PersonWorkNameEdit
         Dim flags = TextFormatFlags.Right Or TextFormatFlags.VerticalCenter
         Dim bounds = New Drawing.Rectangle(e.RowBounds.Location.X, e.RowBounds.Location.Y, GridMain.RowHeadersWidth - 4, e.RowBounds.Height)
         ' Draws the 1-based row number right-aligned in the row header, with a 4-pixel margin.
-        TextRenderer.DrawText(e.Graphics, (e.RowIndex + 1).ToString(), e.InheritedRowStyle.Font, bounds, e.InheritedRowStyle.ForeColor, flags)
+        ' (Mono では InheritedRowStyle.Font が Nothing のことがあるため、グリッドのフォントで補う)
+        TextRenderer.DrawText(e.Graphics, (e.RowIndex + 1).ToString(), If(e.InheritedRowStyle.Font, GridMain.Font), bounds, e.InheritedRowStyle.ForeColor, flags)
     End Sub
 
     ''' <summary>

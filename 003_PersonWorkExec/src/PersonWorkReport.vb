@@ -618,7 +618,7 @@ Public Class PersonWorkReport
 
         HeadGridView.MultiSelect = False
         '初期セル選択解除
-        HeadGridView.CurrentCell.Selected = False
+        If HeadGridView.CurrentCell IsNot Nothing Then HeadGridView.CurrentCell.Selected = False
 
         'ソート禁止
         For Each C As DataGridViewColumn In HeadGridView.Columns
@@ -1502,7 +1502,7 @@ Public Class PersonWorkReport
         Select Case wResult
             Case 1                               'ハードコピー
                 Call Screen_Caputure(bmp)
-                Clipboard.SetDataObject(bmp, True)
+                Clipboard.SetDataObject(New Bitmap(bmp), True)  '複製を渡す（Monoのクリップボードは渡した画像そのものを持ち続ける）
                 bmp.Dispose()
 
             Case 2                              '横並び

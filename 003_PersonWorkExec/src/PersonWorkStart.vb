@@ -82,7 +82,7 @@ Public Class PersonWorkStart
             End If
         End If
         '****** デフォルト読込み終了 ******
-        Main()
+        MainProc.Main()
 
         Dim w_code As String = ""
         Dim w_name As String = ""

@@ -2045,7 +2045,7 @@ Row_OK:
                 Call Screen_Caputure(bmp)
 
                 ' copy True keeps the image on the clipboard after the application exits.
-                Clipboard.SetDataObject(bmp, True)
+                Clipboard.SetDataObject(New Bitmap(bmp), True)  '複製を渡す（Monoのクリップボードは渡した画像そのものを持ち続ける）
                 bmp.Dispose()
 
             Case 2
