@@ -59,6 +59,9 @@ INSERT INTO M90_Config (devicechange, configname, number, value, remarks, line, 
 INSERT INTO M90_Config (devicechange, configname, number, value, remarks, line, yobi2, yobi4, yobi5, yobi9, adddate, addid, addterminal) VALUES ('', 'TantouListCol', 4, 'Work1', '担当者一覧 列', 640, '40', '日直', '0', '32', '2026/12/01 09:00:00', 'setup', 'SETUP');
 INSERT INTO M90_Config (devicechange, configname, number, value, remarks, line, yobi2, yobi4, yobi5, yobi9, adddate, addid, addterminal) VALUES ('', 'TantouListCol', 5, 'Work2', '担当者一覧 列', 650, '40', '当直', '0', '32', '2026/12/01 09:00:00', 'setup', 'SETUP');
 INSERT INTO M90_Config (devicechange, configname, number, value, remarks, line, yobi2, yobi4, yobi5, yobi9, adddate, addid, addterminal) VALUES ('', 'TantouListCol', 6, 'TantouCode', '担当者一覧 列', 660, '50', 'Code', '1', '32', '2026/12/01 09:00:00', 'setup', 'SETUP');
+-- PersonWorkDisp3D: PersonWorkInput3Day row 0 (3-day input, opened from the 3-day view): value = window title,
+-- yobi14/yobi15 height/width on first opening (the code's default width 768 leaves the staff list outside the window).
+INSERT INTO M90_Config (devicechange, configname, number, value, remarks, line, yobi14, yobi15, adddate, addid, addterminal) VALUES ('', 'PersonWorkInput3Day', 0, '日当直者設定　３日表示', '３日入力', 670, '738', '1100', '2026/12/01 09:00:00', 'setup', 'SETUP');
 -- PersonWorkHolidayEdit row 0: yobi1 = hospitals offered for 二次救 / 小児救急 (the code's own default names real places).
 INSERT INTO M90_Config (devicechange, configname, number, value, remarks, line, yobi1, adddate, addid, addterminal) VALUES ('', 'PersonWorkHolidayEdit', 0, '休日・二次救設定', '', 700, '当院|東病院|西病院|南病院', '2026/12/01 09:00:00', 'setup', 'SETUP');
 -- Library-only Excel jobs (J19): UsageGuidePrint row 0 (legend layout: yobi1 first row, yobi2 row height, yobi3/yobi4 font,

@@ -107,7 +107,7 @@ Public Class PersonWorkDispM1
             End If
 
             ' This keeps the bottom edge inside the primary working area.
-            If Me.Height > Sagyou_heigth And Me.Top > 0 Then
+            If Me.Top + Me.Height > Sagyou_heigth And Me.Top > 0 Then
                 Me.Height = Sagyou_heigth - Me.Top
             End If
 
@@ -354,14 +354,16 @@ Public Class PersonWorkDispM1
     End Sub
 
     ''' <summary>
-    ''' 勤務帯の２列目（当直）の見出しは Excel出力のため空にしてあるので、勤務名をここで描く。
+    ''' 勤務帯の見出しを中央に描く。２列目（当直）の見出しは Excel出力のため空にしてあるので、勤務名をここで描く。
     ''' </summary>
     Private Sub GridMain_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles GridMain.CellPainting
         If e.RowIndex <> -1 OrElse e.ColumnIndex < FixCols Then Exit Sub
         Dim mctl() As String = Split(GridMain.Columns(e.ColumnIndex).Tag, "|")
-        If mctl.Length < 3 OrElse mctl(1) <> "2" Then Exit Sub
+        If mctl.Length < 3 Then Exit Sub
+        Dim wText As String = GridMain.Columns(e.ColumnIndex).HeaderText
+        If mctl(1) = "2" Then wText = vbCrLf & mctl(2)
         e.Paint(e.CellBounds, DataGridViewPaintParts.All And Not DataGridViewPaintParts.ContentForeground)
-        TextRenderer.DrawText(e.Graphics, vbCrLf & mctl(2), e.CellStyle.Font, e.CellBounds, e.CellStyle.ForeColor,
+        TextRenderer.DrawText(e.Graphics, wText, e.CellStyle.Font, e.CellBounds, e.CellStyle.ForeColor,
                               TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
         e.Handled = True
     End Sub
