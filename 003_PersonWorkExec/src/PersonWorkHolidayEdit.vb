@@ -621,7 +621,8 @@ Public Class PersonWorkHolidayEdit
         Select Case callerItemStr
             Case "コピー"
                 GridMain.Focus()
-                System.Windows.Forms.SendKeys.Send("^C")
+                ' Mono の DataGridView は Ctrl+C でクリップボードへ写さないため、選択セルの内容を直接渡す
+                Clipboard.SetDataObject(GridMain.GetClipboardContent())
             Case "貼り付け"
                 Call GridMain_Paste()
             Case "土日の休診日設定"

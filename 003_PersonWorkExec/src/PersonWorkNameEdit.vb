@@ -1640,6 +1640,8 @@ Public Class PersonWorkNameEdit
             Case ECol01.BackColor, ECol01.ForeColor
                 GridMain_ColorChange(e.RowIndex)
         End Select
+        ' Mono の DataGridView は RowValidating を発生させないため、編集終了時にその行を保存する
+        Save_ChangeRec(e.RowIndex)
     End Sub
     Private Sub GridMain_ColorChange(rowIdx As Integer)
         If R_Proc = "部署直" Then

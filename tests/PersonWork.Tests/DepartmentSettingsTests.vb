@@ -1,0 +1,73 @@
+Imports PersonWorkExec
+
+''' <summary>
+''' J14 部署直設定 (PersonWorkNameEdit over the K06 rows of M09_Name), opened as the admin button
+''' Btn_PersonWork does: names and display orders edited in the grid, colours through ColorDialog2,
+''' the display order previewed in GridPreview, the standby label colours kept in M90_Config.
+''' </summary>
+Public Class DepartmentSettingsTests
+
+    <Fact>
+    Public Sub EditedNamesColoursAndOrdersAreSavedAndPreviewed()
+        Using place As New TestPlace, answers As New AdminModeTests.Answers
+            MainProc.cPersonWorkNameEdit = New PersonWorkNameEdit("部署直", "1001", "", "")
+            Dim edit As PersonWorkNameEdit = MainProc.cPersonWorkNameEdit
+            Try
+                edit.Show()
+                Dim grid As DataGridView = edit.GridMain
+                Assert.Equal({"6010", "6030", "6040", "6060"}, grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
+
+                Type(grid, 1, 1, "内科当直（新）")               ' 名称 of 6030
+                Type(grid, 9, 0, "05")                           ' 表示順1 of 6010: last
+                answers.Handlers("ColorDialog2") = Sub(f) AdminModeTests.Answers.PickColors(f, "Khaki", "Maroon")
+                edit.MenuMain.Tag = "7|2"                        ' 色設定 on 背景色 of 6040
+                AdminModeTests.Run(edit, "GridMain_ColorSelect")
+                Assert.Equal({"6010|日直|05|LightPink|Black", "6030|内科当直（新）|02|LightBlue|Black", "6040|外科当直|03|Khaki|Maroon", "6060|小児科当直|04|Moccasin|Black"},
+                             place.Query("SELECT namecode || '|' || namename || '|' || yobi1 || '|' || shortname3 FROM M09_Name WHERE namedivision = 'K06' ORDER BY namecode").Cast(Of String))
+                Assert.Equal(Color.Khaki, grid(1, 2).Style.BackColor)
+
+                edit.MenuMain.Tag = "9|0"                        ' プレビュー of 表示順1
+                AdminModeTests.Run(edit, "GridMain_Preview")
+                Assert.Equal({"内科当直（新）", "外科当直", "小児科当直", "日直"}, MainProc.cGridPreview.GridMain.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText))
+
+                answers.Handlers("ColorDialog2") = Sub(f) AdminModeTests.Answers.PickColors(f, "NavajoWhite", "Maroon")
+                edit.BtnTaikiColor.PerformClick()                ' 待機用ラベル色設定
+                Assert.Equal("NavajoWhite|Maroon", place.Query("SELECT yobi35 FROM M90_Config WHERE configname = 'PersonWorkDisp1day'")(0))
+            Finally
+                MainProc.cGridPreview?.Close()
+                edit.Close()
+            End Try
+            Assert.Null(MainProc.cPersonWorkNameEdit)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PreviewOrdersByNumberAndLeavesOutBlankOrInvalidOrders()
+        Using place As New TestPlace
+            Dim edit As New PersonWorkNameEdit("部署直", "1001")
+            Try
+                edit.Show()
+                Dim grid As DataGridView = edit.GridMain
+                ' 表示順2 as typed but not saved: 0 to 654 are listed, anything else is dropped.
+                For Each cell In {(0, "654"), (1, "0"), (2, "abc"), (3, "655")}
+                    grid(10, cell.Item1).Value = cell.Item2
+                Next
+                edit.MenuMain.Tag = "10|3"
+                AdminModeTests.Run(edit, "GridMain_Preview")
+                Assert.Equal({"内科当直", "日直"}, MainProc.cGridPreview.GridMain.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText))
+                Assert.Equal({"01", "02", "03", "04"}, place.Query("SELECT yobi2 FROM M09_Name WHERE namedivision = 'K06' ORDER BY namecode").Cast(Of String))
+            Finally
+                MainProc.cGridPreview?.Close()
+                edit.Close()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>Edits a cell as the user does (F2, type, Enter).</summary>
+    Private Shared Sub Type(grid As DataGridView, col As Integer, row As Integer, text As String)
+        grid.CurrentCell = grid(col, row)
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = text
+        grid.EndEdit()
+    End Sub
+End Class
