@@ -721,8 +721,8 @@ Partial Public Class ClassExcel
                 'Excelを表示
                 objExcel.Visible = True
                 ' The Excel window is found by its title, which is the saved name or, if not
-                ' saved, the template name.
-                AppActivate(Save_ReportName)
+                ' saved, the template name. With no such window (no Excel process) nothing is brought forward.
+                Try : AppActivate(Save_ReportName) : Catch ex As ArgumentException : End Try
 
                 '処理終了時に先頭シートの先頭セルを選択する
                 objSheet = objWorkBook.Sheets(1)
@@ -736,17 +736,17 @@ Partial Public Class ClassExcel
 
             'Excel用リソースの解放
             If Not IsNothing(objWorkBook) Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBook)
+                If System.Runtime.InteropServices.Marshal.IsComObject(objWorkBook) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBook)
                 objWorkBook = Nothing
             End If
 
             If Not IsNothing(objWorkBooks) Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBooks)
+                If System.Runtime.InteropServices.Marshal.IsComObject(objWorkBooks) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBooks)
                 objWorkBooks = Nothing
             End If
 
             If Not IsNothing(objSheet) Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(objSheet)
+                If System.Runtime.InteropServices.Marshal.IsComObject(objSheet) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objSheet)
                 objSheet = Nothing
             End If
 
@@ -754,13 +754,13 @@ Partial Public Class ClassExcel
             ' released. On error it is quit first.
             If Result = "OK" Then
                 If Not IsNothing(objExcel) Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(objExcel) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
                     objExcel = Nothing
                 End If
             Else
                 If Not IsNothing(objExcel) Then
                     objExcel.Quit()
-                    Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
+                    If Runtime.InteropServices.Marshal.IsComObject(objExcel) Then Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
                     objExcel = Nothing
                 End If
             End If

@@ -541,37 +541,37 @@ Partial Public Class ClassExcel
                 If Not IsNothing(objWorkBook) Then
                     'Workbookを閉じる
                     objWorkBook.Close(False)
-                    ReleaseComObject(objWorkBook)
+                    If IsComObject(objWorkBook) Then ReleaseComObject(objWorkBook)
                     objWorkBook = Nothing
                 End If
 
                 If Not IsNothing(objWorkBooks) Then
-                    ReleaseComObject(objWorkBooks)
+                    If IsComObject(objWorkBooks) Then ReleaseComObject(objWorkBooks)
                     objWorkBooks = Nothing
                 End If
 
                 If Not IsNothing(objSheet) Then
-                    ReleaseComObject(objSheet)
+                    If IsComObject(objSheet) Then ReleaseComObject(objSheet)
                     objSheet = Nothing
                 End If
 
                 If Not IsNothing(objShape) Then
-                    ReleaseComObject(objShape)
+                    If IsComObject(objShape) Then ReleaseComObject(objShape)
                     objShape = Nothing
                 End If
 
                 If Not IsNothing(objShapes) Then
-                    ReleaseComObject(objShapes)
+                    If IsComObject(objShapes) Then ReleaseComObject(objShapes)
                     objShapes = Nothing
                 End If
 
                 If Not IsNothing(objRange) Then
-                    ReleaseComObject(objRange)
+                    If IsComObject(objRange) Then ReleaseComObject(objRange)
                     objRange = Nothing
                 End If
 
                 If Not IsNothing(objRows) Then
-                    ReleaseComObject(objRows)
+                    If IsComObject(objRows) Then ReleaseComObject(objRows)
                     objRows = Nothing
                 End If
 
@@ -580,7 +580,7 @@ Partial Public Class ClassExcel
                 If Not IsNothing(objExcel) Then
                     'Excelを終了する
                     objExcel.Quit()
-                    ReleaseComObject(objExcel)
+                    If IsComObject(objExcel) Then ReleaseComObject(objExcel)
                     objExcel = Nothing
                 End If
 

@@ -121,18 +121,18 @@ Partial Public Class ClassExcel
             ' before the final release.
             If Not IsNothing(objWorkBook) Then
                 objWorkBook.Close(False)
-                Marshal.ReleaseComObject(objWorkBook)
+                If Marshal.IsComObject(objWorkBook) Then Marshal.ReleaseComObject(objWorkBook)
                 objWorkBook = Nothing
             End If
 
             If Not IsNothing(objWorkBooks) Then
-                Marshal.ReleaseComObject(objWorkBooks)
+                If Marshal.IsComObject(objWorkBooks) Then Marshal.ReleaseComObject(objWorkBooks)
                 objWorkBooks = Nothing
             End If
 
             If Not IsNothing(objExcel) Then
                 objExcel.Quit()
-                Marshal.ReleaseComObject(objExcel)
+                If Marshal.IsComObject(objExcel) Then Marshal.ReleaseComObject(objExcel)
                 objExcel = Nothing
             End If
 
@@ -284,7 +284,7 @@ Partial Public Class ClassExcel
             Next colunm_Cnt
 
             col_str1 = ConToLet(1)
-            Last_Col = ConToLet(col_num + 1)
+            Last_Col = ConToLet(col_num)
             Last_Row = row_num
 
             ' When the computed bottom-right corner is A1, nothing is read and an empty table is
@@ -295,8 +295,8 @@ Partial Public Class ClassExcel
 
                 vals_jag = ToJaggedArray(vals)
 
-                ' This adds col_num columns named ConToLet(2) through ConToLet(col_num + 1). The
-                ' same +1 shift is used for Last_Col, so the two must stay matched.
+                ' This adds col_num columns named ConToLet(2) through ConToLet(col_num + 1), one
+                ' for each of the col_num sheet columns read (A to Last_Col).
                 For i As Integer = 2 To col_num + 1
                     dt.Columns.Add(ConToLet(i))
                 Next i
@@ -317,23 +317,23 @@ Partial Public Class ClassExcel
         Finally
 
             If Not IsNothing(objWorkBook) Then
-                Marshal.ReleaseComObject(objWorkBook)
+                If Marshal.IsComObject(objWorkBook) Then Marshal.ReleaseComObject(objWorkBook)
                 objWorkBook = Nothing
             End If
 
             If Not IsNothing(objWorkBooks) Then
-                Marshal.ReleaseComObject(objWorkBooks)
+                If Marshal.IsComObject(objWorkBooks) Then Marshal.ReleaseComObject(objWorkBooks)
                 objWorkBooks = Nothing
             End If
 
             If Not IsNothing(objSheet) Then
-                Marshal.ReleaseComObject(objSheet)
+                If Marshal.IsComObject(objSheet) Then Marshal.ReleaseComObject(objSheet)
                 objSheet = Nothing
             End If
 
             If Not IsNothing(objExcel) Then
                 objExcel.Quit()
-                Marshal.ReleaseComObject(objExcel)
+                If Marshal.IsComObject(objExcel) Then Marshal.ReleaseComObject(objExcel)
                 objExcel = Nothing
             End If
 

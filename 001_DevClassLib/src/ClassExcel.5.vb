@@ -225,8 +225,8 @@ Partial Public Class ClassExcel
                     objExcel.Visible = True
                     ' AppActivate matches the window title, which carries the workbook name. This
                     ' must therefore be the saved file name, or the template name when nothing was
-                    ' saved.
-                    AppActivate(ObjSheetTitle)
+                    ' saved. With no such window (no Excel process) there is nothing to bring forward.
+                    Try : AppActivate(ObjSheetTitle) : Catch ex As ArgumentException : End Try
                     ' Sheet 1 is shown whichever sheet SheetsNo filled.
                     objSheet = objWorkBook.Sheets(1)
                     objSheet.activate
@@ -237,15 +237,15 @@ Partial Public Class ClassExcel
                 ProcResult = "ERR"
             Finally
                 If IsNothing(objWorkBook) = False Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBook)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(objWorkBook) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBook)
                     objWorkBook = Nothing
                 End If
                 If IsNothing(objWorkBooks) = False Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBooks)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(objWorkBooks) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBooks)
                     objWorkBooks = Nothing
                 End If
                 If IsNothing(objSheet) = False Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(objSheet)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(objSheet) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objSheet)
                     objSheet = Nothing
                 End If
                 ' On success Excel is left running and visible for the user, so only the reference
@@ -253,13 +253,13 @@ Partial Public Class ClassExcel
                 ' behind.
                 If ProcResult = "OK" Then
                     If IsNothing(objExcel) = False Then
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(objExcel) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
                         objExcel = Nothing
                     End If
                 Else
                     If IsNothing(objExcel) = False Then
                         objExcel.Quit()
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(objExcel) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
                         objExcel = Nothing
                     End If
                 End If

@@ -147,35 +147,35 @@ Partial Public Class ClassExcel
             If IsNothing(objWorkBook) = False Then
                 ' Close without saving so the next label starts from the unchanged template.
                 objWorkBook.Close(False)
-                Marshal.ReleaseComObject(objWorkBook)
+                If Marshal.IsComObject(objWorkBook) Then Marshal.ReleaseComObject(objWorkBook)
                 objWorkBook = Nothing
             End If
             If IsNothing(objWorkBooks) = False Then
-                Marshal.ReleaseComObject(objWorkBooks)
+                If Marshal.IsComObject(objWorkBooks) Then Marshal.ReleaseComObject(objWorkBooks)
                 objWorkBooks = Nothing
             End If
             If IsNothing(objSheet) = False Then
-                Marshal.ReleaseComObject(objSheet)
+                If Marshal.IsComObject(objSheet) Then Marshal.ReleaseComObject(objSheet)
                 objSheet = Nothing
             End If
 
             If IsNothing(objShape) = False Then
-                Marshal.ReleaseComObject(objShape)
+                If Marshal.IsComObject(objShape) Then Marshal.ReleaseComObject(objShape)
                 objShape = Nothing
             End If
             If IsNothing(objShapes) = False Then
-                Marshal.ReleaseComObject(objShapes)
+                If Marshal.IsComObject(objShapes) Then Marshal.ReleaseComObject(objShapes)
                 objShapes = Nothing
             End If
             If IsNothing(objRange) = False Then
-                Marshal.ReleaseComObject(objRange)
+                If Marshal.IsComObject(objRange) Then Marshal.ReleaseComObject(objRange)
                 objRange = Nothing
             End If
 
             If IsNothing(objExcel) = False Then
                 ' Quit comes before release; releasing alone can leave the Excel process running.
                 objExcel.Quit()
-                Marshal.ReleaseComObject(objExcel)
+                If Marshal.IsComObject(objExcel) Then Marshal.ReleaseComObject(objExcel)
                 objExcel = Nothing
             End If
             ' The temporary objects returned by Cells(...) are never held in variables, so this

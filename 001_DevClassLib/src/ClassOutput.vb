@@ -413,11 +413,11 @@ Public Class ClassOutput
 
                     Dim fullPath As String = System.IO.Path.GetFullPath(pathName & "\" & fileName)
 
-                    ' AppActivate looks for a window whose title holds the template name. It
-                    ' throws when none is found, which the surrounding Try reports as a save
-                    ' error.
+                    ' AppActivate looks for a window whose title holds the template name. With no
+                    ' such window (no Excel process) there is nothing to bring forward, and the
+                    ' save dialog still follows.
                     objExcel.Visible = True
-                    AppActivate(XslPath)
+                    Try : AppActivate(XslPath) : Catch ex As ArgumentException : End Try
 
                     Dim strFileFilter As String = ""
                     If (fullPath.ToLower.EndsWith("xlsm")) Then
@@ -456,15 +456,15 @@ Public Class ClassOutput
             ' the objects.
             If strResult = "ERR" Then
                 If Not IsNothing(objWorkBook) Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBook)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(objWorkBook) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBook)
                     objWorkBook = Nothing
                 End If
                 If Not IsNothing(objWorkBooks) Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBooks)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(objWorkBooks) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBooks)
                     objWorkBooks = Nothing
                 End If
                 If Not IsNothing(objSheet) Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(objSheet)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(objSheet) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objSheet)
                     objSheet = Nothing
                 End If
                 If Not IsNothing(objExcel) Then
@@ -472,7 +472,7 @@ Public Class ClassOutput
                     ' hidden Excel process stays alive. With DisplayAlerts off, the unsaved
                     ' workbook is discarded without a prompt.
                     objExcel.Quit()
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(objExcel) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
                     objExcel = Nothing
                 End If
                 GC.Collect()
@@ -481,19 +481,19 @@ Public Class ClassOutput
                 ' workbook stays open in the now visible Excel window for the user.
                 If flgBookSave = True Then
                     If Not IsNothing(objWorkBook) Then
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBook)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(objWorkBook) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBook)
                         objWorkBook = Nothing
                     End If
                     If Not IsNothing(objWorkBooks) Then
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBooks)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(objWorkBooks) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBooks)
                         objWorkBooks = Nothing
                     End If
                     If Not IsNothing(objSheet) Then
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(objSheet)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(objSheet) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objSheet)
                         objSheet = Nothing
                     End If
                     If Not IsNothing(objExcel) Then
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(objExcel) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
                         objExcel = Nothing
                     End If
                 End If
@@ -800,7 +800,7 @@ Public Class ClassOutput
                     Else
                         objExcel.Visible = True
 
-                        AppActivate(XslPath)
+                        Try : AppActivate(XslPath) : Catch ex As ArgumentException : End Try
 
                         Dim filterFileName As String = ""
                         If (fullPath.ToLower.EndsWith("xlsm")) Then
@@ -852,39 +852,39 @@ Public Class ClassOutput
         Finally
             If strResult = "ERR" Then
                 If Not IsNothing(objWorkBook) Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBook)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(objWorkBook) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBook)
                     objWorkBook = Nothing
                 End If
                 If Not IsNothing(objWorkBooks) Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBooks)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(objWorkBooks) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBooks)
                     objWorkBooks = Nothing
                 End If
                 If Not IsNothing(objSheet) Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(objSheet)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(objSheet) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objSheet)
                     objSheet = Nothing
                 End If
                 If Not IsNothing(objExcel) Then
                     objExcel.Quit()
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(objExcel) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
                     objExcel = Nothing
                 End If
                 GC.Collect()
             Else
                 If flgBookSave = True Then
                     If Not IsNothing(objWorkBook) Then
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBook)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(objWorkBook) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBook)
                         objWorkBook = Nothing
                     End If
                     If Not IsNothing(objWorkBooks) Then
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBooks)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(objWorkBooks) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objWorkBooks)
                         objWorkBooks = Nothing
                     End If
                     If Not IsNothing(objSheet) Then
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(objSheet)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(objSheet) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objSheet)
                         objSheet = Nothing
                     End If
                     If Not IsNothing(objExcel) Then
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(objExcel) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
                         objExcel = Nothing
                     End If
                 End If
@@ -892,7 +892,7 @@ Public Class ClassOutput
 
                     If Not IsNothing(objExcel) Then
                         objExcel.Quit()
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(objExcel) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objExcel)
                         objExcel = Nothing
                     End If
                 End If
@@ -987,6 +987,7 @@ Public Class ClassOutput
                 ' Characters with no Shift_JIS mapping are written as "?" by the default
                 ' encoder fallback.
                 System.IO.File.WriteAllText(pathName & fileName, stb.ToString(), Encoding.GetEncoding("Shift_JIS"))
+                strResult = "OK"
 
             Else
 

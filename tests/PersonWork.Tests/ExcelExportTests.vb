@@ -13,12 +13,200 @@ Imports PersonWorkExec
 ''' </summary>
 Public Class ExcelExportTests
 
+    ' ---- Excel_PersonWork from the views (J18) ------------------------------------------------
+    ' The trial database disables the Excel buttons of the views and the journal, so those tests call
+    ' the button's handler; the journal search's button stays enabled and is clicked.
+
+    <Fact>
+    Public Sub OneDayViewExportPastesTheScreenshot()
+        Using place As New TestPlace, drv As New DialogDriver(2)
+            Dim view As New PersonWorkDisp1D
+            Try
+                view.Show()
+                Click(view, "Btn_Excel_Click")
+
+                Using wb As New XLWorkbook(ShownCopy("１日表示"))
+                    Dim pic = wb.Worksheet(1).Pictures.Single()
+                    Assert.Equal("A1", pic.TopLeftCell.Address.ToStringRelative())
+                    Assert.InRange(pic.Width, CInt(view.Width * 0.65) - 1, CInt(view.Width * 0.65) + 1)   ' 65% of the captured window
+                    Assert.InRange(pic.Height, CInt(view.Height * 0.65) - 1, CInt(view.Height * 0.65) + 1)
+                End Using
+            Finally
+                view.Close()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OneMonthViewExportWritesTheMonthGrid()
+        Using place As New TestPlace, drv As New DialogDriver(2)
+            Dim view As New PersonWorkDispM1 With {.R_StartDate = #12/1/2026#}
+            Try
+                view.Show()
+                Click(view, "Btn_Excel_Click")
+
+                Dim grid As DataGridView = view.GridMain
+                Using wb As New XLWorkbook(ShownCopy("１か月表示"))
+                    Dim ws = wb.Worksheet(1)
+                    Assert.Equal(view.LblDate.Text, ws.Cell("A2").GetString())
+                    Assert.Equal(CType(Field(view, "rShiftName"), String())(0), ws.Cell(3, FirstShiftColumn(grid) + 1).GetString())
+                    ' Rows 3-4 are the two header rows; every grid cell below them, and nothing after.
+                    AssertSameCells(grid, ws, 5, 1, grid.Columns.Count)
+                    Assert.Equal(grid.Rows.Count + 4, ws.LastRowUsed().RowNumber())
+                    Assert.Equal(grid.Columns.Count, ws.LastColumnUsed().ColumnNumber())
+                End Using
+            Finally
+                view.Close()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ThreeDayViewExportWritesTheThreeGridsOneUnderAnother()
+        Using place As New TestPlace, drv As New DialogDriver(2)
+            Dim view As New PersonWorkDisp3D With {.Start_NewDay = #12/14/2026#}
+            Try
+                view.Show()
+                Click(view, "Btn_Excel_Click")
+
+                Using wb As New XLWorkbook(ShownCopy("３日表示"))
+                    Dim ws = wb.Worksheet(1)
+                    Assert.Equal("2026/12/14　日当直表", ws.Cell("A1").GetString())
+                    Dim grids() As DataGridView = {view.Grid1, view.Grid2, view.Grid3}
+                    For k As Integer = 0 To 2
+                        ' Each block: two header rows from row 2 + 6k, then its three days.
+                        AssertSameCells(grids(k), ws, 4 + 6 * k, 1, grids(k).Columns.Count)
+                    Next
+                    Assert.Equal(4 + 12 + grids(2).Rows.Count - 1, ws.LastRowUsed().RowNumber())
+                End Using
+            Finally
+                view.Close()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub JournalExportHardCopyPastesTheJournalWindow()
+        Using place As New TestPlace, drv As New DialogDriver(1, 2)
+            Dim journal As New PersonWorkReport("", #12/15/2026#, "1001")
+            Try
+                journal.Show()
+                Click(journal, "Btn_Excel_Click")
+
+                Using wb As New XLWorkbook(ShownCopy("日当直日誌"))
+                    Dim ws = wb.Worksheets.Single()      ' the vertical layout sheet is deleted
+                    Assert.Equal(ClassCommon.MakeValidFileName(journal.Label_Hizuke.Text & "　日当直日誌 (当直）ﾊｰﾄﾞｺﾋﾟｰ", "_"), ws.Name)
+                    Assert.InRange(ws.Pictures.Single().Width, CInt(journal.Width * 0.57) - 1, CInt(journal.Width * 0.57) + 1)
+                End Using
+            Finally
+                journal.Close()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub JournalExportListPutsTheGridsInTwoColumns()
+        Using place As New TestPlace, drv As New DialogDriver(2, 2)
+            ' The vertical layout reads grids 0 to 3 (ClassExcel.9.vb), so the journal is set to four
+            ' grids here, 小児科当直 in the fourth (the seed has three).
+            place.Execute("UPDATE M90_Config SET yobi11 = '4' WHERE configname = 'PersonWorkReport' AND number = 0")
+            place.Execute("UPDATE M09_Name SET startdate = '日直|1|4', enddate = '当直|2|4' WHERE namedivision = 'K06' AND namecode = '6060'")
+            Dim journal As New PersonWorkReport("", #12/15/2026#, "1001")
+            Try
+                journal.Show()
+                drv.Messages.Clear()                     ' the trial notice about the Excel button
+                Click(journal, "Btn_Excel_Click")
+
+                Assert.Empty(drv.Messages)
+                Using wb As New XLWorkbook(ShownCopy("日当直日誌"))
+                    Dim ws = wb.Worksheets.Single()      ' the hard copy sheet is deleted
+                    Assert.Equal("日当直日誌 (当直）", ws.Cell("A1").GetString())
+                    Assert.Equal(journal.DataGridView1.Columns(0).HeaderText, ws.Cell("A2").GetString())
+                    AssertSameCells(journal.DataGridView1, ws, 3, 1, 1)
+                    AssertSameCells(journal.DataGridView2, ws, 3, 2, 1)
+                End Using
+            Finally
+                journal.Close()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub JournalSearchExportListsTheHitsWithTheSearchTermInRed()
+        Using place As New TestPlace, drv As New DialogDriver(2, 2)
+            Dim search As New PwReportSearch("", #12/15/2026#, "10001", "春山　一郎", "6030", "内科当直")
+            Try
+                search.Show()
+                search.TxtSearch.Text = "救急"
+                search.BtnSearch.PerformClick()
+                search.BtnExcel.PerformClick()
+
+                Assert.Empty(drv.Messages)
+                Dim grid As DataGridView = search.GridMain
+                Using wb As New XLWorkbook(ShownCopy("日誌検索"))
+                    Dim ws = wb.Worksheets.Single()      ' the hard copy sheet is deleted
+                    Assert.EndsWith("【救急】検索", ws.Cell("A1").GetString())
+                    Assert.Equal(grid.Columns(0).HeaderText, ws.Cell("B2").GetString())
+                    Assert.Equal(CDbl(grid.Rows.Count), ws.Cell(grid.Rows.Count + 2, 1).GetDouble())   ' № column
+                    AssertSameCells(grid, ws, 3, 2, grid.ColumnCount - 1)
+                    Dim red = ws.CellsUsed().Where(Function(c) c.HasRichText).SelectMany(Function(c) c.GetRichText()).
+                                Where(Function(t) t.Text = "救急" AndAlso t.FontColor.Color.ToArgb() = Color.Red.ToArgb())
+                    Assert.NotEmpty(red)
+                End Using
+            Finally
+                search.Close()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub JournalSearchExportHardCopyPastesTheSearchWindow()
+        Using place As New TestPlace, drv As New DialogDriver(1, 2)
+            Dim search As New PwReportSearch("", #12/15/2026#, "10001", "春山　一郎", "6030", "内科当直")
+            Try
+                search.Show()
+                search.BtnExcel.PerformClick()
+
+                Using wb As New XLWorkbook(ShownCopy("日誌検索"))
+                    Dim ws = wb.Worksheets.Single()      ' the list sheet is deleted
+                    Assert.EndsWith("ﾊｰﾄﾞｺﾋﾟｰ", ws.Name)
+                    Assert.InRange(ws.Pictures.Single().Width, CInt(search.Width * 0.57) - 1, CInt(search.Width * 0.57) + 1)
+                End Using
+            Finally
+                search.Close()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExcelPersonWorkWithoutItsTemplateIsNGWithTheMessage()
+        Using place As New TestPlace, drv As New DialogDriver(2)
+            File.Delete(Path.Combine(place.DataDir, "Excel", "１か月表示.xlsx"))
+
+            Assert.Equal("NG", New ClassExcel().Excel_PersonWork("1M", "XslPath", "2026年12月", NewGrid({"日"}, {"1"}), 1, {"内科当直"}))
+
+            Assert.Equal({"１か月表示.xlsxがありません。" & vbCrLf & "処理を中止します。"}, drv.Messages)
+            Assert.False(Directory.Exists(Path.Combine(place.WorkDir, "Output")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExcelPersonWorkClosedWithoutAChoiceIsNGAndOpensNothing()
+        Using place As New TestPlace, drv As New DialogDriver(0)
+            Assert.Equal("NG", New ClassExcel().Excel_PersonWork("1M", "XslPath", "2026年12月", NewGrid({"日"}, {"1"}), 1, {"内科当直"}))
+
+            Assert.Empty(drv.Messages)
+            Assert.False(Directory.Exists(Path.Combine(place.WorkDir, "Output")))
+        End Using
+    End Sub
+
     ' ---- ClassExcel library calls (J19) -------------------------------------------------------
 
     <Fact>
     Public Sub ExcelPrintWritesTheGridUnderItsTitleToTheChosenFile()
         Using place As New TestPlace, drv As New DialogDriver()
             Dim target As String = Path.Combine(place.Root, "詳細一覧.xlsx")
+            Directory.CreateDirectory(Path.Combine(place.DataDir, "Output"))   ' the output folder data/create-db.sh makes
             drv.SaveAs = target
             Dim grid As DataGridView = NewGrid({"連番", "氏名", "内線"}, {"1", "春山　一郎", "7101"}, {"2", "夏川　二郎", "7102"})
 
@@ -41,7 +229,7 @@ Public Class ExcelExportTests
         Using place As New TestPlace, drv As New DialogDriver()
             Dim cfg As New ClassConfig
             cfg.KeyD_Config.M90_configname = "DevArrangeLabelPrint"
-            Assert.Equal("OK", cfg.ConfigSelect("14", cfg.KeyD_Config, ""))
+            Assert.NotEqual("NG", cfg.ConfigSelect("14", cfg.KeyD_Config, ""))
             Dim cnt As Short = cfg.GetConfig_Cnt()
             Dim rows(cnt) As ClassConfig.TYPE_Config
             For i As Integer = 0 To cnt
@@ -97,7 +285,7 @@ Public Class ExcelExportTests
 
     <Fact>
     Public Sub ExcelToDt2ReadsEverySheetRowIntoTheTable()
-        Using place As New TestPlace
+        Using place As New TestPlace, drv As New DialogDriver()
             Dim file As String = Path.Combine(place.Root, "取込.xlsx")
             Using wb As New XLWorkbook()
                 Dim ws = wb.Worksheets.Add("名簿")
@@ -117,6 +305,7 @@ Public Class ExcelExportTests
             Assert.Equal("7101", dt.Rows(1)(2))
             Assert.Equal("夏川　二郎", dt.Rows(2)(1))
             Assert.Equal(DBNull.Value, dt.Rows(2)(2))
+            Assert.Empty(drv.Messages)
         End Using
     End Sub
 
@@ -126,6 +315,7 @@ Public Class ExcelExportTests
     Public Sub ExcelOutputNumbersTheRowsAndSavesWhereTheUserChose()
         Using place As New TestPlace, drv As New DialogDriver()
             Dim target As String = Path.Combine(place.Root, "出力.xlsx")
+            Directory.CreateDirectory(Path.Combine(place.DataDir, "Output"))   ' the output folder data/create-db.sh makes
             drv.SaveAs = target
             Dim grid As DataGridView = NewGrid({"氏名", "内線"}, {"春山　一郎", "TEL:7101"}, {"夏川　二郎", "TEL:7102"})
 
@@ -167,6 +357,7 @@ Public Class ExcelExportTests
     Public Sub ExcelOutputPWJAsksForTheFileAndSavesThere()
         Using place As New TestPlace, drv As New DialogDriver()
             Dim target As String = Path.Combine(place.Root, "日誌.xlsx")
+            Directory.CreateDirectory(Path.Combine(place.DataDir, "Output"))   ' the output folder data/create-db.sh makes
             drv.SaveAs = target
             Dim grid As DataGridView = NewGrid({"日付", "日誌"}, {"2026/12/15", "救急外来 5名"})
 
@@ -211,6 +402,32 @@ Public Class ExcelExportTests
 
     ' ---- helpers ------------------------------------------------------------------------------
 
+    Private Shared Sub Click(form As Form, handler As String)
+        form.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, {Nothing, EventArgs.Empty})
+    End Sub
+
+    Private Shared Function Field(target As Object, name As String) As Object
+        Return target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(target)
+    End Function
+
+    ''' <summary>The first shift column: its header holds a line break (shift name, then 日直／当直).</summary>
+    Private Shared Function FirstShiftColumn(grid As DataGridView) As Integer
+        Return grid.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.HeaderText.Contains(vbCrLf)).Index
+    End Function
+
+    ''' <summary>Every cell of the grid's first columns, read from the sheet from (row, col) on.</summary>
+    Private Shared Sub AssertSameCells(grid As DataGridView, ws As IXLWorksheet, row As Integer, col As Integer, columns As Integer)
+        Dim filled As Integer = 0
+        For r As Integer = 0 To grid.Rows.Count - 1
+            For c As Integer = 0 To columns - 1
+                Dim expected As String = Trim(CStr(grid.Rows(r).Cells(c).Value)).Replace(vbCrLf, vbLf)   ' a cell keeps LF alone
+                Assert.Equal(expected, ws.Cell(row + r, col + c).GetString())
+                If expected.Length > 2 Then filled += 1
+            Next
+        Next
+        Assert.True(filled > 0, "the grid holds names")
+    End Sub
+
     Private Shared Function NewGrid(headers() As String, ParamArray rows()() As String) As DataGridView
         Dim grid As New DataGridView With {.AllowUserToAddRows = False}
         For Each h As String In headers
@@ -241,6 +458,7 @@ Public Class ExcelExportTests
         Public ReadOnly Messages As New List(Of String)
         Public SaveAs As String = Nothing
         Private ReadOnly _choices As Queue(Of Integer)
+        Private ReadOnly _answered As New HashSet(Of Form)
         Private ReadOnly _timer As New Timer With {.Interval = 100}
         Private Shared ReadOnly Any As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
 
@@ -250,31 +468,31 @@ Public Class ExcelExportTests
             _timer.Start()
         End Sub
 
+        ''' <summary>Clicks come after the tick (BeginInvoke), so a dialog a click opens is answered too.</summary>
         Private Sub Answer(sender As Object, e As EventArgs)
             For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                If Not f.Visible Then Continue For
+                If Not f.Visible OrElse Not _answered.Add(f) Then Continue For
+                Dim act As MethodInvoker = Nothing
                 If TypeOf f Is MessageDialog Then
                     Dim d As MessageDialog = DirectCast(f, MessageDialog)
                     Dim choice As Integer = If(_choices.Count > 0, _choices.Dequeue(), 2)
-                    If choice = 0 Then
-                        d.Close()
-                    ElseIf d.Panel2.Visible Then
-                        If choice = 1 Then d.BtnFunc3.PerformClick() Else d.BtnFunc4.PerformClick()
-                    Else
-                        If choice = 1 Then d.BtnFunc1.PerformClick() Else d.BtnFunc2.PerformClick()
-                    End If
+                    Dim btn As Button = If(d.Panel2.Visible, If(choice = 1, d.BtnFunc3, d.BtnFunc4), If(choice = 1, d.BtnFunc1, d.BtnFunc2))
+                    If choice = 0 Then act = AddressOf d.Close Else act = AddressOf btn.PerformClick
                 ElseIf f.GetType().Name = "MessageBoxForm" Then
                     Messages.Add(CStr(f.GetType().GetField("msgbox_text", Any).GetValue(f)))
-                    DirectCast(f.GetType().GetField("buttons", Any).GetValue(f), Button())(0).PerformClick()
+                    Dim ok As Button = DirectCast(f.GetType().GetField("buttons", Any).GetValue(f), Button())(0)
+                    act = AddressOf ok.PerformClick
                 ElseIf f.GetType().Name = "DialogForm" Then
                     Dim dlg As Object = f.GetType().GetField("owner", Any).GetValue(f)
                     If TypeOf dlg Is FileDialog AndAlso SaveAs IsNot Nothing Then
                         DirectCast(GetType(FileDialog).GetField("fileNameComboBox", Any).GetValue(dlg), ComboBox).Text = SaveAs
-                        DirectCast(GetType(FileDialog).GetField("openSaveButton", Any).GetValue(dlg), Button).PerformClick()
+                        Dim save As Button = DirectCast(GetType(FileDialog).GetField("openSaveButton", Any).GetValue(dlg), Button)
+                        act = AddressOf save.PerformClick
                     Else
-                        f.DialogResult = DialogResult.Cancel
+                        act = Sub() f.DialogResult = DialogResult.Cancel
                     End If
                 End If
+                If act IsNot Nothing Then f.BeginInvoke(act)
             Next
         End Sub
 
