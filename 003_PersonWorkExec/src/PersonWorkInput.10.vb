@@ -290,7 +290,7 @@ Partial Public Class PersonWorkInput : Inherits System.Windows.Forms.Form
                         ' Selection errors are ignored, so an out-of-range target simply leaves
                         ' the cursor where it was.
                         Try
-                            Me.GridMain(Posi_Y, Posi_X).Selected = True
+                            Me.GridMain.CurrentCell = Me.GridMain(Posi_Y, Posi_X)    '次の枠へ（Mono は Selected だけでは前のセルの選択が残る）
                         Catch ex As Exception
                         End Try
 
@@ -454,7 +454,7 @@ Partial Public Class PersonWorkInput : Inherits System.Windows.Forms.Form
                             End If
                         End If
                         Try
-                            Me.GridMain(Posi_Y, Posi_X).Selected = True
+                            Me.GridMain.CurrentCell = Me.GridMain(Posi_Y, Posi_X)    '次の枠へ（Mono は Selected だけでは前のセルの選択が残る）
                         Catch ex As Exception
                         End Try
 
@@ -600,7 +600,7 @@ Partial Public Class PersonWorkInput : Inherits System.Windows.Forms.Form
                             End If
                         End If
                         Try
-                            Me.GridMain(Posi_Y, Posi_X).Selected = True
+                            Me.GridMain.CurrentCell = Me.GridMain(Posi_Y, Posi_X)    '次の枠へ（Mono は Selected だけでは前のセルの選択が残る）
                         Catch ex As Exception
                         End Try
 

@@ -112,7 +112,7 @@ Partial Public Class PersonWorkInput
         ' A target cell outside the grid throws; the exception is swallowed and the current
         ' selection stays.
         Try
-            GridMain.Item(nowCol, nowRow).Selected = True					'－－－－第2引数：行番号（0起点）
+            GridMain.CurrentCell = GridMain.Item(nowCol, nowRow)					'－－－－第2引数：行番号（0起点）（Mono は Selected だけでは前のセルの選択が残る）
         Catch ex As Exception
 
         End Try

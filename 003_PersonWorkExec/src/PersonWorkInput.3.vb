@@ -292,6 +292,7 @@ Partial Public Class PersonWorkInput
                 ElseIf ReloadTarget = "3D" Then
                     cPersonWorkDisp3D.Close() : Radio_CheckedFlg = "3Day"
                     cPersonWorkDisp3D = New PersonWorkDisp3D
+                    cPersonWorkDisp3D.Start_NewDay = R_StartDate    '入力を始めた日から表示する（１日表示と同じ）
                     cPersonWorkDisp3D.Show()
                 End If
             Catch ex As Exception

@@ -389,9 +389,9 @@ Partial Public Class PersonWorkInput3D
                 Catch ex As Exception
                 End Try
             End If
-            ' The reference to this window is cleared only when something changed.
-            MainProc.cPersonWorkInput3D = Nothing
         End If
+        ' 変更の有無にかかわらず参照を外す（閉じた画面に担当者入力・担当者選択から通知しないように）
+        MainProc.cPersonWorkInput3D = Nothing
 
     End Sub
 

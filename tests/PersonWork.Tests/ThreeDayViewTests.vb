@@ -77,6 +77,27 @@ Public Class ThreeDayViewTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ViewReopensWhereItWasClosed()
+        ' J20: the place and size are saved on close and restored by the next Load.
+        Using place As New TestPlace
+            Dim closer As Timer = CloseMessageBoxes()
+            Dim view As New PersonWorkDisp3D With {.Start_NewDay = #12/14/2026#}
+            Dim again As New PersonWorkDisp3D With {.Start_NewDay = #12/14/2026#}
+            Try
+                view.Show()
+                view.SetBounds(70, 90, 900, 600)
+                view.Close()
+                again.Show()
+                Assert.Equal(New Rectangle(70, 90, 900, 600), again.Bounds)
+            Finally
+                view.Close()
+                again.Close()
+                closer.Stop()
+            End Try
+        End Using
+    End Sub
+
     ''' <summary>
     ''' The name column of a shift (its Tag is the shift code) and the grid that holds it.
     ''' </summary>
