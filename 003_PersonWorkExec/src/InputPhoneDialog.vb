@@ -541,6 +541,8 @@ Public Class InputPhoneDialog
 
     Private Sub GridMain_ColumnHeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles GridMain.ColumnHeaderMouseClick
         GridMain.CurrentCell = Nothing
+        '列見出しの右クリックで CellMouseClick が発生しない環境（Mono）でもフィルターを開く
+        If e.Button = MouseButtons.Right AndAlso Not (PnlFilter.Visible AndAlso FilterCol = e.ColumnIndex) Then GridMain_CellMouseClick(sender, e)
     End Sub
 
     Private Sub GridMain_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles GridMain.CellMouseClick
@@ -1471,8 +1473,8 @@ Public Class InputPhoneDialog
         formatFlags = (formatFlags Or TextFormatFlags.Right)
         Dim rect As Rectangle = New Rectangle(e.RowBounds.Location.X, e.RowBounds.Location.Y, GridMain.RowHeadersWidth - 4, e.RowBounds.Height)
 
-        '描画する
-        TextRenderer.DrawText(e.Graphics, (e.RowIndex + 1).ToString(), e.InheritedRowStyle.Font, rect, e.InheritedRowStyle.ForeColor, formatFlags)
+        '描画する（Mono では InheritedRowStyle の Font・ForeColor が未設定のことがあるため、グリッドの値で補う）
+        TextRenderer.DrawText(e.Graphics, (e.RowIndex + 1).ToString(), If(e.InheritedRowStyle.Font, GridMain.Font), rect, If(e.InheritedRowStyle.ForeColor.IsEmpty, GridMain.ForeColor, e.InheritedRowStyle.ForeColor), formatFlags)
 
     End Sub
 

@@ -1336,7 +1336,9 @@ Public Class PersonWorkDisp1D
         ' The bitmap is sized to the whole window. The caller owns and disposes it.
         R_MyImage = New System.Drawing.Bitmap(Me.Width, Me.Height)
 
-        Me.DrawToBitmap(R_MyImage, New Rectangle(0, 0, Me.Width, Me.Height))
+        Using g As Graphics = Graphics.FromImage(R_MyImage)
+            g.CopyFromScreen(Me.Location, Point.Empty, Me.Size)
+        End Using
 
     End Sub
     Private Sub Select_Config_MenuBtn()

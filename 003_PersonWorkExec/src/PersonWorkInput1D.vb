@@ -143,7 +143,7 @@ Public Class PersonWorkInput1D
     Dim HasPasteWithTel As Boolean = False      '貼付時の電話番号選択あり　フラグ
     Private Structure PersonWorkHoliday_Type    '休日情報（表示用・３ヶ月分）
         Dim HolidayName As String               '休日区分（キー値から取得）
-        Dim IsHoliday As Boolean                '休日判定（キー値.Trim()="休日"、"休み"、"祝日"）
+        Dim IsHoliday As Boolean                '休日判定（キー値.Trim()="休診日"、"休日"、"休み"、"祝日"）
         Dim Name1 As String                     '名前１
         Dim Name2 As String                     '名前２
         Dim Name3 As String                     '名前３
@@ -1378,7 +1378,7 @@ AskDelete:
                             With PersonHoliday(pdIdx, I)
                                 .HolidayName = ColList(0)
                                 Select Case .HolidayName.Trim
-                                    Case "休日", "休み", "祝日"
+                                    Case "休診日", "休日", "休み", "祝日"
                                         .IsHoliday = True
                                 End Select
                                 If ColList.Length >= 2 Then .Name1 = ColList(1)

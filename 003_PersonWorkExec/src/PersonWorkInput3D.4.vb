@@ -347,7 +347,7 @@ Partial Public Class PersonWorkInput3D
                                 Dim w_HoliName As String = .HolidayName.Trim
                                 ' IsHoliday is set only for these exact names after trimming. Any
                                 ' other name leaves it as cleared.
-                                If (w_HoliName = "休日") OrElse
+                                If (w_HoliName = "休診日") OrElse (w_HoliName = "休日") OrElse
                                        (w_HoliName = "休み") OrElse
                                        (w_HoliName = "祝日") Then .IsHoliday = True
                                 If w_Texts.Length >= 2 Then

@@ -153,6 +153,7 @@ Public Class PersonWorkStart
         '*****************************************************************************************************
         Lbl_Title.Text = w_title
 
+        Me.StartPosition = FormStartPosition.Manual    '画面中央への配置（Mono は Load の後に行う）で Top=1 が失われないように
         Me.Top = 1
         Me.Left = 5
         Me.Height = 64

@@ -1,0 +1,88 @@
+Imports PersonWorkExec
+
+''' <summary>
+''' J2 the 1-day roster view (PersonWorkDisp1D): the duties of every shift for one day, previous/next
+''' day, a date picked in the calendar, and the view following the clock (day-shift start brings it
+''' back to today; the evening switch swaps the band colours). The shifts' cells are labels whose Tag
+''' names the shift code and band; the seeded K06 rows retarget four of them (6010, 6060).
+''' </summary>
+Public Class OneDayViewTests
+
+    <Fact>
+    Public Sub ShowsEveryShiftOfTheDayAndMovesDayByDay()
+        Using place As New TestPlace, replies As New Replies
+            Dim view As New PersonWorkDisp1D
+            Try
+                ' Opened on 14 December 2026 as the 1-day input reopens it (offset in days from today).
+                view.r_addNissu = CInt(DateDiff(DateInterval.Day, Now.Date, #12/14/2026#))
+                view.Show()
+                Assert.Same(view, MainProc.cPersonWorkDisp1D)
+                Assert.Equal("12月14日(月)", view.LblDate.Text)
+                Assert.Equal("内科", TaggedLabel(view, "拡大|6030|Hd|1|").Text)
+                Dim night As String = TaggedLabel(view, "拡大|6030|Bd|2|1|").Text
+                Assert.True(night.Contains("秋野　三郎") AndAlso night.Contains("7103") AndAlso night.Contains("春山　一郎"), night)
+                Assert.Contains("朝日　五郎", TaggedLabel(view, "拡大|6040|Bd|1|1|").Text)
+                Assert.Contains("林　桜子", TaggedLabel(view, "拡大|6010|Bd|1|1|").Text)
+                Assert.Contains("月岡　静香", TaggedLabel(view, "拡大|6060|Bd|1|1|").Text)
+                Assert.False(view.Lbl_Rescue.Visible)
+
+                ' 15 December: other doctors, and this hospital takes 二次救 (K07).
+                view.BtnNext.PerformClick()
+                Assert.Equal("12月15日(火)", view.LblDate.Text)
+                Assert.Contains("秋野　三郎", TaggedLabel(view, "拡大|6030|Bd|1|1|").Text)
+                Assert.True(view.Lbl_Rescue.Visible)
+                Assert.Equal("二次救", view.Lbl_Rescue.Text)
+
+                ' Two days back: 13 December is a K07 休診日, the date shown in red.
+                view.BtnPrev.PerformClick()
+                view.BtnPrev.PerformClick()
+                Assert.Equal("12月13日(日)", view.LblDate.Text)
+                Assert.True(view.Lbl_Holiday.Visible)
+                Assert.Equal(Color.Red, view.LblDate.BackColor)
+            Finally
+                view.Close()
+            End Try
+            Assert.Null(MainProc.cPersonWorkDisp1D)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CalendarPicksTheDayAndTheClockBringsBackToday()
+        Using place As New TestPlace, replies As New Replies
+            ' Before the day-shift start (here 23:59) the view opens on the day before.
+            place.Execute("UPDATE M90_Config SET yobi11 = '23:59', yobi12 = '00:00' WHERE configname = 'PersonWorkDisp1day'")
+            Dim view As New PersonWorkDisp1D
+            Try
+                view.Show()
+                Dim yesterday As Date = Now.Date.AddDays(-1)
+                Assert.Equal(yesterday.ToString("M月d日(ddd)"), view.LblDate.Text)
+
+                ' The date label opens the calendar; the 3rd of that month is clicked.
+                replies.OtherDialog = Sub(f)
+                                          Dim cl As PwCalendar = DirectCast(f, PwCalendar)
+                                          Dim cell As DataGridViewCell = cl.GridCal.Rows.Cast(Of DataGridViewRow).SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)).First(Function(c) CStr(c.Value) = "3")
+                                          CallHandler(cl, "GridCal_CellClick", cl.GridCal, New DataGridViewCellEventArgs(cell.ColumnIndex, cell.RowIndex))
+                                      End Sub
+                CallHandler(view, "LblDate_Click", view.LblDate, EventArgs.Empty)
+                Dim picked As New Date(yesterday.Year, yesterday.Month, 3)
+                Assert.Equal(picked.ToString("M月d日(ddd)"), view.LblDate.Text)
+                Assert.Equal(CInt(DateDiff(DateInterval.Day, Now.Date, picked)), view.r_addNissu)
+
+                ' At the day-shift start the view returns to today with the day band lit (the evening
+                ' switch moved to a time no clock reaches)...
+                view.rPersonWork1day(0).M90_yobi21 = "24:00"
+                view.rPersonWork1day(0).M90_yobi11 = Now.ToString("HH:mm")
+                CallHandler(view, "Timer1_Tick", view.Timer1, EventArgs.Empty)
+                Assert.Equal(Now.ToString("M月d日(ddd)"), view.LblDate.Text)
+                Assert.Equal(Color.LightYellow, view.Lbl_Nikkin.BackColor)
+                ' ...and at the evening switch the night band takes the active colour.
+                view.rPersonWork1day(0).M90_yobi21 = Now.ToString("HH:mm")
+                CallHandler(view, "Timer1_Tick", view.Timer1, EventArgs.Empty)
+                Assert.Equal(Color.LightYellow, view.Lbl_Totyoku.BackColor)
+                Assert.Equal(Color.LightSteelBlue, view.Lbl_Nikkin.BackColor)
+            Finally
+                view.Close()
+            End Try
+        End Using
+    End Sub
+End Class
