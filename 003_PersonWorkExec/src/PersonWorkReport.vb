@@ -553,6 +553,7 @@ Public Class PersonWorkReport
         Else
             Call GridMeisai_Disp(NiisGridView, Para_DataKbn, Para_DtPos)
         End If
+        NiisGridView.AutoResizeRows()
         NiisGridView.Visible = True
     End Sub
     Private Sub GridHead_Disp(ByVal HeadGridView As DataGridView, ByVal Para_DataKbn As String, ByVal Para_Direct As String)
@@ -643,11 +644,11 @@ Public Class PersonWorkReport
         Erase rPwReportDate
         Erase rPwReportTantou
 
-        ReDim rPwReport(R_Name61_Cnt * 2)
-        ReDim rPwReportSiftCode(R_Name61_Cnt * 2)
-        ReDim rPwReportNumber(R_Name61_Cnt * 2)
-        ReDim rPwReportDate(R_Name61_Cnt * 2)
-        ReDim rPwReportTantou(R_Name61_Cnt * 2)
+        ReDim rPwReport((R_Name61_Cnt + 1) * 2)
+        ReDim rPwReportSiftCode((R_Name61_Cnt + 1) * 2)
+        ReDim rPwReportNumber((R_Name61_Cnt + 1) * 2)
+        ReDim rPwReportDate((R_Name61_Cnt + 1) * 2)
+        ReDim rPwReportTantou((R_Name61_Cnt + 1) * 2)
 
 
         ClsPwReport.KeyD_Report.M02_StartDate = newday.ToString("yyyy/MM/dd")
@@ -1441,6 +1442,7 @@ Public Class PersonWorkReport
                 Dim rptTag As String = StrNVL(targetDataGridView((targetDataGridView.ColumnCount - 1), row).Value)
                 If rptTag = reportTag Then
                     targetDataGridView((0), row + 1).Value = reportText
+                    targetDataGridView.AutoResizeRow(row + 1)
                     exitFlg = True
                     Exit For
                 End If
@@ -1558,7 +1560,9 @@ Public Class PersonWorkReport
 
     Private Sub Screen_Caputure(ByRef R_MyImage As Bitmap)
         Dim MyImage = New Bitmap(Me.Width, Me.Height)
-        Me.DrawToBitmap(MyImage, New Rectangle(0, 0, Me.Width, Me.Height))
+        Using g As Graphics = Graphics.FromImage(MyImage)
+            g.CopyFromScreen(Me.Location, Point.Empty, Me.Size)
+        End Using
         R_MyImage = MyImage
     End Sub
 

@@ -608,7 +608,7 @@ Public Class PwReportSearch
     ''' Right click only. On a data cell it selects that cell and opens the context menu. On a
     ''' column header (RowIndex -1) it opens the filter panel below the header.
     ''' </summary>
-    Private Sub GridMain_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles GridMain.CellMouseClick
+    Private Sub GridMain_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles GridMain.CellMouseClick, GridMain.ColumnHeaderMouseClick
         'セル選択イベント
 
         If e.Button = MouseButtons.Right Then
@@ -699,7 +699,7 @@ Public Class PwReportSearch
     End Sub
 
     ''' <summary>
-    ''' Copies through the grid's own Ctrl+C handling, so ClipboardCopyMode applies: the selected
+    ''' Copies what the grid's own Ctrl+C copies, so ClipboardCopyMode applies: the selected
     ''' cell text without its header.
     ''' </summary>
     Private Sub GridMain_Copy()
@@ -709,8 +709,7 @@ Public Class PwReportSearch
         End If
 
         GridMain.Focus()
-        ' SendKeys.Send queues the keystroke, so the copy happens after this handler returns.
-        SendKeys.Send("^C")
+        Clipboard.SetDataObject(GridMain.GetClipboardContent())
     End Sub
 
     Private Sub GridMain_Transfer()
@@ -1423,7 +1422,7 @@ Public Class PwReportSearch
 
         'i + 1 が行番号
         TextRenderer.DrawText(e.Graphics, (e.RowIndex + 1).ToString(),
-            e.InheritedRowStyle.Font, rect, e.InheritedRowStyle.ForeColor, flags)
+            If(e.InheritedRowStyle.Font, GridMain.Font), rect, e.InheritedRowStyle.ForeColor, flags)
 
     End Sub
 
@@ -2127,13 +2126,15 @@ Label_Exit:
     Dim bmp As Bitmap
 
     ''' <summary>
-    ''' Renders the whole window into a bitmap of the form's outer size, returned through the
-    ''' ByRef argument.
+    ''' Copies the window's area of the screen into a bitmap of the form's outer size, returned
+    ''' through the ByRef argument.
     ''' </summary>
     Private Sub Screen_Caputure(ByRef R_MyImage As Bitmap)
         '画面のイメージを取得
         R_MyImage = New Bitmap(Me.Width, Me.Height)
-        Me.DrawToBitmap(R_MyImage, New Rectangle(0, 0, Me.Width, Me.Height))
+        Using g As Graphics = Graphics.FromImage(R_MyImage)
+            g.CopyFromScreen(Me.Location, Point.Empty, Me.Size)
+        End Using
 
     End Sub
 

@@ -1,0 +1,112 @@
+Imports PersonWorkExec
+
+''' <summary>
+''' J9 the duty journal (PersonWorkReport): for a date it shows the director grid (K61) and the
+''' shifts' grids (K06, by the grid number in startdate/enddate), each entry under its staff line;
+''' 日直/当直 switch, previous/next day, the zoom choice, and the director's comment, saved for the
+''' day and shown on every later day until a newer one.
+''' </summary>
+Public Class DutyJournalTests
+
+    <Fact>
+    Public Sub JournalShowsTheShiftsEntriesAcrossBandsDaysAndZoomAndKeepsTheDirectorsComment()
+        Using place As New TestPlace, replies As New Replies
+            Dim journal As PersonWorkReport = OpenJournal(#2026/12/15#, "90001")
+            Try
+                ' 当直 (nothing saved yet): director, 内科 (grid 2), 外科/小児科 (grid 3).
+                Assert.StartsWith("各部署の当直体制を確認した。", Body(journal.DataGridView1, 0))
+                Assert.StartsWith("救急外来患者数：5名", Body(journal.DataGridView2, 0))
+                Assert.StartsWith("申し送り：病棟の点滴確認済み。", Body(journal.DataGridView2, 1))
+                Assert.Contains("冬木　四郎", Head(journal.DataGridView3, 0))
+                ' 120%: the rows grow with the larger font.
+                Dim height As Integer = journal.DataGridView2.Rows(1).Height
+                journal.Cmb_DispScaling.SelectedItem = "120%"
+                Assert.True(journal.DataGridView2.Rows(1).Height > height)
+
+                journal.Radio_Niityoku.Checked = True
+                CallHandler(journal, "Radio_Niityoku_Click", journal.Radio_Niityoku, EventArgs.Empty)
+                Assert.Contains("森田　花子", Head(journal.DataGridView2, 0))
+                Assert.StartsWith("外来処置 2件。", Body(journal.DataGridView3, 0))
+
+                ' The comment box opens with the latest comment; saving it unchanged writes nothing.
+                Assert.StartsWith("年末年始の当直表を早めに確定してください。", journal.LblComment.Text)
+                CallHandler(journal, "LblComment_Click", journal.LblComment, EventArgs.Empty)
+                Assert.Equal("年末年始の当直表を早めに確定してください。", journal.TxtComment.Text)
+                CallHandler(journal, "BtnOK_Click", journal.BtnCommentOK, EventArgs.Empty)
+                Assert.Equal(1, place.Query("SELECT COUNT(*) FROM M02_PersonWorkReport WHERE linkdivision = '9'")(0))
+                CallHandler(journal, "LblComment_Click", journal.LblComment, EventArgs.Empty)
+                journal.TxtComment.Text = "年始の体制を確認。"
+                CallHandler(journal, "BtnOK_Click", journal.BtnCommentOK, EventArgs.Empty)
+                Assert.Equal({"2026/12/15|大森　一郎|年始の体制を確認。"},
+                             place.Query("SELECT startdate || '|' || username || '|' || dayreport FROM M02_PersonWorkReport WHERE linkdivision = '9' AND startdate = '2026/12/15'"))
+
+                ' Each day shows the latest comment on or before it.
+                CallHandler(journal, "BtnNext_Click", journal.BtnNext, EventArgs.Empty)
+                Assert.Equal("12月16日(水)", journal.Label_Hizuke.Text)
+                Assert.StartsWith("年始の体制を確認。", journal.LblComment.Text)
+                CallHandler(journal, "BtnPrev_Click", journal.BtnPrev, EventArgs.Empty)
+                CallHandler(journal, "BtnPrev_Click", journal.BtnPrev, EventArgs.Empty)
+                Assert.Equal("12月14日(月)", journal.Label_Hizuke.Text)
+                Assert.StartsWith("年末年始の当直表を早めに確定してください。", journal.LblComment.Text)
+            Finally
+                CloseJournalForms()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DirectorGridShowsTheEntriesOfEveryK61Row()
+        Using place As New TestPlace, replies As New Replies
+            ' An entry of the last K61 row (副院長) besides the 病院長's.
+            place.Execute("INSERT INTO M02_PersonWorkReport (delflg, shiftcode, shiftname, startdate, linkdivision, usercode, username, number, dayreport, yobi1, yobi2) " &
+                          "VALUES ('0', '9002', '副院長', '2026/12/15', '1', '90002', '小川　二郎', 1, '副院長巡回済み。', '小川　二郎', '09:00|09:05|2026/12/15')")
+            Dim journal As PersonWorkReport = OpenJournal(#2026/12/15#, "")
+            Try
+                Assert.Contains("大森　一郎", Head(journal.DataGridView1, 0))
+                Assert.StartsWith("各部署の当直体制を確認した。", Body(journal.DataGridView1, 0))
+                Assert.Contains("小川　二郎", Head(journal.DataGridView1, 1))
+                Assert.StartsWith("副院長巡回済み。", Body(journal.DataGridView1, 1))
+            Finally
+                CloseJournalForms()
+            End Try
+        End Using
+    End Sub
+End Class
+
+''' <summary>
+''' Shared by the journal job tests (J9-J12): opens the journal or the entry as the program does and
+''' reads the journal grids (a staff line, then its entry, for each slot).
+''' </summary>
+Friend Module JournalTestUtil
+    ''' <summary>The journal of a day; a user code counts as the user the program was started with.</summary>
+    Friend Function OpenJournal(day As Date, user As String) As PersonWorkReport
+        MainProc.HxUserCode = user
+        Dim journal As New PersonWorkReport("", day, user)
+        journal.Show()
+        Return journal
+    End Function
+
+    ''' <summary>The entry of 夏川 (内科当直 slot 2, 2026/12/15), as the journal's menu opens it.</summary>
+    Friend Function OpenEntry() As PersonWorkReportEdit
+        MainProc.cPersonWorkReportEdit = New PersonWorkReportEdit("", #2026/12/15#, "6030", "2", "10002", "夏川　二郎", "7102", 2, "10002", "Black||")
+        MainProc.cPersonWorkReportEdit.Show()
+        Return MainProc.cPersonWorkReportEdit
+    End Function
+
+    Friend Function Head(grid As DataGridView, slot As Integer) As String
+        Return CStr(grid(0, slot * 2).Value)
+    End Function
+
+    Friend Function Body(grid As DataGridView, slot As Integer) As String
+        Return CStr(grid(0, slot * 2 + 1).Value)
+    End Function
+
+    Friend Sub CloseJournalForms()
+        MainProc.cPwReportTemplate?.Close()
+        MainProc.cPwReportSearch?.Close()
+        MainProc.cPersonWorkReportEdit?.Close()
+        MainProc.cPersonWorkReport?.Close()
+        MainProc.cPersonWorkStart = Nothing
+        MainProc.HxUserCode = ""
+    End Sub
+End Module
