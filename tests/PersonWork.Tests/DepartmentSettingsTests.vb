@@ -15,20 +15,23 @@ Public Class DepartmentSettingsTests
             Try
                 edit.Show()
                 Dim grid As DataGridView = edit.GridMain
-                Assert.Equal({"6010", "6030", "6040", "6060"}, grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
+                Assert.Equal({"6010", "6020", "6030", "6040", "6050", "6060", "6070", "6080", "6090", "6100", "6110", "6120", "6130", "6140", "6150", "6160", "6170", "6180", "60090"},
+                             grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
 
-                Type(grid, 1, 1, "内科当直（新）")               ' 名称 of 6030
-                Type(grid, 9, 0, "05")                           ' 表示順1 of 6010: last
+                Type(grid, 1, 2, "内科当直（新）")               ' 名称 of 6030
+                Type(grid, 9, 0, "20")                           ' 表示順1 of 6010: last
                 answers.Handlers("ColorDialog2") = Sub(f) AdminModeTests.Answers.PickColors(f, "Khaki", "Maroon")
-                edit.MenuMain.Tag = "7|2"                        ' 色設定 on 背景色 of 6040
+                edit.MenuMain.Tag = "7|3"                        ' 色設定 on 背景色 of 6040
                 AdminModeTests.Run(edit, "GridMain_ColorSelect")
-                Assert.Equal({"6010|日直|05|LightPink|Black", "6030|内科当直（新）|02|LightBlue|Black", "6040|外科当直|03|Khaki|Maroon", "6060|小児科当直|04|Moccasin|Black"},
-                             place.Query("SELECT namecode || '|' || namename || '|' || yobi1 || '|' || shortname3 FROM M09_Name WHERE namedivision = 'K06' ORDER BY namecode").Cast(Of String))
-                Assert.Equal(Color.Khaki, grid(1, 2).Style.BackColor)
+                Assert.Equal({"6010|日直|20|LightPink|Black", "6030|内科当直（新）|02|LightBlue|Black", "6040|外科当直|03|Khaki|Maroon", "6060|小児科当直|04|Moccasin|Black"},
+                             place.Query("SELECT namecode || '|' || namename || '|' || yobi1 || '|' || shortname3 FROM M09_Name WHERE namedivision = 'K06' AND namecode IN ('6010', '6030', '6040', '6060') ORDER BY namecode").Cast(Of String))
+                Assert.Equal(Color.Khaki, grid(1, 3).Style.BackColor)
 
                 edit.MenuMain.Tag = "9|0"                        ' プレビュー of 表示順1
                 AdminModeTests.Run(edit, "GridMain_Preview")
-                Assert.Equal({"内科当直（新）", "外科当直", "小児科当直", "日直"}, MainProc.cGridPreview.GridMain.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText))
+                Assert.Equal({"内科当直（新）", "外科当直", "小児科当直", "ICU当直", "循環器当直", "整形外科当直", "救急外来", "産婦人科当直", "脳外科当直", "NICU当直",
+                              "看護師長当直", "薬剤科当直", "検査科当直", "麻酔科待機", "放射線科待機", "手術室待機", "臨床工学待機", "小児科待機", "日直"},
+                             MainProc.cGridPreview.GridMain.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText))
 
                 answers.Handlers("ColorDialog2") = Sub(f) AdminModeTests.Answers.PickColors(f, "NavajoWhite", "Maroon")
                 edit.BtnTaikiColor.PerformClick()                ' 待機用ラベル色設定
@@ -54,8 +57,11 @@ Public Class DepartmentSettingsTests
                 Next
                 edit.MenuMain.Tag = "10|3"
                 AdminModeTests.Run(edit, "GridMain_Preview")
-                Assert.Equal({"内科当直", "日直"}, MainProc.cGridPreview.GridMain.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText))
-                Assert.Equal({"01", "02", "03", "04"}, place.Query("SELECT yobi2 FROM M09_Name WHERE namedivision = 'K06' ORDER BY namecode").Cast(Of String))
+                ' (rows 0-3 are 6010 日直, 6020 ICU当直, 6030 内科当直, 6040 外科当直; the other rows keep their orders)
+                Assert.Equal({"ICU当直", "小児科当直", "循環器当直", "整形外科当直", "救急外来", "産婦人科当直", "脳外科当直", "NICU当直", "看護師長当直", "薬剤科当直",
+                              "検査科当直", "麻酔科待機", "放射線科待機", "手術室待機", "臨床工学待機", "小児科待機", "日直"},
+                             MainProc.cGridPreview.GridMain.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText))
+                Assert.Equal({"01", "05", "02", "03"}, place.Query("SELECT yobi2 FROM M09_Name WHERE namedivision = 'K06' AND namecode IN ('6010', '6020', '6030', '6040') ORDER BY namecode").Cast(Of String))
             Finally
                 MainProc.cGridPreview?.Close()
                 edit.Close()

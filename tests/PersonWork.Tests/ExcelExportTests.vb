@@ -107,10 +107,7 @@ Public Class ExcelExportTests
     <Fact>
     Public Sub JournalExportListPutsTheGridsInTwoColumns()
         Using place As New TestPlace, drv As New DialogDriver(2, 2)
-            ' The vertical layout reads grids 0 to 3 (ClassExcel.9.vb), so the journal is set to four
-            ' grids here, 小児科当直 in the fourth (the seed has three).
-            place.Execute("UPDATE M90_Config SET yobi11 = '4' WHERE configname = 'PersonWorkReport' AND number = 0")
-            place.Execute("UPDATE M09_Name SET startdate = '日直|1|4', enddate = '当直|2|4' WHERE namedivision = 'K06' AND namecode = '6060'")
+            ' The vertical layout reads grids 0 to 3 (ClassExcel.9.vb): the seeded journal has four.
             Dim journal As New PersonWorkReport("", #12/15/2026#, "1001")
             Try
                 journal.Show()

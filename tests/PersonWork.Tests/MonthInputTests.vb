@@ -196,7 +196,7 @@ Public Class MonthInputTests
                 book.BtnOk.PerformClick()
                 Assert.Equal({"「10003：秋野　三郎」は既に追加されています。", "担当者一覧に追加しました。(1件)"}, seen.ToArray())
                 ' A new staff row takes the next line after all staff rows, kept within 30010-39990.
-                Assert.Equal("雪村　七郎|雪村|7104|30101", Assert.Single(place.Query("SELECT namename || '|' || shortname2 || '|' || yobi3 || '|' || line FROM M09_Name " &
+                Assert.Equal("雪村　七郎|雪村|7104|30221", Assert.Single(place.Query("SELECT namename || '|' || shortname2 || '|' || yobi3 || '|' || line FROM M09_Name " &
                                                                                     "WHERE namedivision = 'K03' AND linkdivision1 = '6030' AND namecode = '10004'")))
                 place.Execute("UPDATE M09_Name SET line = 39995 WHERE namedivision = 'K03' AND namecode = '10004'")
                 SelectBookRows(book, "50001")

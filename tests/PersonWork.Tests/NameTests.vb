@@ -16,11 +16,11 @@ Public Class NameTests
             Dim nm As New ClassName
             nm.KeyD_Name.M09_namedivision = "K06"
             Assert.Equal("OK", nm.NameSelect(12))
-            Assert.Equal("6060|6010|6030|6040", Codes(nm))
+            Assert.Equal("6060|6010|6020|6030|6040|6050|6070|6080|6090|6100|6110|6120|6130|6140|6150|6160|6170|6180|60090", Codes(nm))
             Assert.Equal("Label151", nm.Get_Back_Name(1).yobiTbl(31))
             Assert.Equal("Label151", nm.Get_Back_Name(1).M09_yobi31)
             nm.NameSelect(120)
-            Assert.Equal("6010|6030|6040|6060", Codes(nm))
+            Assert.Equal("60090|6010|6020|6030|6040|6050|6060|6070|6080|6090|6100|6110|6120|6130|6140|6150|6160|6170|6180", Codes(nm))
             nm.KeyD_Name.M09_namedivision = "K01"
             nm.KeyD_Name.M09_namecode = "1001"
             Assert.Equal("OK", nm.NameSelect(13))

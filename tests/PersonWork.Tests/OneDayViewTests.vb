@@ -4,7 +4,7 @@ Imports PersonWorkExec
 ''' J2 the 1-day roster view (PersonWorkDisp1D): the duties of every shift for one day, previous/next
 ''' day, a date picked in the calendar, and the view following the clock (day-shift start brings it
 ''' back to today; the evening switch swaps the band colours). The shifts' cells are labels whose Tag
-''' names the shift code and band; the seeded K06 rows retarget four of them (6010, 6060).
+''' names the shift code and band; the seeded K06 rows retarget those the designer left incomplete.
 ''' </summary>
 Public Class OneDayViewTests
 
@@ -24,6 +24,8 @@ Public Class OneDayViewTests
                 Assert.Contains("朝日　五郎", TaggedLabel(view, "拡大|6040|Bd|1|1|").Text)
                 Assert.Contains("林　桜子", TaggedLabel(view, "拡大|6010|Bd|1|1|").Text)
                 Assert.Contains("月岡　静香", TaggedLabel(view, "拡大|6060|Bd|1|1|").Text)
+                ' Every header that names a shift shows it: each code of the designer has its K06 row.
+                Assert.All(view.Controls.OfType(Of Label).Where(Function(l) CStr(l.Tag) Like "*|?*|Hd|*"), Sub(l) Assert.True(l.Text <> "", l.Name))
                 Assert.False(view.Lbl_Rescue.Visible)
 
                 ' 15 December: other doctors, and this hospital takes 二次救 (K07).

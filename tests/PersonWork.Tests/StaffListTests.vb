@@ -81,7 +81,7 @@ Public Class StaffListTests
                 replies.ButtonFor = Function(text) 0
                 CallHandler(input, "MenuSub_ItemClicked", input.MenuSub, New ToolStripItemClickedEventArgs(New ToolStripMenuItem("一括削除")))
                 Assert.Empty(place.Query(StaffOf6030))
-                Assert.Equal(7, place.Query("SELECT namecode FROM M09_Name WHERE namedivision = 'K03'").Count)
+                Assert.Equal(19, place.Query("SELECT namecode FROM M09_Name WHERE namedivision = 'K03'").Count)
                 Assert.Equal("右ｸﾘｯｸ「追加」で担当者を登録", input.GridSub.Item(1, 0).Value)
             Finally
                 input.Close()
