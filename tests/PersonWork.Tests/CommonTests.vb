@@ -2,10 +2,12 @@ Imports System.IO
 Imports DevClassLib
 
 ''' <summary>
-''' ClassCommon: the settings file, the split helpers, window state, the key file and sign-in.
+''' ClassCommon (library): the settings file, the split helpers, the key file and sign-in. Window state
+''' (All_load / All_UNload) is in WindowRestoreTests.
 ''' </summary>
 Public Class CommonTests
 
+    ' J1 rule: settings are key=value lines; a second read replaces them; a missing key is "", a missing file NG.
     <Fact>
     Public Sub Settings_AreReadFromTheIniFileAndReadAgain()
         Using place As New TestPlace
@@ -20,6 +22,7 @@ Public Class CommonTests
         End Using
     End Sub
 
+    ' Rule: GetSplitData by index and by key, out of range and Nothing give "".
     <Fact>
     Public Sub GetSplitData_ByIndexAndByKey()
         Assert.Equal("b", ClassCommon.GetSplitData(1, "a|b|c"))
@@ -29,6 +32,7 @@ Public Class CommonTests
         Assert.Equal("", ClassCommon.GetSplitData("X", "a|1|X"))
     End Sub
 
+    ' Rules: sheet names (J18) lose the characters a file name cannot hold; the 横 paste (J5) transposes ragged rows.
     <Fact>
     Public Sub MakeValidFileName_AndTranspose()
         Assert.Equal("2026_12　日当直表_a_b", ClassCommon.MakeValidFileName("2026/12　日当直表:a?b", "_"))
@@ -38,26 +42,7 @@ Public Class CommonTests
         Assert.Equal({"3", ""}, t(2))
     End Sub
 
-    <Fact>
-    Public Sub FormState_NothingSaved_ThenRoundTrip()
-        Using place As New TestPlace
-            Dim cc As New ClassCommon
-            Using f As New Form With {.Name = "CommonTestForm"}
-                cc.All_load(f, Nothing, "")
-                Assert.Equal({-1, -1}, {f.Top, f.Left})
-                f.SetBounds(30, 40, 500, 300)
-                cc.All_UNload(f, "100|表示", "", "", 7, 0, 0, 0, 0, 0, "tag")
-            End Using
-            Using g As New Form With {.Name = "CommonTestForm"}
-                Dim s4 As String = "", s13 As String = "", i7 As Integer = 0
-                cc.All_load(g, Nothing, "", s4, "", "", i7, 0, 0, 0, 0, 0, s13)
-                Assert.Equal(New Rectangle(30, 40, 500, 300), g.Bounds)
-                Assert.Equal({"100|表示", "tag"}, {s4, s13})
-                Assert.Equal(7, i7)
-            End Using
-        End Using
-    End Sub
-
+    ' J13 rule: no key file (PH-Key.ini) is no error, its keys are "".
     <Fact>
     Public Sub GetKeyRead_MissingFile_GivesEmptyKeys()
         Using place As New TestPlace
@@ -67,6 +52,7 @@ Public Class CommonTests
         End Using
     End Sub
 
+    ' J3 rule (sign-in): 0 ok, 1 unknown user, 2 wrong password, and the user's name.
     <Fact>
     Public Sub UserAuthorization_OkUnknownUserWrongPassword()
         Using place As New TestPlace

@@ -1,7 +1,8 @@
 Imports DevClassLib
 
 ''' <summary>
-''' Reading config rows (M90_Config) through ClassConfig, and the column settings read from them.
+''' Library: config rows (M90_Config) through ClassConfig, which every job reads its settings with, and the
+''' column settings read from them.
 ''' </summary>
 Public Class ConfigTests
 
@@ -9,6 +10,7 @@ Public Class ConfigTests
         Return String.Join("|", Enumerable.Range(0, cfg.GetRecordCount()).Select(Function(i) cfg.Get_Back_Config(CShort(i)).M90_value))
     End Function
 
+    ' Rule: each ConfigSelect mode the program uses (10, 14, 15, 16).
     <Fact>
     Public Sub ConfigSelect_ReadsTheRowsOfEachMode()
         Using place As New TestPlace
@@ -33,6 +35,7 @@ Public Class ConfigTests
         End Using
     End Sub
 
+    ' Error path: no row is NG and leaves no rows of an earlier read.
     <Fact>
     Public Sub ConfigSelect_NoRow_GivesNGAndNoRows()
         Using place As New TestPlace
@@ -45,6 +48,7 @@ Public Class ConfigTests
         End Using
     End Sub
 
+    ' J9/J18 rule: the column settings (Row_Config*) as the journal and the label print read them.
     <Fact>
     Public Sub RowConfig_ReadsTheReportColumnsAsPersonWorkReportDoes()
         Using place As New TestPlace

@@ -7,9 +7,10 @@ Imports PersonWorkExec
 ''' </summary>
 Public Class DepartmentSettingsTests
 
+    ' J14 job: names and orders saved at the end of an edit, colours, preview, standby label colours.
     <Fact>
     Public Sub EditedNamesColoursAndOrdersAreSavedAndPreviewed()
-        Using place As New TestPlace, answers As New AdminModeTests.Answers
+        Using place As New TestPlace, replies As New Replies
             MainProc.cPersonWorkNameEdit = New PersonWorkNameEdit("部署直", "1001", "", "")
             Dim edit As PersonWorkNameEdit = MainProc.cPersonWorkNameEdit
             Try
@@ -20,20 +21,20 @@ Public Class DepartmentSettingsTests
 
                 Type(grid, 1, 2, "内科当直（新）")               ' 名称 of 6030
                 Type(grid, 9, 0, "20")                           ' 表示順1 of 6010: last
-                answers.Handlers("ColorDialog2") = Sub(f) AdminModeTests.Answers.PickColors(f, "Khaki", "Maroon")
+                replies.Handlers("ColorDialog2") = Sub(f) PickColors(f, "Khaki", "Maroon")
                 edit.MenuMain.Tag = "7|3"                        ' 色設定 on 背景色 of 6040
-                AdminModeTests.Run(edit, "GridMain_ColorSelect")
+                CallHandler(edit, "GridMain_ColorSelect")
                 Assert.Equal({"6010|日直|20|LightPink|Black", "6030|内科当直（新）|02|LightBlue|Black", "6040|外科当直|03|Khaki|Maroon", "6060|小児科当直|04|Moccasin|Black"},
                              place.Query("SELECT namecode || '|' || namename || '|' || yobi1 || '|' || shortname3 FROM M09_Name WHERE namedivision = 'K06' AND namecode IN ('6010', '6030', '6040', '6060') ORDER BY namecode").Cast(Of String))
                 Assert.Equal(Color.Khaki, grid(1, 3).Style.BackColor)
 
                 edit.MenuMain.Tag = "9|0"                        ' プレビュー of 表示順1
-                AdminModeTests.Run(edit, "GridMain_Preview")
+                CallHandler(edit, "GridMain_Preview")
                 Assert.Equal({"内科当直（新）", "外科当直", "小児科当直", "ICU当直", "循環器当直", "整形外科当直", "救急外来", "産婦人科当直", "脳外科当直", "NICU当直",
                               "看護師長当直", "薬剤科当直", "検査科当直", "麻酔科待機", "放射線科待機", "手術室待機", "臨床工学待機", "小児科待機", "日直"},
                              MainProc.cGridPreview.GridMain.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText))
 
-                answers.Handlers("ColorDialog2") = Sub(f) AdminModeTests.Answers.PickColors(f, "NavajoWhite", "Maroon")
+                replies.Handlers("ColorDialog2") = Sub(f) PickColors(f, "NavajoWhite", "Maroon")
                 edit.BtnTaikiColor.PerformClick()                ' 待機用ラベル色設定
                 Assert.Equal("NavajoWhite|Maroon", place.Query("SELECT yobi35 FROM M90_Config WHERE configname = 'PersonWorkDisp1day'")(0))
             Finally
@@ -44,6 +45,7 @@ Public Class DepartmentSettingsTests
         End Using
     End Sub
 
+    ' J14 rule (GridPreview): order 0-654 as typed; blank or invalid orders are left out.
     <Fact>
     Public Sub PreviewOrdersByNumberAndLeavesOutBlankOrInvalidOrders()
         Using place As New TestPlace
@@ -56,7 +58,7 @@ Public Class DepartmentSettingsTests
                     grid(10, cell.Item1).Value = cell.Item2
                 Next
                 edit.MenuMain.Tag = "10|3"
-                AdminModeTests.Run(edit, "GridMain_Preview")
+                CallHandler(edit, "GridMain_Preview")
                 ' (rows 0-3 are 6010 日直, 6020 ICU当直, 6030 内科当直, 6040 外科当直; the other rows keep their orders)
                 Assert.Equal({"ICU当直", "小児科当直", "循環器当直", "整形外科当直", "救急外来", "産婦人科当直", "脳外科当直", "NICU当直", "看護師長当直", "薬剤科当直",
                               "検査科当直", "麻酔科待機", "放射線科待機", "手術室待機", "臨床工学待機", "小児科待機", "日直"},

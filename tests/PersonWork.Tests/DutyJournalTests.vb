@@ -8,6 +8,7 @@ Imports PersonWorkExec
 ''' </summary>
 Public Class DutyJournalTests
 
+    ' J9 job: grids per shift, 日直/当直, zoom, previous/next, the director's comment saved and carried forward.
     <Fact>
     Public Sub JournalShowsTheShiftsEntriesAcrossBandsDaysAndZoomAndKeepsTheDirectorsComment()
         Using place As New TestPlace, replies As New Replies
@@ -54,6 +55,7 @@ Public Class DutyJournalTests
         End Using
     End Sub
 
+    ' J9 rule: the director grid has a slot for every K61 row, the last one too.
     <Fact>
     Public Sub DirectorGridShowsTheEntriesOfEveryK61Row()
         Using place As New TestPlace, replies As New Replies
@@ -72,41 +74,3 @@ Public Class DutyJournalTests
         End Using
     End Sub
 End Class
-
-''' <summary>
-''' Shared by the journal job tests (J9-J12): opens the journal or the entry as the program does and
-''' reads the journal grids (a staff line, then its entry, for each slot).
-''' </summary>
-Friend Module JournalTestUtil
-    ''' <summary>The journal of a day; a user code counts as the user the program was started with.</summary>
-    Friend Function OpenJournal(day As Date, user As String) As PersonWorkReport
-        MainProc.HxUserCode = user
-        Dim journal As New PersonWorkReport("", day, user)
-        journal.Show()
-        Return journal
-    End Function
-
-    ''' <summary>The entry of 夏川 (内科当直 slot 2, 2026/12/15), as the journal's menu opens it.</summary>
-    Friend Function OpenEntry() As PersonWorkReportEdit
-        MainProc.cPersonWorkReportEdit = New PersonWorkReportEdit("", #2026/12/15#, "6030", "2", "10002", "夏川　二郎", "7102", 2, "10002", "Black||")
-        MainProc.cPersonWorkReportEdit.Show()
-        Return MainProc.cPersonWorkReportEdit
-    End Function
-
-    Friend Function Head(grid As DataGridView, slot As Integer) As String
-        Return CStr(grid(0, slot * 2).Value)
-    End Function
-
-    Friend Function Body(grid As DataGridView, slot As Integer) As String
-        Return CStr(grid(0, slot * 2 + 1).Value)
-    End Function
-
-    Friend Sub CloseJournalForms()
-        MainProc.cPwReportTemplate?.Close()
-        MainProc.cPwReportSearch?.Close()
-        MainProc.cPersonWorkReportEdit?.Close()
-        MainProc.cPersonWorkReport?.Close()
-        MainProc.cPersonWorkStart = Nothing
-        MainProc.HxUserCode = ""
-    End Sub
-End Module

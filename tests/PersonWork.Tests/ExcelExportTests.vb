@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports System.Text
 Imports ClosedXML.Excel
 Imports DevClassLib
@@ -7,9 +6,9 @@ Imports PersonWorkExec
 
 ''' <summary>
 ''' J18/J19 Excel exports through the Excel stand-in (stubs/Excel): each export is called as its
-''' caller calls it and the written workbook (or CSV) is read back. Dialogs are answered by a
-''' DialogDriver; "display only" in Excel_PersonWork's dialog makes the stand-in write the shown
-''' workbook to Output\&lt;template&gt;_&lt;time&gt;.xlsx under the working folder.
+''' caller calls it and the written workbook (or CSV) is read back. Dialogs are answered by Replies
+''' (its Choices answer Excel_PersonWork's output dialog); "display only" makes the stand-in write the
+''' shown workbook to Output\&lt;template&gt;_&lt;time&gt;.xlsx under the working folder.
 ''' </summary>
 Public Class ExcelExportTests
 
@@ -17,15 +16,13 @@ Public Class ExcelExportTests
     ' The trial database disables the Excel buttons of the views and the journal, so those tests call
     ' the button's handler; the journal search's button stays enabled and is clicked.
 
+    ' J18 1D (J2 Excel button): the screenshot of the view, pasted at 65%.
     <Fact>
     Public Sub OneDayViewExportPastesTheScreenshot()
-        Using place As New TestPlace, drv As New DialogDriver(2)
+        Using place As New TestPlace, replies As New Replies(2)
             Dim view As New PersonWorkDisp1D
             Try
-                view.Show()
-                Click(view, "Btn_Excel_Click")
-
-                Using wb As New XLWorkbook(ShownCopy("１日表示"))
+                Using wb As XLWorkbook = ExportFrom(view, "１日表示")
                     Dim pic = wb.Worksheet(1).Pictures.Single()
                     Assert.Equal("A1", pic.TopLeftCell.Address.ToStringRelative())
                     Assert.InRange(pic.Width, CInt(view.Width * 0.65) - 1, CInt(view.Width * 0.65) + 1)   ' 65% of the captured window
@@ -37,19 +34,17 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
+    ' J18 1M (J4): the month grid under its two header rows.
     <Fact>
     Public Sub OneMonthViewExportWritesTheMonthGrid()
-        Using place As New TestPlace, drv As New DialogDriver(2)
+        Using place As New TestPlace, replies As New Replies(2)
             Dim view As New PersonWorkDispM1 With {.R_StartDate = #12/1/2026#}
             Try
-                view.Show()
-                Click(view, "Btn_Excel_Click")
-
                 Dim grid As DataGridView = view.GridMain
-                Using wb As New XLWorkbook(ShownCopy("１か月表示"))
+                Using wb As XLWorkbook = ExportFrom(view, "１か月表示")
                     Dim ws = wb.Worksheet(1)
                     Assert.Equal(view.LblDate.Text, ws.Cell("A2").GetString())
-                    Assert.Equal(CType(Field(view, "rShiftName"), String())(0), ws.Cell(3, FirstShiftColumn(grid) + 1).GetString())
+                    Assert.Equal(CType(view.GetType().GetField("rShiftName", AnyMember).GetValue(view), String())(0), ws.Cell(3, FirstShiftColumn(grid) + 1).GetString())
                     ' Rows 3-4 are the two header rows; every grid cell below them, and nothing after.
                     AssertSameCells(grid, ws, 5, 1, grid.Columns.Count)
                     Assert.Equal(grid.Rows.Count + 4, ws.LastRowUsed().RowNumber())
@@ -61,15 +56,13 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
+    ' J18 3D (J6): the three grids one under another.
     <Fact>
     Public Sub ThreeDayViewExportWritesTheThreeGridsOneUnderAnother()
-        Using place As New TestPlace, drv As New DialogDriver(2)
+        Using place As New TestPlace, replies As New Replies(2)
             Dim view As New PersonWorkDisp3D With {.Start_NewDay = #12/14/2026#}
             Try
-                view.Show()
-                Click(view, "Btn_Excel_Click")
-
-                Using wb As New XLWorkbook(ShownCopy("３日表示"))
+                Using wb As XLWorkbook = ExportFrom(view, "３日表示")
                     Dim ws = wb.Worksheet(1)
                     Assert.Equal("2026/12/14　日当直表", ws.Cell("A1").GetString())
                     Dim grids() As DataGridView = {view.Grid1, view.Grid2, view.Grid3}
@@ -85,15 +78,13 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
+    ' J18 1DR hard copy (J9): the journal window pasted, the list sheet deleted.
     <Fact>
     Public Sub JournalExportHardCopyPastesTheJournalWindow()
-        Using place As New TestPlace, drv As New DialogDriver(1, 2)
+        Using place As New TestPlace, replies As New Replies(1, 2)
             Dim journal As New PersonWorkReport("", #12/15/2026#, "1001")
             Try
-                journal.Show()
-                Click(journal, "Btn_Excel_Click")
-
-                Using wb As New XLWorkbook(ShownCopy("日当直日誌"))
+                Using wb As XLWorkbook = ExportFrom(journal, "日当直日誌")
                     Dim ws = wb.Worksheets.Single()      ' the vertical layout sheet is deleted
                     Assert.Equal(ClassCommon.MakeValidFileName(journal.Label_Hizuke.Text & "　日当直日誌 (当直）ﾊｰﾄﾞｺﾋﾟｰ", "_"), ws.Name)
                     Assert.InRange(ws.Pictures.Single().Width, CInt(journal.Width * 0.57) - 1, CInt(journal.Width * 0.57) + 1)
@@ -104,18 +95,15 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
+    ' J18 1DR list (J9): the grids side by side, the hard copy sheet deleted.
     <Fact>
     Public Sub JournalExportListPutsTheGridsInTwoColumns()
-        Using place As New TestPlace, drv As New DialogDriver(2, 2)
+        Using place As New TestPlace, replies As New Replies(2, 2)
             ' The vertical layout reads grids 0 to 3 (ClassExcel.9.vb): the seeded journal has four.
             Dim journal As New PersonWorkReport("", #12/15/2026#, "1001")
             Try
-                journal.Show()
-                drv.Messages.Clear()                     ' the trial notice about the Excel button
-                Click(journal, "Btn_Excel_Click")
-
-                Assert.Empty(drv.Messages)
-                Using wb As New XLWorkbook(ShownCopy("日当直日誌"))
+                Using wb As XLWorkbook = ExportFrom(journal, "日当直日誌")
+                    Assert.Equal({"試用版は【Excel出力】ボタンは使用できません。"}, replies.Messages)   ' the trial notice at Load alone
                     Dim ws = wb.Worksheets.Single()      ' the hard copy sheet is deleted
                     Assert.Equal("日当直日誌 (当直）", ws.Cell("A1").GetString())
                     Assert.Equal(journal.DataGridView1.Columns(0).HeaderText, ws.Cell("A2").GetString())
@@ -128,9 +116,10 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
+    ' J18 SR list (J11): the hits, numbered, with the search term in red.
     <Fact>
     Public Sub JournalSearchExportListsTheHitsWithTheSearchTermInRed()
-        Using place As New TestPlace, drv As New DialogDriver(2, 2)
+        Using place As New TestPlace, replies As New Replies(2, 2)
             Dim search As New PwReportSearch("", #12/15/2026#, "10001", "春山　一郎", "6030", "内科当直")
             Try
                 search.Show()
@@ -138,7 +127,7 @@ Public Class ExcelExportTests
                 search.BtnSearch.PerformClick()
                 search.BtnExcel.PerformClick()
 
-                Assert.Empty(drv.Messages)
+                Assert.Empty(replies.Messages)
                 Dim grid As DataGridView = search.GridMain
                 Using wb As New XLWorkbook(ShownCopy("日誌検索"))
                     Dim ws = wb.Worksheets.Single()      ' the hard copy sheet is deleted
@@ -156,9 +145,10 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
+    ' J18 SR hard copy (J11): the search window pasted.
     <Fact>
     Public Sub JournalSearchExportHardCopyPastesTheSearchWindow()
-        Using place As New TestPlace, drv As New DialogDriver(1, 2)
+        Using place As New TestPlace, replies As New Replies(1, 2)
             Dim search As New PwReportSearch("", #12/15/2026#, "10001", "春山　一郎", "6030", "内科当直")
             Try
                 search.Show()
@@ -175,36 +165,39 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
+    ' J18 error path: a missing template is reported and nothing is written.
     <Fact>
     Public Sub ExcelPersonWorkWithoutItsTemplateIsNGWithTheMessage()
-        Using place As New TestPlace, drv As New DialogDriver(2)
+        Using place As New TestPlace, replies As New Replies(2)
             File.Delete(Path.Combine(place.DataDir, "Excel", "１か月表示.xlsx"))
 
             Assert.Equal("NG", New ClassExcel().Excel_PersonWork("1M", "XslPath", "2026年12月", NewGrid({"日"}, {"1"}), 1, {"内科当直"}))
 
-            Assert.Equal({"１か月表示.xlsxがありません。" & vbCrLf & "処理を中止します。"}, drv.Messages)
+            Assert.Equal({"１か月表示.xlsxがありません。" & vbCrLf & "処理を中止します。"}, replies.Messages)
             Assert.False(Directory.Exists(Path.Combine(place.WorkDir, "Output")))
         End Using
     End Sub
 
+    ' J18 branch: the output choice closed unanswered ends the export.
     <Fact>
     Public Sub ExcelPersonWorkClosedWithoutAChoiceIsNGAndOpensNothing()
-        Using place As New TestPlace, drv As New DialogDriver(0)
+        Using place As New TestPlace, replies As New Replies(0)
             Assert.Equal("NG", New ClassExcel().Excel_PersonWork("1M", "XslPath", "2026年12月", NewGrid({"日"}, {"1"}), 1, {"内科当直"}))
 
-            Assert.Empty(drv.Messages)
+            Assert.Empty(replies.Messages)
             Assert.False(Directory.Exists(Path.Combine(place.WorkDir, "Output")))
         End Using
     End Sub
 
     ' ---- ClassExcel library calls (J19) -------------------------------------------------------
 
+    ' J19 Excel_Print: the grid under its title, saved where the user chose.
     <Fact>
     Public Sub ExcelPrintWritesTheGridUnderItsTitleToTheChosenFile()
-        Using place As New TestPlace, drv As New DialogDriver()
+        Using place As New TestPlace, replies As New Replies()
             Dim target As String = Path.Combine(place.Root, "詳細一覧.xlsx")
             Directory.CreateDirectory(Path.Combine(place.DataDir, "Output"))   ' the output folder data/create-db.sh makes
-            drv.SaveAs = target
+            replies.SaveAs = target
             Dim grid As DataGridView = NewGrid({"連番", "氏名", "内線"}, {"1", "春山　一郎", "7101"}, {"2", "夏川　二郎", "7102"})
 
             Assert.Equal("OK", New ClassExcel().Excel_Print("AllMeisai", "XslPath", "Meiryo UI", 10, "", "", grid, 2, Order:="テスト"))
@@ -221,9 +214,10 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
+    ' J19 Excel_LabelPrint: the device fields in the cells the label config names.
     <Fact>
     Public Sub LabelPrintFillsTheLabelSheetFromTheDeviceAndTheLabelConfig()
-        Using place As New TestPlace, drv As New DialogDriver()
+        Using place As New TestPlace, replies As New Replies()
             Dim cfg As New ClassConfig
             cfg.KeyD_Config.M90_configname = "DevArrangeLabelPrint"
             Assert.NotEqual("NG", cfg.ConfigSelect("14", cfg.KeyD_Config, ""))
@@ -245,9 +239,10 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
+    ' J19 Excel_UsageGuidePrint: the icon legend laid out from the DevIcon config.
     <Fact>
     Public Sub UsageGuidePrintLaysTheIconLegendOutFromTheConfig()
-        Using place As New TestPlace, drv As New DialogDriver()
+        Using place As New TestPlace, replies As New Replies()
             Assert.Equal("OK", New ClassExcel().Excel_UsageGuidePrint("", "0"))
 
             Using wb As New XLWorkbook(ShownCopy("アイコン凡例"))
@@ -262,6 +257,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
+    ' J19 Get_SheetName: the sheet names of a workbook.
     <Fact>
     Public Sub GetSheetNameListsTheSheetsOfAWorkbook()
         Using place As New TestPlace
@@ -271,6 +267,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
+    ' J19 error path: a missing workbook is NG with no names.
     <Fact>
     Public Sub GetSheetNameOfAMissingFileIsNG()
         Using place As New TestPlace
@@ -280,9 +277,10 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
+    ' J19 excelToDt2: every row and column of the sheet (the column count mend), blanks as DBNull.
     <Fact>
     Public Sub ExcelToDt2ReadsEverySheetRowIntoTheTable()
-        Using place As New TestPlace, drv As New DialogDriver()
+        Using place As New TestPlace, replies As New Replies()
             Dim file As String = Path.Combine(place.Root, "取込.xlsx")
             Using wb As New XLWorkbook()
                 Dim ws = wb.Worksheets.Add("名簿")
@@ -302,18 +300,19 @@ Public Class ExcelExportTests
             Assert.Equal("7101", dt.Rows(1)(2))
             Assert.Equal("夏川　二郎", dt.Rows(2)(1))
             Assert.Equal(DBNull.Value, dt.Rows(2)(2))
-            Assert.Empty(drv.Messages)
+            Assert.Empty(replies.Messages)
         End Using
     End Sub
 
     ' ---- ClassOutput library calls (J19) ------------------------------------------------------
 
+    ' J19 Excel_Output: rows numbered, TEL links, saved through the save dialog (no Excel window to activate).
     <Fact>
     Public Sub ExcelOutputNumbersTheRowsAndSavesWhereTheUserChose()
-        Using place As New TestPlace, drv As New DialogDriver()
+        Using place As New TestPlace, replies As New Replies()
             Dim target As String = Path.Combine(place.Root, "出力.xlsx")
             Directory.CreateDirectory(Path.Combine(place.DataDir, "Output"))   ' the output folder data/create-db.sh makes
-            drv.SaveAs = target
+            replies.SaveAs = target
             Dim grid As DataGridView = NewGrid({"氏名", "内線"}, {"春山　一郎", "TEL:7101"}, {"夏川　二郎", "TEL:7102"})
 
             Assert.Equal("OK", New ClassOutput().Excel_Output("DataOutput", "Meiryo UI", 10, grid, 2, "当直者", "12月", "TEL", "内線"))
@@ -331,9 +330,10 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
+    ' J19 Excel_OutputPWJ silent: saved to the given name and folder, no dialog.
     <Fact>
     Public Sub ExcelOutputPWJSilentSavesToTheGivenNameAndFolder()
-        Using place As New TestPlace, drv As New DialogDriver()
+        Using place As New TestPlace, replies As New Replies()
             Dim grid As DataGridView = NewGrid({"日付", "日誌"}, {"2026/12/14", "救急外来 3名"})
 
             Assert.Equal("OK", New ClassOutput().Excel_OutputPWJ("DataOutputPWJ_Silent", "Meiryo UI", 10, grid, 1, "日誌", "12月",
@@ -346,16 +346,17 @@ Public Class ExcelExportTests
                 Assert.Equal("救急外来 3名", ws.Cell("B2").GetString())
                 Assert.Equal(2, ws.LastRowUsed().RowNumber())
             End Using
-            Assert.Empty(drv.Messages)
+            Assert.Empty(replies.Messages)
         End Using
     End Sub
 
+    ' J19 Excel_OutputPWJ: asks for the file (no Excel window to activate) and saves there.
     <Fact>
     Public Sub ExcelOutputPWJAsksForTheFileAndSavesThere()
-        Using place As New TestPlace, drv As New DialogDriver()
+        Using place As New TestPlace, replies As New Replies()
             Dim target As String = Path.Combine(place.Root, "日誌.xlsx")
             Directory.CreateDirectory(Path.Combine(place.DataDir, "Output"))   ' the output folder data/create-db.sh makes
-            drv.SaveAs = target
+            replies.SaveAs = target
             Dim grid As DataGridView = NewGrid({"日付", "日誌"}, {"2026/12/15", "救急外来 5名"})
 
             Assert.Equal("OK", New ClassOutput().Excel_OutputPWJ("DataOutputPWJ", "Meiryo UI", 10, grid, 1, "日誌", "12月"))
@@ -366,17 +367,19 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
+    ' J19 error path: the silent output without its template is NG, no message.
     <Fact>
     Public Sub ExcelOutputPWJSilentWithoutTheTemplateIsNGWithoutAMessage()
-        Using place As New TestPlace, drv As New DialogDriver()
+        Using place As New TestPlace, replies As New Replies()
             File.Delete(Path.Combine(place.DataDir, "Excel", "一覧表タイトルなし.xlsx"))
             Dim grid As DataGridView = NewGrid({"日付"}, {"2026/12/14"})
 
             Assert.Equal("NG", New ClassOutput().Excel_OutputPWJ("DataOutputPWJ_Silent", "Meiryo UI", 10, grid, 1, "日誌", "12月"))
-            Assert.Empty(drv.Messages)
+            Assert.Empty(replies.Messages)
         End Using
     End Sub
 
+    ' J19 CSV_Output silent: Shift_JIS lines, and OK as its result.
     <Fact>
     Public Sub CsvOutputSilentWritesShiftJisLinesToTheFolder()
         Using place As New TestPlace
@@ -389,6 +392,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
+    ' J19 error path: an empty grid writes no file.
     <Fact>
     Public Sub CsvOutputSilentOfAnEmptyGridIsNG()
         Using place As New TestPlace
@@ -398,14 +402,6 @@ Public Class ExcelExportTests
     End Sub
 
     ' ---- helpers ------------------------------------------------------------------------------
-
-    Private Shared Sub Click(form As Form, handler As String)
-        form.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, {Nothing, EventArgs.Empty})
-    End Sub
-
-    Private Shared Function Field(target As Object, name As String) As Object
-        Return target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(target)
-    End Function
 
     ''' <summary>The first shift column: its header holds a line break (shift name, then 日直／当直).</summary>
     Private Shared Function FirstShiftColumn(grid As DataGridView) As Integer
@@ -436,67 +432,18 @@ Public Class ExcelExportTests
         Return grid
     End Function
 
+    ''' <summary>Shows the form, runs its Excel button's handler and opens the workbook the stand-in wrote.</summary>
+    Private Shared Function ExportFrom(form As Form, template As String) As XLWorkbook
+        form.Show()
+        CallHandler(form, "Btn_Excel_Click", Nothing, EventArgs.Empty)
+        Return New XLWorkbook(ShownCopy(template))
+    End Function
+
     ''' <summary>The workbook the stand-in wrote when the export showed or printed it.</summary>
     Private Shared Function ShownCopy(template As String) As String
         Dim files() As String = Directory.GetFiles(Path.Combine(Environment.CurrentDirectory, "Output"), template & "_*.xlsx")
         Assert.Single(files)
         Return files(0)
     End Function
-
-    ''' <summary>
-    ''' Answers the dialogs an export shows. A WinForms timer ticks inside each modal dialog's
-    ''' message loop: MessageDialog gets the next of Choices (1 first button, 2 second, 0 closes
-    ''' it unanswered), a message box is recorded in Messages and answered with its first button
-    ''' (OK), a save dialog gets SaveAs (or is cancelled when SaveAs is Nothing).
-    ''' </summary>
-    Friend Class DialogDriver
-        Implements IDisposable
-
-        Public ReadOnly Messages As New List(Of String)
-        Public SaveAs As String = Nothing
-        Private ReadOnly _choices As Queue(Of Integer)
-        Private ReadOnly _answered As New HashSet(Of Form)
-        Private ReadOnly _timer As New Timer With {.Interval = 100}
-        Private Shared ReadOnly Any As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
-
-        Public Sub New(ParamArray choices() As Integer)
-            _choices = New Queue(Of Integer)(choices)
-            AddHandler _timer.Tick, AddressOf Answer
-            _timer.Start()
-        End Sub
-
-        ''' <summary>Clicks come after the tick (BeginInvoke), so a dialog a click opens is answered too.</summary>
-        Private Sub Answer(sender As Object, e As EventArgs)
-            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                If Not f.Visible OrElse Not _answered.Add(f) Then Continue For
-                Dim act As MethodInvoker = Nothing
-                If TypeOf f Is MessageDialog Then
-                    Dim d As MessageDialog = DirectCast(f, MessageDialog)
-                    Dim choice As Integer = If(_choices.Count > 0, _choices.Dequeue(), 2)
-                    Dim btn As Button = If(d.Panel2.Visible, If(choice = 1, d.BtnFunc3, d.BtnFunc4), If(choice = 1, d.BtnFunc1, d.BtnFunc2))
-                    If choice = 0 Then act = AddressOf d.Close Else act = AddressOf btn.PerformClick
-                ElseIf f.GetType().Name = "MessageBoxForm" Then
-                    Messages.Add(CStr(f.GetType().GetField("msgbox_text", Any).GetValue(f)))
-                    Dim ok As Button = DirectCast(f.GetType().GetField("buttons", Any).GetValue(f), Button())(0)
-                    act = AddressOf ok.PerformClick
-                ElseIf f.GetType().Name = "DialogForm" Then
-                    Dim dlg As Object = f.GetType().GetField("owner", Any).GetValue(f)
-                    If TypeOf dlg Is FileDialog AndAlso SaveAs IsNot Nothing Then
-                        DirectCast(GetType(FileDialog).GetField("fileNameComboBox", Any).GetValue(dlg), ComboBox).Text = SaveAs
-                        Dim save As Button = DirectCast(GetType(FileDialog).GetField("openSaveButton", Any).GetValue(dlg), Button)
-                        act = AddressOf save.PerformClick
-                    Else
-                        act = Sub() f.DialogResult = DialogResult.Cancel
-                    End If
-                End If
-                If act IsNot Nothing Then f.BeginInvoke(act)
-            Next
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _timer.Stop()
-            _timer.Dispose()
-        End Sub
-    End Class
 
 End Class

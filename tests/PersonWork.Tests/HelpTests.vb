@@ -2,10 +2,11 @@ Imports PersonWorkExec
 
 ''' <summary>
 ''' J17 help (DevHelp), opened as PersonWorkStart.Btn_Help_Click opens it: New DevHelp("K08") kept in
-''' MainProc.cDevHelp. It lists the M09_Name rows of that division and saves its window (J20).
+''' MainProc.cDevHelp. It lists the M09_Name rows of that division (its window: WindowRestoreTests).
 ''' </summary>
 Public Class HelpTests
 
+    ' J17 job: the K08 rows in line order, counted.
     <Fact>
     Public Sub HelpListsTheSeededHelpRowsInLineOrder()
         Using place As New TestPlace
@@ -19,17 +20,12 @@ Public Class HelpTests
             Assert.Equal(expected.Cast(Of String), shown)
             Assert.Equal(expected.Count & "件", help.StatusMessage.Text)
 
-            ' Closing clears the global and saves the window; the next help opens where it was.
-            help.Left = 40 : help.Top = 30
             help.Close()
-            Assert.Null(MainProc.cDevHelp)
-            Dim again As New DevHelp("K08")
-            again.Show()
-            Assert.Equal(New Point(40, 30), again.Location)
-            again.Close()
+            Assert.Null(MainProc.cDevHelp)              ' closing clears the global
         End Using
     End Sub
 
+    ' J17 branch: no rows, an empty list and the message.
     <Fact>
     Public Sub DivisionWithoutRowsShowsAnEmptyListAndSaysSo()
         Using place As New TestPlace

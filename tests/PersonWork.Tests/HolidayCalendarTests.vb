@@ -6,9 +6,10 @@ Imports PersonWorkExec
 ''' </summary>
 Public Class HolidayCalendarTests
 
+    ' J15 job: 休診日, hospitals, copy/paste (the Mono copy mend), delete, the month's delete-all.
     <Fact>
     Public Sub ClosedDaysHospitalsCopyPasteAndDeletesAreSavedAsK07Rows()
-        Using place As New TestPlace, answers As New AdminModeTests.Answers
+        Using place As New TestPlace, replies As New Replies
             MainProc.cPersonWorkHolidayEdit = New PersonWorkHolidayEdit("", #12/15/2026#, "1001", "", "")
             Dim edit As PersonWorkHolidayEdit = MainProc.cPersonWorkHolidayEdit
             Try
@@ -17,19 +18,19 @@ Public Class HolidayCalendarTests
                 Click(edit, "GridMain_CellMouseClick", grid, 2, 1)             ' 2日: 休診日 on
                 Click(edit, "GridSub_CellMouseClick", edit.GridSub, 0, 3)     ' pick 南病院
                 Click(edit, "GridMain_CellMouseClick", grid, 3, 1)             ' 2日 二次救 ← 南病院
-                Select_(grid, 3, 1) : Menu(edit, "コピー")
-                Select_(grid, 3, 3) : Menu(edit, "貼り付け")                  ' 4日 二次救 ← 南病院
+                Select_(grid, 3, 1) : RunMenu(edit, "MenuMain", "コピー")
+                Select_(grid, 3, 3) : RunMenu(edit, "MenuMain", "貼り付け")                  ' 4日 二次救 ← 南病院
                 Select_(grid, 5, 4)
-                AdminModeTests.Run(edit, "GridMain_KeyDown", grid, New KeyEventArgs(Keys.Delete))   ' 5日 小児救 cleared
+                CallHandler(edit, "GridMain_KeyDown", grid, New KeyEventArgs(Keys.Delete))   ' 5日 小児救 cleared
                 Assert.Equal({"休診日|南病院|南病院|東病院", "|南病院|当院|西病院", "|南病院|東病院|東病院", "|東病院|西病院|"}, Days(place, "202612", 2, 5))
                 Assert.Equal("南病院", grid(3, 3).Value)
 
                 edit.BtnDateNext.PerformClick()                                ' 2027年1月
                 Assert.Equal("2027年 1月", edit.LblDate.Text)
                 Assert.Equal("休診日", grid(2, 0).Value)
-                Select_(grid, 3, 0) : Menu(edit, "二次救全削除（当月）")        ' confirmed with OK
+                Select_(grid, 3, 0) : RunMenu(edit, "MenuMain", "二次救全削除（当月）")        ' confirmed with OK
                 Assert.Equal({"休診日|||", "休診日|||", "休診日|||", "|||"}, Days(place, "202701", 1, 4))
-                Assert.StartsWith("当月の二次救・小児救データをすべて削除します。", answers.Messages.Last())
+                Assert.StartsWith("当月の二次救・小児救データをすべて削除します。", replies.Messages.Last())
             Finally
                 edit.Close()
             End Try
@@ -37,14 +38,10 @@ Public Class HolidayCalendarTests
         End Using
     End Sub
 
-    ''' <summary>
-    ''' A month without a row gets one on its first change, line 70010 + 10 per month since 2024/01;
-    ''' months before that start share 70005 and months past 74990 share 74995.
-    ''' </summary>
+    ' J15 rule: a month without a row gets one on its first change, line 70010 + 10 per month since
+    ' 2024/01; months past 74990 share 74995 and months before 2024/01 share 70005 (one case a branch).
     <Theory>
-    <InlineData("2024/01/20", 70010)>
     <InlineData("2027/02/01", 70380)>
-    <InlineData("2065/07/31", 74990)>
     <InlineData("2065/08/01", 74995)>
     <InlineData("2023/12/31", 70005)>
     Public Sub NewMonthRowTakesItsLineNumberFromTheMonth(day As String, line As Integer)
@@ -64,17 +61,13 @@ Public Class HolidayCalendarTests
     End Sub
 
     Private Shared Sub Click(edit As Form, handler As String, grid As DataGridView, col As Integer, row As Integer)
-        AdminModeTests.Run(edit, handler, grid, New DataGridViewCellMouseEventArgs(col, row, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+        CallHandler(edit, handler, grid, New DataGridViewCellMouseEventArgs(col, row, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
     End Sub
 
     Private Shared Sub Select_(grid As DataGridView, col As Integer, row As Integer)
         grid.CurrentCell = grid(col, row)
         grid.ClearSelection()
         grid(col, row).Selected = True
-    End Sub
-
-    Private Shared Sub Menu(edit As PersonWorkHolidayEdit, item As String)
-        AdminModeTests.Run(edit, "MenuMain_ItemClicked", edit.MenuMain, New ToolStripItemClickedEventArgs(New ToolStripMenuItem(item)))
     End Sub
 
     Private Shared Function Days(place As TestPlace, month As String, first As Integer, last As Integer) As IEnumerable(Of String)

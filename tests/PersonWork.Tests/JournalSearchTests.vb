@@ -7,6 +7,7 @@ Imports PersonWorkExec
 ''' </summary>
 Public Class JournalSearchTests
 
+    ' J11 job: scope, dates, header filter, the term in red, transfer and copy.
     <Fact>
     Public Sub SearchNarrowsByScopeDateAndColumnFindsATermAndTransfersOrCopiesIt()
         Using place As New TestPlace, replies As New Replies
@@ -53,6 +54,7 @@ Public Class JournalSearchTests
         End Using
     End Sub
 
+    ' J11 rule: more rows than the limit are read only after はい; いいえ keeps the last scope.
     <Fact>
     Public Sub MoreRowsThanTheLimitAreReadOnlyAfterYes()
         Using place As New TestPlace, replies As New Replies

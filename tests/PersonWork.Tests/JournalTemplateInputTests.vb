@@ -7,6 +7,7 @@ Imports PersonWorkExec
 ''' </summary>
 Public Class JournalTemplateInputTests
 
+    ' J12 job: tabs from ReportForm1..5, the open tab transferred into the entry and saved.
     <Fact>
     Public Sub TemplateTabsAreFilledAndTheOpenTabIsTransferredIntoTheEntry()
         Using place As New TestPlace, replies As New Replies
@@ -32,6 +33,7 @@ Public Class JournalTemplateInputTests
         End Using
     End Sub
 
+    ' J12 rule: list items from the row or its spare fields; an empty tab sends nothing.
     <Fact>
     Public Sub ListsComeFromTheRowOrItsSpareFieldsAndAnEmptyTabSendsNothing()
         Using place As New TestPlace, replies As New Replies

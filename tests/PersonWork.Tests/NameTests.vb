@@ -1,7 +1,8 @@
 Imports DevClassLib
 
 ''' <summary>
-''' Reading and inserting names (M09_Name) through ClassName.
+''' Library: names (M09_Name) through ClassName, which every job reads its shifts, staff and users with:
+''' the modes the program uses, the no-row path and the two inserts.
 ''' </summary>
 Public Class NameTests
 
@@ -9,6 +10,7 @@ Public Class NameTests
         Return String.Join("|", Enumerable.Range(0, nm.GetRecordCount()).Select(Function(i) nm.Get_Back_Name(i).M09_namecode))
     End Function
 
+    ' Rule: each NameSelect mode the program uses (12, 120, 13, 131, 16) and yobiTbl mirroring yobiN.
     <Fact>
     Public Sub NameSelect_ReadsTheRowsOfEachMode()
         Using place As New TestPlace
@@ -37,6 +39,7 @@ Public Class NameTests
         End Using
     End Sub
 
+    ' Error path: no row is NG with no rows.
     <Fact>
     Public Sub NameSelect_NoRow_GivesNGAndNoRows()
         Using place As New TestPlace
@@ -48,6 +51,7 @@ Public Class NameTests
         End Using
     End Sub
 
+    ' Rule: NameInsert writes the named yobi fields, NameInsert_T the yobiTbl slots.
     <Fact>
     Public Sub NameInsert_TakesNamedYobi_NameInsertT_TakesYobiTbl()
         Using place As New TestPlace

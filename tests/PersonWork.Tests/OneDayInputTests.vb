@@ -12,6 +12,7 @@ Public Class OneDayInputTests
 
     Private Const NightRow As String = "SELECT workday14 FROM M01_PersonWork WHERE shiftcode = '6030' AND startdate = '2026/12' AND linkdivision = '2'"
 
+    ' J3 job: sign-in, replace after the question, phone choice, doubling refused, the view reopens showing it.
     <Fact>
     Public Sub SignedInUserSetsADoctorAndPhoneAndTheViewShowsIt()
         Using place As New TestPlace, replies As New Replies
@@ -27,8 +28,7 @@ Public Class OneDayInputTests
                 Assert.Equal("内科当直", input.LblName.Text)
 
                 ' 当直 slot 1 (秋野) is selected by the clicked cell; 夏川 replaces him after the question.
-                Dim row As Integer = StaffRow(input, "夏川　二郎")
-                CallHandler(input, "GridSub_DragDrop", input.GridSub, DropOn(input.GridSub, row, row))
+                Assign(input, "夏川　二郎")
                 Assert.Contains("「秋野　三郎」から「夏川　二郎」に変更します。", replies.Messages)
                 ' 電話番号付: the shift's phone list opens and its second number is taken.
                 Assert.True(input.PnlTel.Visible)
@@ -39,7 +39,7 @@ Public Class OneDayInputTests
                                          "FROM M20_PwJournal WHERE RecordKey1 = '6030' AND TargetDate = '2026/12/14' ORDER BY JnlRecordKey"))
 
                 ' Slot 2 now: the same doctor twice in one band is asked about and refused (いいえ).
-                CallHandler(input, "GridSub_DragDrop", input.GridSub, DropOn(input.GridSub, row, row))
+                Assign(input, "夏川　二郎")
                 Assert.Contains("「夏川　二郎」は既に登録済みです。このまま登録しますか？", replies.Messages)
                 Assert.Equal("10002|夏川　二郎|7150|10001|春山　一郎|7101", place.Query(NightRow)(0))
 
@@ -53,6 +53,7 @@ Public Class OneDayInputTests
         End Using
     End Sub
 
+    ' J3 branches: admin sign-in, the common PHS for a phoneless doctor, delete from the slot menu.
     <Fact>
     Public Sub AdminSetsAPhonelessDoctorWithTheCommonPhsAndDeletesASlot()
         Using place As New TestPlace, replies As New Replies
@@ -67,8 +68,7 @@ Public Class OneDayInputTests
                 ' 日直 slot 2 (empty) clicked, the second common PHS chosen, then the phoneless doctor.
                 CallHandler(input, "LblWork_Click", input.LblWork1_2, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
                 input.RBtnTel2.PerformClick()
-                Dim row As Integer = StaffRow(input, "電話　無子")
-                CallHandler(input, "GridSub_DragDrop", input.GridSub, DropOn(input.GridSub, row, row))
+                Assign(input, "電話　無子")
                 CallHandler(input, "LblTelClose_Click", input.LblTelClose, EventArgs.Empty)   ' phone list closed: 8102 stays
                 Assert.Equal("電話　無子" & vbCrLf & "8102", input.LblWork1_2.Text)
 
@@ -107,10 +107,6 @@ Public Class OneDayInputTests
         CallHandler(view, "ContextMenuStrip1_ItemClicked", view.ContextMenuStrip1, New ToolStripItemClickedEventArgs(item))
         Assert.True(MainProc.cPersonWorkInput1D.Visible)
         Return MainProc.cPersonWorkInput1D
-    End Function
-
-    Private Shared Function StaffRow(input As PersonWorkInput1D, name As String) As Integer
-        Return input.GridSub.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = name).Index
     End Function
 
     Private Shared Sub CloseAll(view As PersonWorkDisp1D)

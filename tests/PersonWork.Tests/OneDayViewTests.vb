@@ -2,12 +2,13 @@ Imports PersonWorkExec
 
 ''' <summary>
 ''' J2 the 1-day roster view (PersonWorkDisp1D): the duties of every shift for one day, previous/next
-''' day, a date picked in the calendar, and the view following the clock (day-shift start brings it
+''' day, a date picked in the calendar (PwCalendar, also the journal's), and the view following the clock (day-shift start brings it
 ''' back to today; the evening switch swaps the band colours). The shifts' cells are labels whose Tag
 ''' names the shift code and band; the seeded K06 rows retarget those the designer left incomplete.
 ''' </summary>
 Public Class OneDayViewTests
 
+    ' J2 job: every shift of the day, next/previous day, 二次救 and 休診日.
     <Fact>
     Public Sub ShowsEveryShiftOfTheDayAndMovesDayByDay()
         Using place As New TestPlace, replies As New Replies
@@ -48,6 +49,7 @@ Public Class OneDayViewTests
         End Using
     End Sub
 
+    ' J2 rules: before the day-shift start the day before; a date picked in the calendar; the clock's switches.
     <Fact>
     Public Sub CalendarPicksTheDayAndTheClockBringsBackToday()
         Using place As New TestPlace, replies As New Replies
@@ -59,14 +61,18 @@ Public Class OneDayViewTests
                 Dim yesterday As Date = Now.Date.AddDays(-1)
                 Assert.Equal(yesterday.ToString("M月d日(ddd)"), view.LblDate.Text)
 
-                ' The date label opens the calendar; the 3rd of that month is clicked.
-                replies.OtherDialog = Sub(f)
-                                          Dim cl As PwCalendar = DirectCast(f, PwCalendar)
-                                          Dim cell As DataGridViewCell = cl.GridCal.Rows.Cast(Of DataGridViewRow).SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)).First(Function(c) CStr(c.Value) = "3")
-                                          CallHandler(cl, "GridCal_CellClick", cl.GridCal, New DataGridViewCellEventArgs(cell.ColumnIndex, cell.RowIndex))
-                                      End Sub
+                ' The date label opens the calendar (PwCalendar) on the shown month; in the next month the 3rd is clicked.
+                Dim shownMonth As String = ""
+                replies.Handlers("PwCalendar") = Sub(f)
+                                                     Dim cl As PwCalendar = DirectCast(f, PwCalendar)
+                                                     shownMonth = cl.LblMonth.Text
+                                                     cl.BtnNext.PerformClick()
+                                                     Dim cell As DataGridViewCell = cl.GridCal.Rows.Cast(Of DataGridViewRow).SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)).First(Function(c) CStr(c.Value) = "3")
+                                                     CallHandler(cl, "GridCal_CellClick", cl.GridCal, New DataGridViewCellEventArgs(cell.ColumnIndex, cell.RowIndex))
+                                                 End Sub
                 CallHandler(view, "LblDate_Click", view.LblDate, EventArgs.Empty)
-                Dim picked As New Date(yesterday.Year, yesterday.Month, 3)
+                Assert.Equal(yesterday.ToString("yyyy年 M月"), shownMonth)
+                Dim picked As Date = New Date(yesterday.Year, yesterday.Month, 3).AddMonths(1)
                 Assert.Equal(picked.ToString("M月d日(ddd)"), view.LblDate.Text)
                 Assert.Equal(CInt(DateDiff(DateInterval.Day, Now.Date, picked)), view.r_addNissu)
 
@@ -86,5 +92,22 @@ Public Class OneDayViewTests
                 view.Close()
             End Try
         End Using
+    End Sub
+
+    ' J2 rule (PwCalendar): a click on a blank box picks nothing; closed without a pick it is not OK.
+    <Fact>
+    Public Sub CalendarBlankBoxOrClosePicksNothing()
+        Dim cl As New PwCalendar("", #12/14/2026#, 120, 300)
+        Dim stillOpen As Boolean = False
+        AddHandler cl.Shown, Sub()
+                                 ' The box before 1 December (a Tuesday) is blank.
+                                 CallHandler(cl, "GridCal_CellClick", cl.GridCal, New DataGridViewCellEventArgs(0, 0))
+                                 stillOpen = cl.Visible
+                                 cl.Close()
+                             End Sub
+        cl.ShowDialog()
+        Assert.True(stillOpen)
+        Assert.NotEqual("OK", cl.ResultMode)
+        cl.Dispose()
     End Sub
 End Class

@@ -1,17 +1,16 @@
-Imports System.Reflection
 Imports PersonWorkExec
 
 ''' <summary>
 ''' J4 one-month roster view (PersonWorkDispM1) and the way it opens J5 (PersonWorkInput).
 ''' The seeded database is the trial one, so the view's Load ends with the trial message about the
-''' Excel button; a timer closes that message box.
+''' Excel button; Replies answers it.
 ''' </summary>
 Public Class OneMonthViewTests
 
+    ' J4 job: the month's duties and holidays, then the month input opened from a duty.
     <Fact>
     Public Sub OneMonthViewShowsSeededDutiesAndOpensMonthInput()
-        Using place As New TestPlace
-            Dim closer As Timer = CloseMessageBoxes()
+        Using place As New TestPlace, replies As New Replies
             ' Created as PersonWorkStart does; the month is the seeded one, as PersonWorkInput reopens it.
             Dim view As New PersonWorkDispM1
             Try
@@ -30,11 +29,11 @@ Public Class OneMonthViewTests
                 Assert.Equal(Color.Red, grid.Rows(5).Cells(1).Style.ForeColor)
 
                 ' Click on the duty, then the menu item: the month input opens for that shift and month.
-                Invoke(view, "GridMain_CellMouseClick", grid, New DataGridViewCellMouseEventArgs(col, 14, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+                CallHandler(view, "GridMain_CellMouseClick", grid, New DataGridViewCellMouseEventArgs(col, 14, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
                 Dim item As ToolStripItem = view.ContextMenuStrip1.Items(0)
                 Assert.Equal("日当直者設定 (1か月)", item.Text)
                 view.ContextMenuStrip1.Close()
-                Invoke(view, "ContextMenuStrip1_ItemClicked", view.ContextMenuStrip1, New ToolStripItemClickedEventArgs(item))
+                CallHandler(view, "ContextMenuStrip1_ItemClicked", view.ContextMenuStrip1, New ToolStripItemClickedEventArgs(item))
 
                 Dim input As PersonWorkInput = MainProc.cPersonWorkInput
                 Assert.NotNull(input)
@@ -43,7 +42,6 @@ Public Class OneMonthViewTests
                 input.Close()
             Finally
                 view.Close()
-                closer.Stop()
                 MainProc.HxUserCode = ""
                 MainProc.cPersonWorkInput = Nothing
             End Try
@@ -51,10 +49,10 @@ Public Class OneMonthViewTests
         End Using
     End Sub
 
+    ' J4 rule: the next month shows its own days and holidays.
     <Fact>
     Public Sub NextMonthShowsThatMonthWithItsHolidays()
-        Using place As New TestPlace
-            Dim closer As Timer = CloseMessageBoxes()
+        Using place As New TestPlace, replies As New Replies
             Dim view As New PersonWorkDispM1
             Try
                 view.R_StartDate = #12/14/2026#
@@ -70,28 +68,6 @@ Public Class OneMonthViewTests
                 Assert.Null(grid.Rows(14).Cells(ShiftColumn(grid, "6030|2")).Value)
             Finally
                 view.Close()
-                closer.Stop()
-            End Try
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub ViewReopensWhereItWasClosed()
-        ' J20: the place and size are saved on close and restored by the next Load.
-        Using place As New TestPlace
-            Dim closer As Timer = CloseMessageBoxes()
-            Dim view As New PersonWorkDispM1 With {.R_StartDate = #12/14/2026#}
-            Dim again As New PersonWorkDispM1 With {.R_StartDate = #12/14/2026#}
-            Try
-                view.Show()
-                view.SetBounds(70, 90, 900, 600)
-                view.Close()
-                again.Show()
-                Assert.Equal(New Rectangle(70, 90, 900, 600), again.Bounds)
-            Finally
-                view.Close()
-                again.Close()
-                closer.Stop()
             End Try
         End Using
     End Sub
@@ -104,23 +80,5 @@ Public Class OneMonthViewTests
             If CStr(c.Tag).StartsWith(codeAndBand & "|") Then Return c.Index
         Next
         Throw New Xunit.Sdk.XunitException("no column for " & codeAndBand)
-    End Function
-
-    Private Shared Sub Invoke(target As Object, name As String, ParamArray args() As Object)
-        target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, args)
-    End Sub
-
-    ''' <summary>
-    ''' Closes any message box that opens while the test runs (it ticks inside the box's modal loop).
-    ''' </summary>
-    Private Shared Function CloseMessageBoxes() As Timer
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If f.GetType().Name = "MessageBoxForm" Then f.Close()
-                               Next
-                           End Sub
-        t.Start()
-        Return t
     End Function
 End Class

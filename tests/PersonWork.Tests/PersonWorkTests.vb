@@ -1,13 +1,14 @@
 Imports DevClassLib
 
 ''' <summary>
-''' The roster (M01_PersonWork) through ClassPersonWork: insert, read, and update through an
-''' updatable recordset.
+''' J19 library: the roster (M01_PersonWork) through ClassPersonWork's Insert (the inputs make a missing
+''' month with it) and Update calls (no caller in the program: the inputs update with their own SQL).
 ''' </summary>
 Public Class PersonWorkTests
 
+    ' J19: an inserted month row is read back field by field; an update writes the opened row only.
     <Fact>
-    Public Sub PersonWorkInsert_IsReadBackByShiftAndMonth()
+    Public Sub PersonWorkInsertIsReadBackAndUpdateWritesTheOpenedRow()
         Using place As New TestPlace
             Dim pw As New ClassPersonWork
             Dim rec As New ClassPersonWork.Type_PersonWork
@@ -30,24 +31,17 @@ Public Class PersonWorkTests
             Dim got = pw.Get_Back_PersonWork(0)
             Assert.Equal({"2", "20001|冬木　四郎|7201|||", "20003|夕月　六郎|7203|||", New String("0"c, 124), "予備20", "2026/12/20 09:00:00"},
                          {got.M01_linkdivision, got.M01_workday(0), got.M01_workday(30), got.M01_Yobi(0), got.M01_Yobi(19), got.M01_adddate})
-        End Using
-    End Sub
 
-    <Fact>
-    Public Sub PersonWorkUpdate_WritesTheOpenedRow()
-        Using place As New TestPlace
-            Dim pw As New ClassPersonWork
-            pw.KeyD_PersonWork.M01_shiftCode = "6040"
+            ' December 2026 has a 日直 (1) and a 当直 (2) row: only the opened 日直 row changes.
             pw.KeyD_PersonWork.M01_startdate = "2026/12"
             Assert.Equal("OK", pw.PersonWorkGetRows(11))
-            Dim rec As New ClassPersonWork.Type_PersonWork
-            pw.PersonWorkCopy(pw.Back_PersonWork(0), rec)
-            rec.M01_workday(4) = "20001|冬木　四郎|7201|||"
-            rec.M01_updateid = "1001"
-
+            Dim upd As New ClassPersonWork.Type_PersonWork
+            pw.PersonWorkCopy(pw.Back_PersonWork(0), upd)
+            upd.M01_workday(4) = "20001|冬木　四郎|7201|||"
+            upd.M01_updateid = "1001"
             Dim rs As New ADODB.Recordset
             Assert.Equal("OK", pw.PersonWorkUpdate_Open("6040", "2026/12", "1", rs))
-            pw.PersonWorkUpdate(rec, rs)
+            pw.PersonWorkUpdate(upd, rs)
 
             Assert.Equal("OK", pw.PersonWorkGetRows(11))
             Assert.Equal(2, pw.GetRecordCount())
@@ -57,6 +51,7 @@ Public Class PersonWorkTests
         End Using
     End Sub
 
+    ' J19 error path: opening a row that does not exist for update is NG.
     <Fact>
     Public Sub PersonWorkUpdateOpen_NoRow_GivesNG()
         Using place As New TestPlace

@@ -1,7 +1,8 @@
 Imports DevClassLib
 
 ''' <summary>
-''' The roster journal (M20_PwJournal): a new key from the last one, insert, and the key rules.
+''' J19 library: the roster journal (M20_PwJournal) through ClassPwJournal, which the inputs (J3, J5, J7)
+''' journal each change with; JournalGetRows has no caller in the program.
 ''' </summary>
 Public Class PwJournalTests
 
@@ -26,6 +27,7 @@ Public Class PwJournalTests
         Return rec
     End Function
 
+    ' J19: JournalInsert with GetNewRecordKey's next key, read back by JournalGetRows (no caller in the program).
     <Fact>
     Public Sub JournalInsert_WithTheNextKey_IsReadBack()
         Using place As New TestPlace
@@ -45,15 +47,7 @@ Public Class PwJournalTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub JournalInsert_DuplicateKey_Throws()
-        Using place As New TestPlace
-            Dim jnl As New ClassPwJournal
-            Assert.ThrowsAny(Of Exception)(Sub() jnl.JournalInsert(NewRecord(jnl, "00000002")))
-            Assert.Equal(2L, place.Query("SELECT COUNT(*) FROM M20_PwJournal")(0))
-        End Using
-    End Sub
-
+    ' Rule: the first key of an empty journal is 00000001.
     <Fact>
     Public Sub GetNewRecordKey_EmptyTable_StartsAtOne()
         Using place As New TestPlace

@@ -8,6 +8,7 @@ Imports PersonWorkExec
 ''' </summary>
 Public Class StartTests
 
+    ' J1 job: greeting, toolbar at the top (Mono mend), the settings' default view; the shown view saved on close.
     <Fact>
     Public Sub StartGreetsTheUserLaysOutTheToolbarAndOpensTheDefaultView()
         Using place As New TestPlace, replies As New Replies
@@ -39,6 +40,7 @@ Public Class StartTests
         End Using
     End Sub
 
+    ' J1 rule: the saved view wins over the settings' default view.
     <Fact>
     Public Sub NextStartReopensTheViewShownWhenTheToolbarWasClosed()
         Using place As New TestPlace, replies As New Replies

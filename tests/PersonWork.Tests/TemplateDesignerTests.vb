@@ -8,9 +8,10 @@ Imports PersonWorkExec
 ''' </summary>
 Public Class TemplateDesignerTests
 
+    ' J16 job: add, move, resize, undo, copy, delete, list, colours, font, size, saved and shown in J12.
     <Fact>
     Public Sub DesignedControlsListColoursFontAndSizeAreSavedAndShownInTheTemplateInput()
-        Using place As New TestPlace, answers As New AdminModeTests.Answers
+        Using place As New TestPlace, replies As New Replies
             MainProc.cTemplateBuilder = New TemplateBuilder("ReportForm", "", "")
             Dim tb As TemplateBuilder = MainProc.cTemplateBuilder
             Dim font As String = ""
@@ -34,23 +35,23 @@ Public Class TemplateDesignerTests
                 Assert.False(page.Controls("Btn102").Visible)
 
                 Mouse(tb, "Ctrl_Mouse", page.Controls("CmbState"), 0, 0)   ' select, then 一覧編集
-                answers.Handlers("TemplateSubEdit") = Sub(f)
+                replies.Handlers("TemplateSubEdit") = Sub(f)
                                                           DirectCast(f, TemplateSubEdit).TxtItemList.Text = "平穏" & vbCrLf & "多忙" & vbCrLf & "要注意" & vbCrLf
                                                           DirectCast(f, TemplateSubEdit).BtnOk.PerformClick()
                                                       End Sub
                 tb.BtnItemEdit.PerformClick()
 
                 Mouse(tb, "Ctrl_Mouse", page.Controls("LblNote"), 0, 0)    ' colours and font of the label
-                answers.Handlers("ColorDialog2") = Sub(f) AdminModeTests.Answers.PickColors(f, "Khaki", "Maroon")
+                replies.Handlers("ColorDialog2") = Sub(f) PickColors(f, "Khaki", "Maroon")
                 tb.MenuProperty.Tag = "1|16"
-                AdminModeTests.Run(tb, "Control_ColorSelect")
-                answers.Handlers("FontSelector") = Sub(f)
+                CallHandler(tb, "Control_ColorSelect")
+                replies.Handlers("FontSelector") = Sub(f)
                                                        Dim fs As FontSelector = DirectCast(f, FontSelector)
                                                        fs.LstFont.SelectedIndex = 0
                                                        font = fs.LstFont.Text
                                                        fs.BtnOK.PerformClick()
                                                    End Sub
-                AdminModeTests.Run(tb, "Control_FontSelect")
+                CallHandler(tb, "Control_FontSelect")
 
                 tb.BtnFormSize.PerformClick()                          ' 画面サイズ: 40 lower, サイズを保存
                 tb.LblFormSizeD.Top -= 40
@@ -77,9 +78,10 @@ Public Class TemplateDesignerTests
         End Using
     End Sub
 
+    ' J16 rule: save writes every control back in its own columns; deleting with only the tab selected is refused.
     <Fact>
     Public Sub SaveWritesEveryControlBackInItsOwnColumnsAndKeepsTheTabs()
-        Using place As New TestPlace, answers As New AdminModeTests.Answers
+        Using place As New TestPlace, replies As New Replies
             Dim rows As String = "SELECT configname || '|' || number || '|' || line" & String.Concat(
                 {2, 3, 4, 5, 6, 7, 8, 9, 10, 13, 14, 23, 24, 25, 26}.Select(Function(n) " || '|' || COALESCE(yobi" & n & ", '')")) &
                 " FROM M91_Template WHERE configname LIKE 'ReportForm_' AND number > 0 ORDER BY line"
@@ -89,7 +91,7 @@ Public Class TemplateDesignerTests
             Try
                 tb.Show()
                 tb.BtnDelete.PerformClick()                            ' the tab itself is selected: refused
-                Assert.Equal("削除するコントロールを選択してください。", answers.Messages.Single())
+                Assert.Equal("削除するコントロールを選択してください。", replies.Messages.Single())
                 Mouse(tb, "Ctrl_Mouse", tb.TabControl1.TabPages(0).Controls("TxtAdmit"), 0, 0)
                 tb.BtnDelete.PerformClick()
                 tb.BtnSave.PerformClick()
@@ -105,7 +107,7 @@ Public Class TemplateDesignerTests
     ''' <summary>A left-button press, move by (dx, dy) and release on target, through the form's handlers.</summary>
     Private Shared Sub Mouse(tb As TemplateBuilder, handler As String, target As Control, dx As Integer, dy As Integer)
         For Each stage In {("Down", 2, 2), ("Move", 2 + dx, 2 + dy), ("Up", 2 + dx, 2 + dy)}
-            AdminModeTests.Run(tb, handler & stage.Item1, target, New MouseEventArgs(MouseButtons.Left, 1, stage.Item2, stage.Item3, 0))
+            CallHandler(tb, handler & stage.Item1, target, New MouseEventArgs(MouseButtons.Left, 1, stage.Item2, stage.Item3, 0))
         Next
     End Sub
 End Class

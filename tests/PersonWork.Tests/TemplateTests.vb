@@ -1,26 +1,12 @@
 Imports DevClassLib
 
 ''' <summary>
-''' Journal templates (M91_Template) through ClassTemplate: read, insert, update, delete.
+''' J19 library: journal templates (M91_Template) through ClassTemplate's insert, update and delete (no caller
+''' in the program; its reads are covered by the template input J12 and designer J16).
 ''' </summary>
 Public Class TemplateTests
 
-    <Fact>
-    Public Sub TemplateSelect_ReadsATabAndItsManagementRow()
-        Using place As New TestPlace
-            Dim tp As New ClassTemplate
-            tp.KeyD_Template.M91_configname = "ReportForm1"
-            Assert.NotEqual("NG", tp.TemplateSelect(Item_ID.M91_CONFIGNAME, tp.KeyD_Template, ""))
-            Assert.Equal(11, tp.GetRecordCount())
-            Dim ctl = tp.Get_Back_Template(2)
-            Assert.Equal({"2", "1|2", "TEXTBOX", "TxtPatients", "11030"},
-                         {CStr(ctl.M91_number), ctl.M91_value, ctl.M91_Yobi(2), ctl.M91_Yobi(3), CStr(ctl.M91_line)})
-            tp.KeyD_Template.M91_configname = "ReportForm"
-            Assert.Equal("日誌テンプレート", tp.TemplateSelect(Item_ID.M91_CONFIG, tp.KeyD_Template, "0"))
-            Assert.Equal("11010", tp.Get_Back_Template(0).M91_Yobi(3))
-        End Using
-    End Sub
-
+    ' J19: TemplateInsert / TemplateUpdate / TemplateDelete (no caller in the program) by line.
     <Fact>
     Public Sub TemplateInsertUpdateDelete_ByLine()
         Using place As New TestPlace
@@ -55,6 +41,7 @@ Public Class TemplateTests
         End Using
     End Sub
 
+    ' J19 error path: no row to open for update is NG.
     <Fact>
     Public Sub TemplateUpdateOpen_NoRow_GivesNG()
         Using place As New TestPlace

@@ -1,17 +1,16 @@
-Imports System.Reflection
 Imports PersonWorkExec
 
 ''' <summary>
 ''' J6 three-day roster view (PersonWorkDisp3D) and the way it opens J7 (PersonWorkInput3D).
 ''' The seeded database is the trial one, so the view's Load ends with the trial message about the
-''' Excel button; a timer closes that message box.
+''' Excel button; Replies answers it.
 ''' </summary>
 Public Class ThreeDayViewTests
 
+    ' J6 job: three days of duties, then the 3-day input opened from a shift.
     <Fact>
     Public Sub ThreeDayViewShowsSeededDutyAndOpensThreeDayInput()
-        Using place As New TestPlace
-            Dim closer As Timer = CloseMessageBoxes()
+        Using place As New TestPlace, replies As New Replies
             Dim view As New PersonWorkDisp3D
             Try
                 ' Started as user 1001: the sign-in takes that user without a dialog.
@@ -28,11 +27,11 @@ Public Class ThreeDayViewTests
                 Assert.Equal("7103" & vbCrLf & "7101・7102", grid.Rows(1).Cells(col + 1).Value)
 
                 ' Click on the shift, then the menu item: the 3-day input opens for that shift and period.
-                Invoke(view, "Grid_CellMouseClick", grid, New DataGridViewCellMouseEventArgs(col, 1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+                CallHandler(view, "Grid_CellMouseClick", grid, New DataGridViewCellMouseEventArgs(col, 1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
                 Dim item As ToolStripItem = view.ContextMenuStrip1.Items(0)
                 Assert.Equal("日当直者設定 (3日)", item.Text)
                 view.ContextMenuStrip1.Close()
-                Invoke(view, "ContextMenuStrip1_ItemClicked", view.ContextMenuStrip1, New ToolStripItemClickedEventArgs(item))
+                CallHandler(view, "ContextMenuStrip1_ItemClicked", view.ContextMenuStrip1, New ToolStripItemClickedEventArgs(item))
 
                 Dim input As PersonWorkInput3D = MainProc.cPersonWorkInput3D
                 Assert.NotNull(input)
@@ -42,7 +41,6 @@ Public Class ThreeDayViewTests
                 input.Close()
             Finally
                 view.Close()
-                closer.Stop()
                 MainProc.HxUserCode = ""
                 MainProc.cPersonWorkInput3D = Nothing
             End Try
@@ -50,12 +48,12 @@ Public Class ThreeDayViewTests
         End Using
     End Sub
 
+    ' J6 rule: days across the month end read both months; next moves three days.
     <Fact>
     Public Sub ThreeDaysCrossingTheMonthEndReadBothMonthsAndNextMovesThreeDays()
-        Using place As New TestPlace
+        Using place As New TestPlace, replies As New Replies
             ' A January 2027 row for 外科当直 (6040); the seed has duties for December 2026 only.
             place.Execute("INSERT INTO M01_PersonWork (delflg, shiftcode, startdate, linkdivision, workday1) VALUES ('0', '6040', '2027/01', '1', '20009|試験　九郎|7209|||')")
-            Dim closer As Timer = CloseMessageBoxes()
             Dim view As New PersonWorkDisp3D
             Try
                 view.Start_NewDay = #12/30/2026#
@@ -72,28 +70,6 @@ Public Class ThreeDayViewTests
                 Assert.Equal("2", grid.Rows(0).Cells(1).Value)
             Finally
                 view.Close()
-                closer.Stop()
-            End Try
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub ViewReopensWhereItWasClosed()
-        ' J20: the place and size are saved on close and restored by the next Load.
-        Using place As New TestPlace
-            Dim closer As Timer = CloseMessageBoxes()
-            Dim view As New PersonWorkDisp3D With {.Start_NewDay = #12/14/2026#}
-            Dim again As New PersonWorkDisp3D With {.Start_NewDay = #12/14/2026#}
-            Try
-                view.Show()
-                view.SetBounds(70, 90, 900, 600)
-                view.Close()
-                again.Show()
-                Assert.Equal(New Rectangle(70, 90, 900, 600), again.Bounds)
-            Finally
-                view.Close()
-                again.Close()
-                closer.Stop()
             End Try
         End Using
     End Sub
@@ -111,23 +87,5 @@ Public Class ThreeDayViewTests
             Next
         Next
         Throw New Xunit.Sdk.XunitException("no column for shift " & shiftCode)
-    End Function
-
-    Private Shared Sub Invoke(target As Object, name As String, ParamArray args() As Object)
-        target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, args)
-    End Sub
-
-    ''' <summary>
-    ''' Closes any message box that opens while the test runs (it ticks inside the box's modal loop).
-    ''' </summary>
-    Private Shared Function CloseMessageBoxes() As Timer
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If f.GetType().Name = "MessageBoxForm" Then f.Close()
-                               Next
-                           End Sub
-        t.Start()
-        Return t
     End Function
 End Class
