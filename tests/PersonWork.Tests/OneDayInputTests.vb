@@ -53,17 +53,20 @@ Public Class OneDayInputTests
         End Using
     End Sub
 
-    ' J3 branches: admin sign-in, the common PHS for a phoneless doctor, delete from the slot menu.
+    ' J3 branches: admin sign-in, a 休診日 marked as a holiday, the common PHS for a phoneless doctor, delete from the slot menu.
     <Fact>
     Public Sub AdminSetsAPhonelessDoctorWithTheCommonPhsAndDeletesASlot()
         Using place As New TestPlace, replies As New Replies
             place.Execute("INSERT INTO M09_Name (namedivision, namecode, namename, shortname1, linkdivision1, linkdivision2, line, yobi3, yobi4) " &
                           "VALUES ('K03', '10077', '電話　無子', '電話無子', '6030', '内科当直', 30200, '', '')")
+            ' 14 December made a 休診日, the name the holiday editor (J15) writes.
+            place.Execute("UPDATE M09_Name SET yobi14 = '休診日' || yobi14 WHERE namedivision = 'K07' AND namecode = '202612'")
             replies.SignIns.Enqueue({"", "admin"})
             Dim view As PersonWorkDisp1D = OpenView()
             Try
                 Dim input As PersonWorkInput1D = OpenInput(view, "拡大|6030|Bd|1|1|")
                 Assert.StartsWith("管理者", input.ToolStripStatusLabel1.Text)
+                Assert.True(input.LblHolidayFlg.Visible)   ' 休診日 counts as a holiday (the 休診日 mend)
 
                 ' 日直 slot 2 (empty) clicked, the second common PHS chosen, then the phoneless doctor.
                 CallHandler(input, "LblWork_Click", input.LblWork1_2, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
