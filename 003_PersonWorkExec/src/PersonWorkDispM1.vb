@@ -567,99 +567,10 @@ Public Class PersonWorkDispM1
     End Sub
 
     ''' <summary>
-    ''' ユーザー認証を行う
+    ''' ユーザー認証を行う（UserSignIn.InputUserPass に自画面の利用者・管理者パスワードを渡す）
     ''' </summary>
-    ''' <param name="prompt"></param>
-    ''' <param name="title"></param>
-    ''' <param name="posX"></param>
-    ''' <param name="posY"></param>
-    ''' <param name="mode">UserEmpty:ユーザーを未入力にする</param>
-    ''' <param name="optData"></param>
-    ''' <returns>認証OK->True</returns>
-    ''' <remarks>認証後、AuthenticatedUserID, AuthenticatedPassword にユーザーID、パスワードがセットされます</remarks>
     Private Function InputUserPass(Optional ByVal prompt As String = "利用者情報を入力してください。", Optional ByVal title As String = "利用者認証", Optional ByVal posX As Integer = -1, Optional ByVal posY As Integer = -1, Optional ByVal mode As String = "", Optional ByVal optData As String = "") As Boolean
-
-        If posX = -1 And posY = -1 Then
-            posX = System.Windows.Forms.Cursor.Position.X
-            posY = System.Windows.Forms.Cursor.Position.Y
-        End If
-
-        Dim UserID As String = Me.R_UserCode
-        Dim ManagerPass As String = Me.R_ManagerPassword
-        Dim inData As String = ""
-        Dim outData As String
-        Dim InpDlg As InputDialog
-        Dim UI_Info As String = ""
-        Dim InputUserID As String = ""
-        Dim confirmID As String = ""
-        Dim RetryCnt As Integer = 0
-        AuthenticatedUserID = "" ' クリア
-
-        Select Case mode
-            Case "UserEmpty"
-                UserID = ""
-        End Select
-
-        ' A non-empty HxUserCode skips the dialog and is taken as the signed-in user.
-        If HxUserCode <> "" Then
-            AuthenticatedUserID = HxUserCode
-            Return True
-        End If
-
-        ' The loop ends only on success, on cancel, or when the terminal is refused (-1).
-        Do
-            If inData = "Skip" Then
-                InpDlg = New InputDialog("利用者「" & InputUserID & "」で認証します。" & vbNewLine & "間違いなければ「OK」をクリックしてください。", title, "", posX, posY, "User", UserID, inData, confirmID)
-            Else
-                InpDlg = New InputDialog(prompt, title, "", posX, posY, "User", UserID, "", "")
-            End If
-            InpDlg.ShowDialog()
-            If InpDlg.Result <> "OK" Then
-                InpDlg.Dispose()
-                Return False    'キャンセル
-            End If
-
-            outData = InpDlg.ResponseText.Trim
-            UserID = InpDlg.ResponseUser.Trim
-            UI_Info = InpDlg.UI_Info
-            InpDlg.Dispose()
-
-            confirmID = outData
-
-            If inData = "Skip" Then
-                inData = ""
-            End If
-
-            Dim ccc As New ClassCommon
-            Dim ansCode As Integer = ccc.UserAuthorization(UserID, outData, "HX", InputUserID)
-            If ansCode = -1 Then    'この端末からはアクセスできない
-                MessageBox.Show("この端末では利用者認証が出来ません。", title, MessageBoxButtons.OK)
-                Return False
-            ElseIf ansCode = 0 Then
-                AuthenticatedUserID = UserID
-                AuthenticatedPassword = outData
-                Exit Do
-            Else
-                ' After user authentication fails, the typed text is compared with the manager
-                ' password from config. A match signs in as "#Admin".
-                If outData = ManagerPass Then
-                    AuthenticatedUserID = "#Admin"
-                    AuthenticatedPassword = outData
-                    Exit Do
-                Else
-                    ' From the second failure on, the next dialog only asks to confirm the
-                    ' identified user instead of showing an error. This needs a user to have been
-                    ' identified, "PicEye" to be "On", and M90_yobi45 not to be "1".
-                    If RetryCnt > 0 AndAlso InputUserID <> "" AndAlso DevClassLib.ClassCommon.GetSplitData("PicEye", UI_Info, "|") = "On" AndAlso rPersonWorkList(0).M90_yobi45 <> "1" Then
-                        inData = "Skip"
-                    Else
-                        MessageBox.Show("IDまたはパスワードが違います", title, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    End If
-                End If
-            End If
-            RetryCnt = RetryCnt + 1
-        Loop
-
-        Return True
+        Return UserSignIn.InputUserPass(R_UserCode, R_ManagerPassword, rPersonWorkList(0).M90_yobi45, AuthenticatedUserID, AuthenticatedPassword,
+                                        prompt, title, posX, posY, mode, optData)
     End Function
 End Class
