@@ -443,8 +443,10 @@ Public Class PersonWorkDisp1D
             mctl = Split(Me.Controls(imCnt).Tag, "|")
             If mctl.Length >= 2 Then
                 ' Only labels of the inactive band get the M90_yobi20 text colour: band 1 at
-                ' night, band 2 during the day.
+                ' night, band 2 during the day. Body labels first take their own colour back;
+                ' headers take theirs in Radio_1Day_Checked.
                 If TypeName(Me.Controls.Item(imCnt)) = "Label" And (mctl(0) = "拡大" Or mctl(0) = "待機") And (mctl(2) = "Hd" Or mctl(2) = "Bd") Then
+                    If mctl(2) = "Bd" Then Me.Controls.Item(imCnt).ResetForeColor()
                     If r_1730Timer = "On" And mctl(3) = "1" Then
                         mylbl = Me.Controls.Item(imCnt)
                         mylbl.ForeColor = Color.FromName(M90_yobi20)
@@ -455,6 +457,7 @@ Public Class PersonWorkDisp1D
                     End If
                 End If
                 If TypeName(Me.Controls.Item(imCnt)) = "Label" And mctl(0) = "時間帯" Then
+                    Me.Controls.Item(imCnt).ResetForeColor()
                     If r_1730Timer = "On" And mctl(3) = "1" Then
                         mylbl = Me.Controls.Item(imCnt)
                         mylbl.ForeColor = Color.FromName(M90_yobi20)
@@ -565,6 +568,8 @@ Public Class PersonWorkDisp1D
             For iLcnt = 0 To rPersonWorkJournall_Cnt - 1
                 rPersonWorkJournall(iLcnt) = ClsPW.Back_PersonWork(iLcnt)
             Next
+        Else
+            rPersonWorkJournall_Cnt = 0
         End If
         For imCnt As Integer = 0 To Me.Controls.Count - 1
             mctl = Split(Me.Controls(imCnt).Tag, "|")
@@ -1050,7 +1055,8 @@ Public Class PersonWorkDisp1D
         ' The same one-shot latch for the switch to the night band, cleared at M90_yobi22.
         If newHH = rPersonWork1day(0).M90_yobi21 And r_TimerFlg2 = "Off" Then
             r_1730Timer = "On"
-            Label_ColorSet()
+            r_NissuFlg = "On"
+            Radio_1Day_Checked()
             r_TimerFlg2 = "On"
         End If
 

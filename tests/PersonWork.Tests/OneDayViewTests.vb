@@ -42,6 +42,14 @@ Public Class OneDayViewTests
                 Assert.Equal("12月13日(日)", view.LblDate.Text)
                 Assert.True(view.Lbl_Holiday.Visible)
                 Assert.Equal(Color.Red, view.LblDate.BackColor)
+
+                ' 2027/01 has no roster rows: its days show empty slots, and 2026/12 its staff again.
+                view.r_addNissu = CInt(DateDiff(DateInterval.Day, Now.Date, #12/31/2026#))
+                view.BtnNext.PerformClick()
+                Assert.Equal("1月1日(金)", view.LblDate.Text)
+                Assert.All(view.Controls.OfType(Of Label).Where(Function(l) CStr(l.Tag) Like "拡大|60?0|Bd|*"), Sub(l) Assert.Equal("", l.Text))
+                view.BtnPrev.PerformClick()
+                Assert.Contains("春山　一郎", TaggedLabel(view, "拡大|6030|Bd|1|1|").Text)
             Finally
                 view.Close()
             End Try
@@ -80,14 +88,19 @@ Public Class OneDayViewTests
                 ' switch moved to a time no clock reaches)...
                 view.rPersonWork1day(0).M90_yobi21 = "24:00"
                 view.rPersonWork1day(0).M90_yobi11 = Now.ToString("HH:mm")
+                Dim dayName As Label = TaggedLabel(view, "拡大|6030|Bd|1|1|"), nightName As Label = TaggedLabel(view, "拡大|6030|Bd|2|1|"), nightHead As Label = TaggedLabel(view, "拡大|6030|Hd|2|")
+                Assert.Equal(Color.Gray, dayName.ForeColor)
                 CallHandler(view, "Timer1_Tick", view.Timer1, EventArgs.Empty)
                 Assert.Equal(Now.ToString("M月d日(ddd)"), view.LblDate.Text)
                 Assert.Equal(Color.LightYellow, view.Lbl_Nikkin.BackColor)
+                ' (the band now active shows its names, and the other band is grey, as at a fresh start)
+                Assert.Equal({Color.Black, Color.Black, Color.Gray}, {dayName.ForeColor, view.Lbl_Nikkin.ForeColor, nightName.ForeColor})
                 ' ...and at the evening switch the night band takes the active colour.
                 view.rPersonWork1day(0).M90_yobi21 = Now.ToString("HH:mm")
                 CallHandler(view, "Timer1_Tick", view.Timer1, EventArgs.Empty)
                 Assert.Equal(Color.LightYellow, view.Lbl_Totyoku.BackColor)
                 Assert.Equal(Color.LightSteelBlue, view.Lbl_Nikkin.BackColor)
+                Assert.Equal({Color.Black, Color.Black, Color.Black, Color.Gray}, {nightName.ForeColor, nightHead.ForeColor, view.Lbl_Totyoku.ForeColor, dayName.ForeColor})
             Finally
                 view.Close()
             End Try
