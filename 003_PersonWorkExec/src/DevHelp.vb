@@ -22,7 +22,6 @@ Public Class DevHelp
         HelpText = 3
     End Enum
 
-    Dim Flg_Shown As Boolean = False                             'フォームロード済フラグ
     Private ColWidth01 As Int32() = {40, 80, 180, 460}
 
     'ヘルプ（名称マスタ）
@@ -67,10 +66,6 @@ Public Class DevHelp
 
         Me.Visible = True
         Cursor.Current = Cursors.Default
-    End Sub
-
-    Private Sub Me_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
-        Flg_Shown = True
     End Sub
 
     Private Sub Me_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed

@@ -602,13 +602,15 @@ Public Class PwReportSearch
 
         'カーソルをはずす
         GridMain.CurrentCell = Nothing
+        '列見出しの右クリックで CellMouseClick が発生しない環境（Mono）でもフィルターを開く
+        If e.Button = MouseButtons.Right AndAlso Not (PnlFilter.Visible AndAlso FilterCol = e.ColumnIndex) Then GridMain_CellMouseClick(sender, e)
 
     End Sub
     ''' <summary>
     ''' Right click only. On a data cell it selects that cell and opens the context menu. On a
     ''' column header (RowIndex -1) it opens the filter panel below the header.
     ''' </summary>
-    Private Sub GridMain_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles GridMain.CellMouseClick, GridMain.ColumnHeaderMouseClick
+    Private Sub GridMain_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles GridMain.CellMouseClick
         'セル選択イベント
 
         If e.Button = MouseButtons.Right Then
