@@ -5,18 +5,16 @@ Partial Public Class PersonWorkInput
 
     '----- 選択されたコンテキストメニューによる処理 -----
     Private Sub MenuMain_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles MenuMain.ItemClicked
-        ' The menu is closed first so it does not stay over the grid while dialogs or the key send
-        ' run.
+        ' The menu is closed first so it does not stay over the grid while dialogs run.
         MenuMain.Hide()
 
         ' Commands are matched on the menu item's display text, so renaming an item disconnects it
         ' here. Items with an empty branch do nothing.
         Select Case e.ClickedItem.Text
             Case "コピー"
-                ' SendKeys goes to the focused control, so the grid must have focus for Ctrl+C to
-                ' copy its selection.
                 GridMain.Focus()
-                SendKeys.Send("^C")
+                ' Mono の DataGridView は Ctrl+C でクリップボードへ写さないため、選択セルの内容を直接渡す
+                Clipboard.SetDataObject(GridMain.GetClipboardContent())
             Case "貼り付け"
                 Call GridMain_Paste()
             Case "貼り付け (縦横変換)"

@@ -576,6 +576,8 @@ Partial Public Class PersonWorkInput
 
 #Region "セルヘッダークリック"
     Private Sub GridMain_ColumnHeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles GridMain.ColumnHeaderMouseClick
+        '列見出しの右クリックで CellMouseClick が発生しない環境（Mono）でもメニューを開く
+        If e.Button = MouseButtons.Right AndAlso Not MenuMain.Visible Then GridMain_CellMouseClick(sender, e)
     End Sub
 #End Region
 

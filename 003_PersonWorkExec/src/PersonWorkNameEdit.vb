@@ -768,18 +768,21 @@ Public Class PersonWorkNameEdit
     End Sub
     Private Sub MenuMain_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles MenuMain.ItemClicked
         MenuMain.Hide()
+        ' 編集中のセルは先に編集を終える（後の編集終了で、操作が設定した値が編集前の文字に戻されないように）
+        GridMain.EndEdit()
         ' Items are dispatched by their text, so these strings must match the ones added in
         ' GridMain_CellMouseClick and GridMain_MouseClick.
         Select Case e.ClickedItem.Text
             Case "コピー"
                 ' コピー
                 GridMain.Focus()
+                ' Mono の DataGridView は Ctrl+C でクリップボードへ写さないため、選択セルの内容を直接渡す
                 If GridMain.SelectedRows.Count > 0 Then
                     ' 行選択の場合
-                    SendKeys.Send("^C")
+                    Clipboard.SetDataObject(GridMain.GetClipboardContent())
                 Else
                     ' セルの場合
-                    SendKeys.Send("^C")
+                    Clipboard.SetDataObject(GridMain.GetClipboardContent())
                 End If
 
             Case "貼り付け"

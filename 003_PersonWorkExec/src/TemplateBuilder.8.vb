@@ -295,6 +295,8 @@ Partial Public Class TemplateBuilder
     '   コントロール選択
     '
     Private Sub CmbControls_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CmbControls.SelectedIndexChanged
+        ' No selection (the selected name removed by 削除) leaves the target to the caller.
+        If CmbControls.SelectedIndex < 0 Then Exit Sub
         ' The index and name are set before focusing and display, since both read CtrlTargetIndex.
         CtrlTargetIndex = GetCtrlIndex(CmbControls.Text)
         CtrlTargetName = CtrlArrange(CtrlTargetIndex).CtrlName

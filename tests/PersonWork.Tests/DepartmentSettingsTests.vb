@@ -71,6 +71,38 @@ Public Class DepartmentSettingsTests
         End Using
     End Sub
 
+    ' J14 mend: a menu action on a cell left in edit mode (Mono, after a left then a right click) stays when
+    ' the edit ends; コピー copies the cell (Mono ignores Ctrl+C), so 貼り付け writes it.
+    <Fact>
+    Public Sub MenuActionsOnACellBeingEditedStayAndCopyCopiesTheCell()
+        Using place As New TestPlace, replies As New Replies
+            Dim edit As New PersonWorkNameEdit("部署直", "1001")
+            Try
+                edit.Show()
+                Dim grid As DataGridView = edit.GridMain
+                replies.Handlers("ColorDialog2") = Sub(f) PickColors(f, "Aqua", "Black")
+                ' 色設定 on 背景色 of 6070 (row 6), 削除 of 表示順1 of 6160 (row 15); then another cell is clicked.
+                For Each act In {(7, 6, "色設定"), (9, 15, "削除")}
+                    grid.CurrentCell = grid(act.Item1, act.Item2)
+                    grid.BeginEdit(True)
+                    edit.MenuMain.Tag = act.Item1 & "|" & act.Item2
+                    RunMenu(edit, "MenuMain", act.Item3)
+                    grid.CurrentCell = grid(1, 0)
+                Next
+                ' コピー of 背景色 of 6150 (row 14, Gold), 貼り付け on 背景色 of 6170 (row 16).
+                Clipboard.SetText("Red")
+                grid.CurrentCell = grid(7, 14)
+                RunMenu(edit, "MenuMain", "コピー")
+                grid.CurrentCell = grid(7, 16)
+                RunMenu(edit, "MenuMain", "貼り付け")
+                Assert.Equal({"6070|Aqua|Black|07", "6150|Gold|Black|15", "6160|Silver|Black|", "6170|Gold|Black|17"},
+                             place.Query("SELECT namecode || '|' || shortname3 || '|' || yobi1 FROM M09_Name WHERE namedivision = 'K06' AND namecode IN ('6070', '6150', '6160', '6170') ORDER BY namecode").Cast(Of String))
+            Finally
+                edit.Close()
+            End Try
+        End Using
+    End Sub
+
     ''' <summary>Edits a cell as the user does (F2, type, Enter).</summary>
     Private Shared Sub Type(grid As DataGridView, col As Integer, row As Integer, text As String)
         grid.CurrentCell = grid(col, row)

@@ -71,7 +71,7 @@ Public Class MonthInputTests
         End Using
     End Sub
 
-    ' J5 paste: plain, 縦, 横 and with phone marks; unknown names reported.
+    ' J5 paste: plain, 縦, 横 and with phone marks; unknown names reported; コピー copies the cell (Mono mend).
     <Fact>
     Public Sub PastePlainVerticalHorizontalAndWithPhoneFillTheBands()
         Using place As New TestPlace, replies As New Replies
@@ -79,6 +79,10 @@ Public Class MonthInputTests
             Try
                 ' Plain: the block lands cell by cell from 5 December 日直 slot 1 (short names are found too).
                 Paste(input, 4, 4, "貼り付け", "夏川" & vbTab & "春山" & vbCrLf & "秋野" & vbTab & "夏川" & vbCrLf)
+                ' コピー puts the chosen cell on the clipboard (Mono ignores the Ctrl+C it sent).
+                input.GridMain.CurrentCell = input.GridMain(4, 4)
+                RunMenu(input, "MenuMain", "コピー")
+                Assert.Equal("夏川　二郎", Clipboard.GetText())
                 ' 縦: one line a day from 10 December; an unknown name is marked in its cell and reported.
                 Paste(input, 4, 9, "貼り付け (縦データ)", "夏川　二郎" & vbTab & "秋野" & vbCrLf & "春山" & vbTab & vbCrLf & "未登録者" & vbTab & "夏川" & vbCrLf)
                 Assert.Equal("#未登録:未登録者", input.GridMain(4, 11).Value)
@@ -130,6 +134,29 @@ Public Class MonthInputTests
                 input.BtnDateNext.PerformClick()
                 Assert.Equal("2027年 1月", input.LblDate.Text)
                 Assert.Equal(6, place.Query(newRows).Count)
+            Finally
+                input.Close()
+            End Try
+        End Using
+    End Sub
+
+    ' J5 mend: a right click on a column header of the calendar layout opens the header menu (Mono raises
+    ' only ColumnHeaderMouseClick there); its 開始曜日切替 starts the weeks on Monday.
+    <Fact>
+    Public Sub HeaderRightClickOpensTheHeaderMenuWithTheFirstWeekdaySwitch()
+        Using place As New TestPlace, replies As New Replies
+            Dim input As PersonWorkInput = OpenInput()
+            Try
+                input.BtnChangeMode.PerformClick()
+                Dim header As Rectangle = input.GridMain.GetCellDisplayRectangle(2, -1, False)
+                Dim click As New MouseEventArgs(MouseButtons.Right, 1, header.X + 5, header.Y + 5, 0)
+                For Each stage In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
+                    CallHandler(input.GridMain, stage, click)
+                Next
+                Assert.True(input.MenuMain.Visible)
+                Assert.Equal({"開始曜日切替", "標準サイズ", "再表示"}, input.MenuMain.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
+                RunMenu(input, "MenuMain", "開始曜日切替")
+                Assert.Equal("月", input.GridMain.Columns(0).HeaderText)
             Finally
                 input.Close()
             End Try

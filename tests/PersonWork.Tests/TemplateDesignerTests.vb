@@ -104,6 +104,29 @@ Public Class TemplateDesignerTests
         End Using
     End Sub
 
+    ' J16 mend: 削除, from the button or the control's menu, is undone by 元に戻す; the property grid leaves the deleted control.
+    <Fact>
+    Public Sub DeleteFromTheButtonOrTheMenuCanBeUndone()
+        Using place As New TestPlace, replies As New Replies
+            Dim tb As New TemplateBuilder("ReportForm")
+            Try
+                tb.Show()
+                Dim admit As Control = tb.TabControl1.TabPages(0).Controls("TxtAdmit")
+                For Each delete As Action In {Sub() tb.BtnDelete.PerformClick(), Sub() RunMenu(tb, "MenuCtrl", "削除")}
+                    Mouse(tb, "Ctrl_Mouse", admit, 0, 0)
+                    delete()
+                    Assert.False(admit.Visible)
+                    Assert.Equal("(Tab1)", tb.GridProperty(1, 7).Value)
+                    tb.BtnUndo.PerformClick()
+                    Assert.True(admit.Visible)
+                    Assert.Equal("TxtAdmit", tb.GridProperty(1, 7).Value)
+                Next
+            Finally
+                tb.Close()
+            End Try
+        End Using
+    End Sub
+
     ''' <summary>A left-button press, move by (dx, dy) and release on target, through the form's handlers.</summary>
     Private Shared Sub Mouse(tb As TemplateBuilder, handler As String, target As Control, dx As Integer, dy As Integer)
         For Each stage In {("Down", 2, 2), ("Move", 2 + dx, 2 + dy), ("Up", 2 + dx, 2 + dy)}
