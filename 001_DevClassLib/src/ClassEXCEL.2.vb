@@ -284,7 +284,8 @@ Partial Public Class ClassExcel
 
                 'くくり全体
                 For y As Integer = 0 To DataGridView.Rows.Count - 1         'row = Grid行カウンタ
-                    Dim cntc As Integer = 0
+                    Dim cntc As Integer = startcell
+                    If startcell = 1 Then DataArray(y, 0) = y + 1                   '連番
 
                     'くくり行
                     Dim StringValue As String

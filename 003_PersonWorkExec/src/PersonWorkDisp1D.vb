@@ -1244,6 +1244,7 @@ Public Class PersonWorkDisp1D
         Cursor.Current = Cursors.Default
     End Sub
     Private Sub Screen_Caputure(ByRef R_MyImage As System.Drawing.Bitmap)
+        Application.DoEvents()
         ' The bitmap is sized to the whole window. The caller owns and disposes it.
         R_MyImage = New System.Drawing.Bitmap(Me.Width, Me.Height)
 

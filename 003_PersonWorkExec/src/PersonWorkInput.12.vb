@@ -23,7 +23,7 @@ Partial Public Class PersonWorkInput
         Try
             Cls.JournalClear(rec)
 
-            Dim WW_Now As Date = Now.Date
+            Dim WW_Now As Date = Now
 
             rec.M20_JnlRecordKey = Cls.GetNewRecordKey(8)
             rec.M20_JnlDiv = jnlDiv

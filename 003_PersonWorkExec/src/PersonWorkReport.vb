@@ -1559,6 +1559,7 @@ Public Class PersonWorkReport
     End Sub
 
     Private Sub Screen_Caputure(ByRef R_MyImage As Bitmap)
+        Application.DoEvents()
         Dim MyImage = New Bitmap(Me.Width, Me.Height)
         Using g As Graphics = Graphics.FromImage(MyImage)
             g.CopyFromScreen(Me.Location, Point.Empty, Me.Size)

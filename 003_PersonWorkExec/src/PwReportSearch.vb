@@ -2130,6 +2130,7 @@ Label_Exit:
     ''' through the ByRef argument.
     ''' </summary>
     Private Sub Screen_Caputure(ByRef R_MyImage As Bitmap)
+        Application.DoEvents()
         '画面のイメージを取得
         R_MyImage = New Bitmap(Me.Width, Me.Height)
         Using g As Graphics = Graphics.FromImage(R_MyImage)

@@ -27,6 +27,8 @@ Public Class ExcelExportTests
                     Assert.Equal("A1", pic.TopLeftCell.Address.ToStringRelative())
                     Assert.InRange(pic.Width, CInt(view.Width * 0.65) - 1, CInt(view.Width * 0.65) + 1)   ' 65% of the captured window
                     Assert.InRange(pic.Height, CInt(view.Height * 0.65) - 1, CInt(view.Height * 0.65) + 1)
+                    ' Where the trial notice of Load stood (mid-screen), the view's cells, not the notice.
+                    Assert.DoesNotContain(SystemColors.Control.ToArgb(), PastedColors(pic.ImageStream, view, New Rectangle(680, 460, 240, 50)))
                 End Using
             Finally
                 view.Close()
@@ -88,6 +90,8 @@ Public Class ExcelExportTests
                     Dim ws = wb.Worksheets.Single()      ' the vertical layout sheet is deleted
                     Assert.Equal(ClassCommon.MakeValidFileName(journal.Label_Hizuke.Text & "　日当直日誌 (当直）ﾊｰﾄﾞｺﾋﾟｰ", "_"), ws.Name)
                     Assert.InRange(ws.Pictures.Single().Width, CInt(journal.Width * 0.57) - 1, CInt(journal.Width * 0.57) + 1)
+                    ' Mid-screen, where the output choice stood, the journal's blank background.
+                    Assert.Equal({journal.BackColor.ToArgb()}, PastedColors(ws.Pictures.Single().ImageStream, journal, New Rectangle(600, 470, 300, 60)))
                 End Using
             Finally
                 journal.Close()
@@ -158,6 +162,8 @@ Public Class ExcelExportTests
                     Dim ws = wb.Worksheets.Single()      ' the list sheet is deleted
                     Assert.EndsWith("ﾊｰﾄﾞｺﾋﾟｰ", ws.Name)
                     Assert.InRange(ws.Pictures.Single().Width, CInt(search.Width * 0.57) - 1, CInt(search.Width * 0.57) + 1)
+                    ' Mid-screen, where the output choice stood, the search's blank background.
+                    Assert.Equal({search.BackColor.ToArgb()}, PastedColors(ws.Pictures.Single().ImageStream, search, New Rectangle(600, 470, 300, 60)))
                 End Using
             Finally
                 search.Close()
@@ -210,6 +216,16 @@ Public Class ExcelExportTests
                 Assert.Equal("夏川　二郎", ws.Cell("B4").GetString())
                 Assert.Equal(7102.0, ws.Cell("C4").GetDouble())
                 Assert.Equal(4, ws.LastRowUsed().RowNumber())
+            End Using
+
+            ' Without a 連番 column each row starts with its running number, its values under their headers.
+            replies.SaveAs = Path.Combine(place.Root, "番号付き.xlsx")
+            grid = NewGrid({"氏名", "内線", "部署"}, {"春山　一郎", "7101", "内科"}, {"夏川　二郎", "7102", "外科"}, {"秋野　三郎", "7103", "小児科"})
+            Assert.Equal("OK", New ClassExcel().Excel_Print("AllMeisai", "XslPath", "Meiryo UI", 10, "", "", grid, 2, Order:="テスト"))
+            Using wb As New XLWorkbook(replies.SaveAs)
+                Dim ws = wb.Worksheet(1)
+                Assert.Equal({"№", "氏名", "内線", "部署", ""}, ws.Range("A2:E2").Cells().Select(Function(c) c.GetString()))
+                Assert.Equal({"3", "秋野　三郎", "7103", "小児科", ""}, ws.Range("A5:E5").Cells().Select(Function(c) c.GetString()))
             End Using
         End Using
     End Sub
@@ -430,6 +446,14 @@ Public Class ExcelExportTests
             grid.Rows.Add(r)
         Next
         Return grid
+    End Function
+
+    ''' <summary>The colours of a pasted window's picture over a rectangle of the screen.</summary>
+    Private Shared Function PastedColors(image As Stream, form As Form, onScreen As Rectangle) As List(Of Integer)
+        Using img As New Bitmap(image)
+            Return (From y In Enumerable.Range(onScreen.Top, onScreen.Height) From x In Enumerable.Range(onScreen.Left, onScreen.Width)
+                    Select img.GetPixel(x - form.Left, y - form.Top).ToArgb()).Distinct().ToList()
+        End Using
     End Function
 
     ''' <summary>Shows the form, runs its Excel button's handler and opens the workbook the stand-in wrote.</summary>

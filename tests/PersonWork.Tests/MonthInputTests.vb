@@ -29,6 +29,9 @@ Public Class MonthInputTests
                 Assert.Equal({"U|Plot||10003|7103|", "U|Plot|電話選択|10003|7150|7103"},
                              place.Query("SELECT JnlDiv || '|' || InputType || '|' || InputTypeSub || '|' || Value1 || '|' || Value3 || '|' || Before3 FROM M20_PwJournal " &
                                          "WHERE InputForm = 'PersonWorkInput' AND TargetDate = '2026/12/01' ORDER BY JnlRecordKey").ToArray())
+                ' Journalled with the time of the entry (AddDate), on the day (JnlDate).
+                Assert.All(place.Query("SELECT AddDate FROM M20_PwJournal WHERE InputForm = 'PersonWorkInput'"), Sub(d) Assert.InRange(CDate(d), Now.AddMinutes(-1), Now))
+                Assert.Equal({Today.ToString("yyyy/MM/dd")}, place.Query("SELECT DISTINCT JnlDate FROM M20_PwJournal WHERE InputForm = 'PersonWorkInput'"))
                 Assert.Equal(countBefore + 1, CInt(input.GridSub(3, akino).Value))
 
                 ' The cursor stands on the next day alone, so the next drop fills 2 December (×: own number).

@@ -173,6 +173,7 @@ Friend Module TestUtil
                     act = Sub() handler(f)
                 End If
                 If act IsNot Nothing Then
+                    Application.DoEvents()      ' the dialog drawn first, as the user sees it
                     _done.Add(f)
                     f.BeginInvoke(act)
                 End If
