@@ -591,50 +591,11 @@ Public Class PersonWorkDisp3D
     End Sub
 
     Private Sub ContextMenuStrip1_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles ContextMenuStrip1.ItemClicked
-        Dim MitotalWidth As Single = 0
-        Dim vMonitor As String = "L"
-        Dim vMonitortCount As Single = 0
-        Dim Screen_ As System.Windows.Forms.Screen
-        For Each Screen_ In System.Windows.Forms.Screen.AllScreens
-            MitotalWidth += Screen_.Bounds.Width
-            If Screen_.Bounds.X < 0 Then vMonitor = "R"
-            vMonitortCount += 1
-        Next
-        If vMonitortCount = 1 Then vMonitor = ""
-
         Dim ClickedItem As String = e.ClickedItem.Text
         Select Case ClickedItem
             Case "日当直者設定 (3日)", "日当直者設定 (1か月)"
-                Dim vScreen As System.Windows.Forms.Screen = System.Windows.Forms.Screen.FromControl(Me)
-                Dim LeftX As Integer = ContextMenuStrip1.Left
-
-                ' 認証画面の幅（M90_yobi21）・高さ（M90_yobi20）が画面からはみ出さないようにする
-                Select Case vMonitor
-                    Case ""
-                        If (ContextMenuStrip1.Left + Val(rPersonWorkList(0).M90_yobi21)) > vScreen.Bounds.Width Then
-                            LeftX = vScreen.Bounds.Width - Val(rPersonWorkList(0).M90_yobi21)
-                        End If
-
-                    Case "L"
-                        If LeftX + Val(rPersonWorkList(0).M90_yobi21) > MitotalWidth Then
-                            LeftX = MitotalWidth - Val(rPersonWorkList(0).M90_yobi21)
-                        End If
-                    Case "R"
-                        Select Case Me.Left
-                            Case Is < 0
-                                If ContextMenuStrip1.Left + Val(rPersonWorkList(0).M90_yobi21) > 0 Then
-                                    LeftX = Val(rPersonWorkList(0).M90_yobi21) * -1
-                                End If
-                            Case Is >= 0
-                                If ContextMenuStrip1.Left + Val(rPersonWorkList(0).M90_yobi21) > vScreen.Bounds.Width Then       '幅がプライマリモニター幅を超える場合
-                                    LeftX = vScreen.Bounds.Width - Val(rPersonWorkList(0).M90_yobi21)
-                                End If
-                        End Select
-                End Select
-                Dim TopY As Integer = ContextMenuStrip1.Top
-                If vScreen.Bounds.Height <= (TopY + ContextMenuStrip1.Height - Me.Top) + Val(rPersonWorkList(0).M90_yobi20) Then
-                    TopY = (ContextMenuStrip1.Top + ContextMenuStrip1.Height) - Val(rPersonWorkList(0).M90_yobi20)
-                End If
+                Dim LeftX, TopY As Integer
+                SignInPosition(Me, ContextMenuStrip1, Val(rPersonWorkList(0).M90_yobi21), Val(rPersonWorkList(0).M90_yobi20), LeftX, TopY)
 
                 Dim Sfift_idx As Integer = Array.IndexOf(rShiftCode, Set_SfiftCode)
                 If InputUserPass(rShiftName(Sfift_idx) & "の利用者情報を入力してください。", "利用者認証", LeftX, TopY, "UserEmpty", "") = False Then

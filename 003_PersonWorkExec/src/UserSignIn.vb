@@ -107,4 +107,57 @@ Module UserSignIn
         Return True
     End Function
 
+
+    ''' <summary>
+    ''' 認証画面の位置（LeftX, TopY）：右クリックメニューの位置から、幅 width・高さ height の認証画面が画面からはみ出さないようにする
+    ''' </summary>
+    Friend Sub SignInPosition(ByVal form As Form, ByVal menu As ContextMenuStrip, ByVal width As Double, ByVal height As Double, ByRef LeftX As Integer, ByRef TopY As Integer)
+        Dim MitotalWidth As Single = 0
+        Dim vMonitor As String = "L"
+        Dim vMonitortCount As Single = 0
+        Dim Screen_ As System.Windows.Forms.Screen
+        For Each Screen_ In System.Windows.Forms.Screen.AllScreens
+            MitotalWidth += Screen_.Bounds.Width
+            ' A screen at negative X lies left of the primary one. With a single screen, vMonitor
+            ' is cleared below.
+            If Screen_.Bounds.X < 0 Then vMonitor = "R"
+            vMonitortCount += 1
+        Next
+        If vMonitortCount = 1 Then vMonitor = ""
+
+        Dim vScreen As System.Windows.Forms.Screen = System.Windows.Forms.Screen.FromControl(form)
+        LeftX = menu.Left
+
+        Select Case vMonitor
+            Case ""
+                ' M90_yobi21 and M90_yobi20 are the width and height kept free for the
+                ' sign-in dialog. For example, on one 1920-wide screen with the menu at
+                ' 1700 and a width of 400, 2100 > 1920, so LeftX becomes 1520.
+                If (menu.Left + width) > vScreen.Bounds.Width Then
+                    LeftX = vScreen.Bounds.Width - width
+                End If
+
+            Case "L"
+                If LeftX + width > MitotalWidth Then
+                    LeftX = MitotalWidth - width
+                End If
+            Case "R"
+                Select Case form.Left
+                    Case Is < 0
+                        If menu.Left + width > 0 Then
+                            LeftX = width * -1
+                        End If
+                    Case Is >= 0
+                        If menu.Left + width > vScreen.Bounds.Width Then       '幅がプライマリモニター幅を超える場合
+                            LeftX = vScreen.Bounds.Width - width
+                        End If
+                End Select
+        End Select
+        TopY = menu.Top
+        ' The dialog moves up when its bottom would pass the screen height.
+        If vScreen.Bounds.Height <= (TopY + menu.Height - form.Top) + height Then
+            TopY = (menu.Top + menu.Height) - height
+        End If
+    End Sub
+
 End Module
