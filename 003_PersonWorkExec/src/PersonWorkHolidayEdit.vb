@@ -735,7 +735,7 @@ Public Class PersonWorkHolidayEdit
         If Clipboard.ContainsText Then
 
             'クリップボードのデータを行に分割
-            Dim arydata As String() = Clipboard.GetText().Split(vbCr)
+            Dim arydata As String() = Clipboard.GetText().Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf).Split(vbCr)
             Dim aryClip(arydata.Length - 1)() As String '行になるデータ
 
 

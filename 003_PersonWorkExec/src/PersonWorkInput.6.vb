@@ -70,7 +70,7 @@ Partial Public Class PersonWorkInput
         ' Clipboard content that is not text is ignored without a message.
         If Not Clipboard.ContainsText Then Exit Sub
 
-        Dim clipText As String = Clipboard.GetText
+        Dim clipText As String = Clipboard.GetText.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
         ' Spreadsheet text ends each row with CR LF. Splitting on CR alone leaves an LF at the
         ' start of every following row, which is stripped per cell below. The trailing line break
         ' also yields a last row that holds only an LF.

@@ -68,7 +68,7 @@ Partial Public Class PersonWorkInput
 
         ' With no text on the clipboard nothing happens and no message is shown.
         If Clipboard.ContainsText Then
-            Dim ClpText As String = Clipboard.GetText()
+            Dim ClpText As String = Clipboard.GetText().Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
             ' Splitting on CR alone leaves every later line starting with LF, which the loops
             ' strip from the first field.
             Dim ClpLines() As String = ClpText.Split(CChar(vbCr))
@@ -423,7 +423,7 @@ Partial Public Class PersonWorkInput
         End If
 
         If Clipboard.ContainsText Then
-            Dim ClpText As String = Clipboard.GetText()
+            Dim ClpText As String = Clipboard.GetText().Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
             Dim ClpLines() As String = ClpText.Split(CChar(vbCr))
             Dim ClpData(ClpLines.Length - 1)() As String
             For i As Integer = 0 To ClpLines.Length - 1

@@ -37,7 +37,7 @@ Partial Public Class PersonWorkInput
         If Clipboard.ContainsText() = True Then
             ' Splitting on CR alone leaves the LF of each CRLF at the start of the next line. The
             ' StartsWith(vbLf) checks below remove it.
-            Dim sTextLines() As String = Clipboard.GetText().Split(Chr(13))
+            Dim sTextLines() As String = Clipboard.GetText().Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf).Split(Chr(13))
 
             Dim TextLines(sTextLines.Length - 1)() As String
 

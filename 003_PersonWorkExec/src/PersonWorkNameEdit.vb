@@ -1027,7 +1027,7 @@ Public Class PersonWorkNameEdit
         If Clipboard.ContainsText Then
             ' Clipboard text is split on CR only, so the LF of each CRLF stays at the start of the
             ' next piece. Example: "a<TAB>b<CR><LF>c<CR><LF>" gives "a<TAB>b", "<LF>c" and "<LF>".
-            Dim rows() As String = Clipboard.GetText().Split(vbCr)
+            Dim rows() As String = Clipboard.GetText().Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf).Split(vbCr)
             Dim cells()() As String
             ReDim cells(rows.Length - 1)
             For ix As Integer = 0 To rows.Length - 1

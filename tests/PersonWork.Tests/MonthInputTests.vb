@@ -80,8 +80,9 @@ Public Class MonthInputTests
         Using place As New TestPlace, replies As New Replies
             Dim input As PersonWorkInput = OpenInput()
             Try
-                ' Plain: the block lands cell by cell from 5 December 日直 slot 1 (short names are found too).
-                Paste(input, 4, 4, "貼り付け", "夏川" & vbTab & "春山" & vbCrLf & "秋野" & vbTab & "夏川" & vbCrLf)
+                ' Plain: the block lands cell by cell from 5 December 日直 slot 1 (short names are found too);
+                ' its lines end in LF alone, as Mono's own コピー gives them.
+                Paste(input, 4, 4, "貼り付け", "夏川" & vbTab & "春山" & vbLf & "秋野" & vbTab & "夏川")
                 ' コピー puts the chosen cell on the clipboard (Mono ignores the Ctrl+C it sent).
                 input.GridMain.CurrentCell = input.GridMain(4, 4)
                 RunMenu(input, "MenuMain", "コピー")
