@@ -1,6 +1,6 @@
 ''' <summary>
 ''' With an empty optMode the user chooses output with or without a folder; otherwise one of two
-''' duty-log layouts.
+''' outputs (hard copy or content), the buttons showing the texts passed.
 ''' </summary>
 Public Class MessageDialog
     '選択肢をユーザーフォームで
@@ -56,6 +56,8 @@ Public Class MessageDialog
         Else
             Panel1.Visible = False
             Panel2.Visible = True
+            BtnFunc3.Text = R_BtnText1
+            BtnFunc4.Text = R_BtnText2
 
         End If
 

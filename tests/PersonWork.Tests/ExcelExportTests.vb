@@ -157,6 +157,7 @@ Public Class ExcelExportTests
             Try
                 search.Show()
                 search.BtnExcel.PerformClick()
+                Assert.Equal("日誌検索画面のハードコピーを出力する|日誌検索画面の内容を出力する", replies.Offered.First())
 
                 Using wb As New XLWorkbook(ShownCopy("日誌検索"))
                     Dim ws = wb.Worksheets.Single()      ' the list sheet is deleted

@@ -111,7 +111,8 @@ Friend Module TestUtil
     ''' A message box is recorded in Messages and answered with button ButtonFor(text) (0 = OK / はい,
     ''' 1 = Cancel / いいえ). An InputDialog (sign-in, admin password) takes the next {user, password} of
     ''' SignIns, or is cancelled when none is left. The Excel output choice (MessageDialog) takes the next of
-    ''' Choices (1 first button, 2 second, 0 closes it unanswered; 2 when none is left). Mono's save dialog
+    ''' Choices (1 first button, 2 second, 0 closes it unanswered; 2 when none is left), its two button texts
+    ''' recorded in Offered ("first|second"). Mono's save dialog
     ''' takes SaveAs, or is cancelled. Any other modal form goes to Handlers(its type name).
     ''' </summary>
     Friend Class Replies
@@ -121,6 +122,7 @@ Friend Module TestUtil
         Public ButtonFor As Func(Of String, Integer) = Function(text) 0
         Public ReadOnly SignIns As New Queue(Of String())
         Public ReadOnly Choices As Queue(Of Integer)
+        Public ReadOnly Offered As New List(Of String)
         Public SaveAs As String = Nothing
         Public ReadOnly Handlers As New Dictionary(Of String, Action(Of Form))
         Private ReadOnly _timer As New Timer With {.Interval = 100}
@@ -158,6 +160,7 @@ Friend Module TestUtil
                     Dim d As DevClassLib.MessageDialog = DirectCast(f, DevClassLib.MessageDialog)
                     Dim choice As Integer = If(Choices.Count > 0, Choices.Dequeue(), 2)
                     Dim btn As Button = If(d.Panel2.Visible, If(choice = 1, d.BtnFunc3, d.BtnFunc4), If(choice = 1, d.BtnFunc1, d.BtnFunc2))
+                    Offered.Add(If(d.Panel2.Visible, d.BtnFunc3.Text & "|" & d.BtnFunc4.Text, d.BtnFunc1.Text & "|" & d.BtnFunc2.Text))
                     If choice = 0 Then act = AddressOf d.Close Else act = AddressOf btn.PerformClick
                 ElseIf name = "DialogForm" Then
                     Dim owner As Object = f.GetType().GetField("owner", AnyMember).GetValue(f)
