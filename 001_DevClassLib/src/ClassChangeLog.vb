@@ -100,6 +100,7 @@ Public Class ClassChangeLog
         Catch ex As Exception
             MessageBox.Show("ChangeLogを取得できませんでした。マスタ設定を確認してください。" & vbCrLf & ex.Message,
                             System.Reflection.MethodBase.GetCurrentMethod().Name, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            ChangeLog_Count = 0
             GoTo Disconnect_Exit
         End Try
 
@@ -159,6 +160,7 @@ Public Class ClassChangeLog
 
             Catch ex As Exception
 
+                ChangeLogGetRows = "NG"
                 ChangeLog_Count = 0
                 RecSetCLog.Close()
                 GoTo Disconnect_Exit
@@ -219,7 +221,12 @@ Disconnect_Exit:
         SqlCmd &= " WHERE recordkey = " & SqlKey(recordKey)
 
         ' Queryを実行してRecordSetを取り込む（更新可能属性）
-        recSet.Open(SqlCmd, Cnn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
+        Try
+            recSet.Open(SqlCmd, Cnn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
+        Catch
+            Call Db.DB_Disconnect(Cnn)
+            Throw
+        End Try
 
         ' When the record is found, the connection is left open so recSet stays updatable.
         ' ChangeLogUpdate on this same instance closes it.
@@ -258,11 +265,13 @@ Disconnect_Exit:
         recSet.Fields("addid").Value = updateRecord.AddId
         recSet.Fields("addterminal").Value = updateRecord.AddTerminal
 
-        recSet.Update()
-
-        ' This closes the connection opened by ChangeLogUpdate_Open, so the two calls must be
-        ' paired on one instance.
-        Call Db.DB_Disconnect(Cnn)
+        Try
+            recSet.Update()
+        Finally
+            ' This closes the connection opened by ChangeLogUpdate_Open, so the two calls must be
+            ' paired on one instance.
+            Call Db.DB_Disconnect(Cnn)
+        End Try
     End Sub
 
     ''' <summary>
@@ -298,9 +307,11 @@ Disconnect_Exit:
         SqlCmd &= "','" & SqlText(targetRec.AddTerminal)
         SqlCmd &= "')"
 
-        Cnn.Execute(SqlCmd)
-
-        Call Db.DB_Disconnect(Cnn)
+        Try
+            Cnn.Execute(SqlCmd)
+        Finally
+            Call Db.DB_Disconnect(Cnn)
+        End Try
 
     End Sub
 
