@@ -180,7 +180,7 @@ Partial Public Class ClassExcel
         CellRow = DataGridView.Rows.Count + colTitleRows + 1
         CellCol = objSheet.UsedRange.Rows.count
         ' Removes leftover rows below the data, e.g. from row 13 when there are 10 data rows.
-        objSheet.Range((CellRow & ":" & CellCol)).Delete()
+        If CellCol >= CellRow Then objSheet.Range((CellRow & ":" & CellCol)).Delete()
 
         'ADD END 2013/04/18 ****************************
 
@@ -188,7 +188,7 @@ Partial Public Class ClassExcel
         'First Col     2015/06/18
         CellRow = Col + 2
         CellCol = objSheet.UsedRange.Columns.count
-        objSheet.Range(objSheet.Cells(1, CellRow), objSheet.Cells(1, CellCol)).EntireColumn.Delete()
+        If CellCol >= CellRow Then objSheet.Range(objSheet.Cells(1, CellRow), objSheet.Cells(1, CellCol)).EntireColumn.Delete()
 
         objSheet.Cells.Font.Name = FontName
         objSheet.Cells.Font.Size = FontSize
