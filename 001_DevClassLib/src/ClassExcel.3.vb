@@ -424,7 +424,7 @@ Partial Public Class ClassExcel
                                         If wColPos > Col_Cnt Then
                                             wColPos = 1
                                             cnt = cnt + 1
-                                            If cnt > (Page * 頁行) Then
+                                            If wRow_org + cnt > (Page * 頁行) Then
                                                 UsageGuidePrint_NewPage(Page)
                                                 cnt = 0
                                                 wRow_org = Stline
@@ -443,7 +443,7 @@ Partial Public Class ClassExcel
                                     cnt = cnt + 2
                                 End If
 
-                                If cnt > (Page * 頁行) Then
+                                If wRow_org + cnt > (Page * 頁行) Then
                                     UsageGuidePrint_NewPage(Page)
                                     cnt = 0
                                     wRow_org = Stline
@@ -468,7 +468,7 @@ Partial Public Class ClassExcel
                                                 wRow += 1
                                                 If wRow > (Page * 頁行) Then
                                                     UsageGuidePrint_NewPage(Page)
-                                                    wRow = 1
+                                                    wRow = Stline
                                                     wRow_org = Stline
                                                     cnt = 0
                                                     wColPos = 1
@@ -492,9 +492,9 @@ Partial Public Class ClassExcel
                                         wColPos = wColPos + 1
                                         If wColPos > Col_Cnt Then
                                             wColPos = 1
-                                            cnt = wR_Idx_Out
+                                            cnt = wR_Idx_Out - wRow_org + 1
                                             wR_Idx_Out = 0
-                                            If cnt > (Page * 頁行) Then
+                                            If wRow_org + cnt > (Page * 頁行) Then
                                                 UsageGuidePrint_NewPage(Page)
                                                 cnt = 0
                                                 wRow_org = Stline
