@@ -164,6 +164,8 @@ Partial Public Class ClassExcel
         Dim da As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter
         Dim dt As DataTable = New DataTable
 
+        Ret = "OK"
+
         Try
             ' Removing "]" keeps the name from closing the bracketed table name in the query.
             P_sheetNm = Replace(P_sheetNm, "]", "")
@@ -196,7 +198,7 @@ Partial Public Class ClassExcel
             da.SelectCommand = cmd
             da.Fill(dt)
         Catch ex As Exception
-            ' On success Ret is left unchanged, so the caller must set it first. On failure the
+            ' On success Ret stays "OK". On failure the
             ' table is still returned, possibly partly filled.
             Ret = "ERR"
         Finally
