@@ -44,7 +44,7 @@ Partial Public Class ClassExcel
         StartRow = 1 'Excelタイトル行
         Target = ""
 
-        If DataGridViewT(0).Rows.Count = 0 Then Exit Sub
+        If DataGridViewT(0).Rows.Count = 0 Then ProgressFm.Close() : ProgressFm.Dispose() : Exit Sub
 
         Target = TargetDate & "　" & "日当直表"
         objSheet.Cells(StartRow, 1).Value = Target
@@ -289,14 +289,14 @@ Partial Public Class ClassExcel
         SrcFinishRow = DataGridViewT(0).Rows.Count * 3 + LineRow * 3 + 4
         SrcFinishCol = objSheet.UsedRange.Rows.Count
 
-        objSheet.Range(SrcFinishRow & ":" & SrcFinishCol).Delete()
+        If SrcFinishCol >= SrcFinishRow Then objSheet.Range(SrcFinishRow & ":" & SrcFinishCol).Delete()
 
         ' Columns past kCol are removed, including the spare column the array range wrote.
         SrcFinishRow = kCol + 1
         SrcFinishCol = objSheet.UsedRange.Columns.Count
 
         '右端の余分な列を削除
-        objSheet.Range(objSheet.Cells(1, SrcFinishRow), objSheet.Cells(1, SrcFinishCol)).EntireColumn.Delete()
+        If SrcFinishCol >= SrcFinishRow Then objSheet.Range(objSheet.Cells(1, SrcFinishRow), objSheet.Cells(1, SrcFinishCol)).EntireColumn.Delete()
 
         'ページ設定。ズームは縮小しない場合false
         With objSheet.PageSetup
