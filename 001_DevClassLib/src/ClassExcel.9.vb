@@ -210,12 +210,17 @@ Partial Public Class ClassExcel
         ' 7 in B gives 10 + 3 = 13. Everything from there to the last used row is deleted.
         FilesCnt = FilesCnt + (OutputActRow + 1)
         SheetCnt = objSheet.UsedRange.Rows.Count
-        Call objSheet.Range(CStr(FilesCnt) & ":" & CStr(SheetCnt)).Delete()
+        If SheetCnt >= FilesCnt Then
+            Call objSheet.Range(CStr(FilesCnt) & ":" & CStr(SheetCnt)).Delete()
+        End If
 
         ' Columns from HColCnt * 2 + 1 onward (C with one header column) are deleted, keeping A
         ' and B.
         FilesCnt = HColCnt * 2 + 1
-        Call objSheet.Range(objSheet.Cells(1, FilesCnt), objSheet.Cells(1, SheetCnt)).EntireColumn.Delete()
+        SheetCnt = objSheet.UsedRange.Columns.Count
+        If SheetCnt >= FilesCnt Then
+            Call objSheet.Range(objSheet.Cells(1, FilesCnt), objSheet.Cells(1, SheetCnt)).EntireColumn.Delete()
+        End If
 
 
         'フォント指定
