@@ -342,7 +342,9 @@ Public Class ClassOutput
                 ' because row 1 always gets the title, so the used range begins at row 1. The
                 ' rows below the data are leftover template rows.
                 Dim endRow As Long = objSheet.UsedRange.Rows.Count
-                objSheet.Range(startRow & ":" & endRow).Delete()
+                If endRow >= startRow Then
+                    objSheet.Range(startRow & ":" & endRow).Delete()
+                End If
 
                 '# 余剰列の削除（必要なければ消してください）
                 startRow = dataGridView.Columns.Count + colStart + 1
@@ -364,7 +366,9 @@ Public Class ClassOutput
                 ' startRow now holds a column number: the first column after the data,
                 ' Columns.Count + colStart + 1. With 4 grid columns and "№" that is column 6
                 ' (F). Everything from there to the used width is deleted.
-                objSheet.Range(objSheet.Cells(1, startRow), objSheet.Cells(1, endRow)).EntireColumn.Delete()
+                If endRow >= startRow Then
+                    objSheet.Range(objSheet.Cells(1, startRow), objSheet.Cells(1, endRow)).EntireColumn.Delete()
+                End If
 
                 ' An exact mode match only. The second "|" field counts columns to delete
                 ' starting at B, so "2|3" removes B:D. Trailing columns go first, so this
@@ -720,7 +724,9 @@ Public Class ClassOutput
                 ' 余剰行の削除（必要なければ消してください）
                 Dim startRow As Long = dataGridView.Rows.Count + titleRow + 1
                 Dim endRow As Long = objSheet.UsedRange.Rows.Count
-                objSheet.Range(startRow & ":" & endRow).Delete()
+                If endRow >= startRow Then
+                    objSheet.Range(startRow & ":" & endRow).Delete()
+                End If
 
                 '# 余剰列の削除（必要なければ消してください）
                 startRow = dataGridView.Columns.Count + colStart + 1
@@ -735,7 +741,9 @@ Public Class ClassOutput
 
                 endRow = objSheet.UsedRange.Columns.Count
 
-                objSheet.Range(objSheet.Cells(1, startRow), objSheet.Cells(1, endRow)).EntireColumn.Delete()
+                If endRow >= startRow Then
+                    objSheet.Range(objSheet.Cells(1, startRow), objSheet.Cells(1, endRow)).EntireColumn.Delete()
+                End If
 
                 If R_DisplayOptionMode = "DeleteEndColStartCol" Then
 
@@ -834,6 +842,7 @@ Public Class ClassOutput
                     ' The silent save already wrote the file, so the book closes without
                     ' saving again.
                     objWorkBook.Close(False)
+                    objExcel.Quit()
 
                 Else
                     objSheet = objWorkBook.Sheets(1)
@@ -970,12 +979,11 @@ Public Class ClassOutput
 
             ' --- データ行を書き込み ---
             For Each row As DataGridViewRow In dataGridView.Rows
-                ' CStr turns Nothing into "" but throws on DBNull, which ends in "ERR". A
-                ' visible new-row placeholder in the grid is written as a line of empty
-                ' fields.
+                ' Nothing and DBNull are both written as empty fields. A visible new-row
+                ' placeholder in the grid is written as a line of empty fields.
                 Dim cells As String() = row.Cells.
                                       Cast(Of DataGridViewCell).
-                                      Select(Function(cell) CStr(cell.Value)).
+                                      Select(Function(cell) If(IsDBNull(cell.Value), "", CStr(cell.Value))).
                                       ToArray()
                 stb.AppendLine(String.Join(",", cells))
             Next
