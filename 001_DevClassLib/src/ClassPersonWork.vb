@@ -120,6 +120,7 @@ Public Class ClassPersonWork
                             ex.Message & vbCrLf & SqlCmd,
                             System.Reflection.MethodInfo.GetCurrentMethod.Name,
                             MessageBoxButtons.OK, MessageBoxIcon.Error)
+            PersonWork_Count = 0
             GoTo PEnd
         End Try
 
@@ -174,6 +175,7 @@ Public Class ClassPersonWork
                     PersonWorkGetRows = "OK"
                 End With
             Catch ex As Exception
+                PersonWorkGetRows = "NG"
                 PersonWork_Count = 0
                 RecSetPersonWork.Close()
                 GoTo PEnd
@@ -232,7 +234,12 @@ PEnd:
                  " AND shiftcode = '" & EscapeSql(keyCode.Trim) & "'" &
                  " AND startdate = '" & EscapeSql(keyDate.Trim) & "'" &
                  " AND linkdivision = '" & EscapeSql(keyDiv.Trim) & "'"
-        recSet.Open(SqlCmd, Cnn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
+        Try
+            recSet.Open(SqlCmd, Cnn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
+        Catch
+            objDB.DB_Disconnect(Cnn)
+            Throw
+        End Try
         With recSet
             If .EOF Then
                 PersonWorkUpdate_Open = "NG"
@@ -269,7 +276,12 @@ PEnd:
             .Fields.Item("updateid").Value = updateRecord.M01_updateid
             .Fields.Item("updateterminal").Value = updateRecord.M01_updateterminal
 
-            .Update()
+            Try
+                .Update()
+            Catch
+                objDB.DB_Disconnect(Cnn)
+                Throw
+            End Try
         End With
         objDB.DB_Disconnect(Cnn)
         objDB = Nothing
@@ -327,7 +339,12 @@ PEnd:
         SqlCmd = SqlCmd & "','" & EscapeSql(targetRec.M01_updateid)
         SqlCmd = SqlCmd & "','" & EscapeSql(targetRec.M01_updateterminal)
         SqlCmd = SqlCmd & "')"
-        Cnn.Execute(SqlCmd)
+        Try
+            Cnn.Execute(SqlCmd)
+        Catch
+            objDB.DB_Disconnect(Cnn)
+            Throw
+        End Try
         objDB.DB_Disconnect(Cnn)
         objDB = Nothing
     End Sub
@@ -366,8 +383,8 @@ PEnd:
         'この処理をここに入れておき、メニュー名もitem*とすれば、後の汎用化で他の処理もコピペできる
         If fieldName.ToLower.StartsWith("yobi") Then
             Dim number As String = fieldName.Substring(4)
-            If IsNumeric(number) AndAlso CInt(number) >= 0 AndAlso CInt(number) < recData.M01_Yobi.Length Then
-                Item = CInt(number)
+            If IsNumeric(number) AndAlso CInt(number) >= 1 AndAlso CInt(number) <= recData.M01_Yobi.Length Then
+                Item = CInt(number) - 1
                 fieldName = "yobi"
             End If
         End If
@@ -384,7 +401,7 @@ PEnd:
                 returnField = recData.M01_linkdivision.Trim
             Case "namedivision"
                 returnField = recData.M01_namedivision.Trim
-            Case "enddate "
+            Case "enddate"
                 returnField = recData.M01_enddate.Trim
             Case "comment"
                 returnField = recData.M01_comment.Trim
@@ -414,8 +431,8 @@ PEnd:
         'この処理をここに入れておき、メニュー名もitem*とすれば、後の汎用化で他の処理もコピペできる
         If fieldName.ToLower.StartsWith("yobi") Then
             Dim number As String = fieldName.Substring(4)
-            If IsNumeric(number) AndAlso CInt(number) >= 0 AndAlso CInt(number) < recData.M01_Yobi.Length Then
-                item = CInt(number)
+            If IsNumeric(number) AndAlso CInt(number) >= 1 AndAlso CInt(number) <= recData.M01_Yobi.Length Then
+                item = CInt(number) - 1
                 fieldName = "yobi"
             End If
         End If
@@ -432,7 +449,7 @@ PEnd:
                 recData.M01_linkdivision = fieldData
             Case "namedivision"
                 recData.M01_namedivision = fieldData
-            Case "enddate "
+            Case "enddate"
                 recData.M01_enddate = fieldData
             Case "number"
                 recData.M01_number = CInt(Val(fieldData))
