@@ -94,7 +94,7 @@ Public Class ClassPwJournal
         Dim i As Integer
 
         FieldNames = Nothing
-        ReDim FieldNames(94)
+        ReDim FieldNames(25)
 
         FieldNames(0) = "JnlRecordKey"
         FieldNames(1) = "JnlDiv"
@@ -267,6 +267,7 @@ Public Class ClassPwJournal
                 '転送完了
                 errCode = "OK"
             Catch ex As Exception
+                errCode = "NG"
                 Journal_Count = 0
                 RecSetJnl.Close()
                 GoTo DB_DisConnect
@@ -416,7 +417,12 @@ DB_DisConnect:
         Dim strSql = "SELECT * FROM M20_PwJournal WHERE JnlRecordKey = '" & EscapeSql(recordKey.Trim) & "'"
 
         'RecordSetを開く
-        recSet.Open(strSql, Cnn, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
+        Try
+            recSet.Open(strSql, Cnn, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
+        Catch
+            Call cDB.DB_Disconnect(Cnn)
+            Throw
+        End Try
 
         ' With no matching row the connection is closed here and "NG" is returned.
         If recSet.EOF = True Then
@@ -472,11 +478,13 @@ DB_DisConnect:
         recSet.Fields("AddTerminal").Value = updateRecord.M20_AddTerminal
 
         'レコードの更新
-        recSet.Update()
-
-        ' Closes the connection that JournalUpdate_Open left open.
-        Call cDB.DB_Disconnect(Cnn)
-        cDB = Nothing
+        Try
+            recSet.Update()
+        Finally
+            ' Closes the connection that JournalUpdate_Open left open.
+            Call cDB.DB_Disconnect(Cnn)
+            cDB = Nothing
+        End Try
     End Sub
 #End Region
 
@@ -872,6 +880,7 @@ DB_DisConnect:
                     GetNewRecordKey = (CLng(Val(nowRecordKey)) + 1).ToString.PadLeft(padCols, "0"c)
                 End If
             End If
+            RecSetJnl.Close()
         Catch ex As Exception
             '異常時は何もしない
         Finally
