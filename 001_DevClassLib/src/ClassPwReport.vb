@@ -84,7 +84,7 @@ Public Class ClassPwReport
         Erase FieldNames
         ' The index of each name here must match the RowsArray index read for the same member in
         ' ReportGetRows.
-        ReDim FieldNames(27)
+        ReDim FieldNames(28)
         FieldNames(0) = "delflg"
         FieldNames(1) = "shiftcode"
         FieldNames(2) = "shiftname"
@@ -102,12 +102,12 @@ Public Class ClassPwReport
         For i2 = 0 To Yobi_Cnt - 1
             FieldNames(13 + i2) = "yobi" & (1 + i2)
         Next i2
-        FieldNames(22) = "adddate"
-        FieldNames(23) = "addid"
-        FieldNames(24) = "addterminal"
-        FieldNames(25) = "updatedate"
-        FieldNames(26) = "updateid"
-        FieldNames(27) = "updateterminal"
+        FieldNames(23) = "adddate"
+        FieldNames(24) = "addid"
+        FieldNames(25) = "addterminal"
+        FieldNames(26) = "updatedate"
+        FieldNames(27) = "updateid"
+        FieldNames(28) = "updateterminal"
     End Sub
     '------------------------------------------------------------------------------------
     '
@@ -230,6 +230,7 @@ Public Class ClassPwReport
                                    System.Reflection.MethodBase.GetCurrentMethod.Name,
                                    MessageBoxButtons.OK,
                                    MessageBoxIcon.Error)
+            Record_Count = 0
             GoTo PhoneGetRows_ErrEnd
         End Try
 
@@ -285,16 +286,17 @@ Public Class ClassPwReport
                     For k = 0 To Yobi_Cnt - 1
                         .M02_Yobi(1 + k) = Type_Null(RowsArray(13 + k, i))
                     Next k
-                    .M02_AddDate = Type_Null(RowsArray(22, i))
-                    .M02_AddId = Type_Null(RowsArray(23, i))
-                    .M02_AddTerminal = Type_Null(RowsArray(24, i))
-                    .M02_UpdateDate = Type_Null(RowsArray(25, i))
-                    .M02_UpdateId = Type_Null(RowsArray(26, i))
-                    .M02_UpdateTerminal = Type_Null(RowsArray(27, i))
+                    .M02_AddDate = Type_Null(RowsArray(23, i))
+                    .M02_AddId = Type_Null(RowsArray(24, i))
+                    .M02_AddTerminal = Type_Null(RowsArray(25, i))
+                    .M02_UpdateDate = Type_Null(RowsArray(26, i))
+                    .M02_UpdateId = Type_Null(RowsArray(27, i))
+                    .M02_UpdateTerminal = Type_Null(RowsArray(28, i))
                     ' "OK" is set once at least one row has been converted.
                     result_Sw = "OK"
                 End With
             Catch ex As Exception
+                result_Sw = "NG"
                 Record_Count = 0
                 RecSetReport.Close()
                 GoTo PhoneGetRows_ErrEnd
@@ -564,7 +566,7 @@ PhoneGetRows_ErrEnd:
             Case "dayreport"
                 GetFieldData = recData.M02_DayReport.Trim
             Case "yobi"
-                GetFieldData = recData.M02_Yobi(field_index).Trim
+                GetFieldData = Trim(recData.M02_Yobi(field_index))
             Case "adddate"
                 GetFieldData = recData.M02_AddDate.Trim
             Case "addid"
