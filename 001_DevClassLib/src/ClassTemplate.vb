@@ -100,7 +100,12 @@ Public Class ClassTemplate
         lstrSQL = lstrSQL & " Where configname >= '" & SqlText(KeyD_Template.M91_configname) & "'"
         lstrSQL = lstrSQL & " Order by  line"
 
-        lobjConfig.Open(lstrSQL, cnn, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
+        Try
+            lobjConfig.Open(lstrSQL, cnn, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
+        Catch
+            Call clsDB.DB_Disconnect(cnn) '切断
+            Throw
+        End Try
         If lobjConfig.EOF Then
             ConfigChek = "NG"
         Else
@@ -211,9 +216,10 @@ Public Class ClassTemplate
 
         Try
             ' On failure the code jumps to EndProc rather than returning, so the connection is
-            ' still closed. Template_Cnt is not reset on this path.
+            ' still closed. Template_Cnt is set to -1 on this path.
             lobjConfig.Open(lstrSQL, cnn, ADODB.CursorTypeEnum.adOpenUnspecified, ADODB.LockTypeEnum.adLockUnspecified)
         Catch ex As Exception
+            Template_Cnt = -1
             MsgBox("設定マスタが参照できません。" & vbCrLf &
                    "設定マスタを確認して下さい。")
             GoTo EndProc        'return は使わない
@@ -268,6 +274,7 @@ Public Class ClassTemplate
                     TemplateSelect = .M91_value
                 End With
             Catch ex As Exception
+                TemplateSelect = "NG"
                 Template_Cnt = -1
 
                 lobjConfig.Close()
@@ -322,7 +329,12 @@ EndProc:
         lstrSQL &= "        DISTINCT configname as cname  "
         lstrSQL &= " from   M91_Template "
         lstrSQL &= " Order by  configname  "
-        lobjConfig.Open(lstrSQL, cnn, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
+        Try
+            lobjConfig.Open(lstrSQL, cnn, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
+        Catch
+            Call clsDB.DB_Disconnect(cnn) '切断
+            Throw
+        End Try
 
         w_cnt = 0
 
@@ -373,9 +385,11 @@ EndProc:
         lstrSQL = lstrSQL & ",'" & SqlText(Data_Template.M91_updateid) & "'"
         lstrSQL = lstrSQL & ",'" & SqlText(Data_Template.M91_updateterminal) & "'"
         lstrSQL = lstrSQL & " )"
-        lobjConfig.Open(lstrSQL, cnn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
-
-        Call clsDB.DB_Disconnect(cnn) '切断
+        Try
+            lobjConfig.Open(lstrSQL, cnn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
+        Finally
+            Call clsDB.DB_Disconnect(cnn) '切断
+        End Try
         clsDB = Nothing
     End Sub
     ''' <summary>
@@ -389,7 +403,12 @@ EndProc:
 
         lstrSQL = "select * from M91_Template"
         lstrSQL = lstrSQL & " Where line = " & Wk_Line
-        lobjConfig.Open(lstrSQL, cnn, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
+        Try
+            lobjConfig.Open(lstrSQL, cnn, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
+        Catch
+            Call clsDB.DB_Disconnect(cnn) '切断
+            Throw
+        End Try
 
         If lobjConfig.EOF Then
             TemplateUpdate_Open = "NG"
@@ -423,11 +442,13 @@ EndProc:
         lobjConfig.Fields("updateid").Value = Data_Template.M91_updateid
         lobjConfig.Fields("updateterminal").Value = Data_Template.M91_updateterminal
 
-        lobjConfig.Update()
-
-        ' This closes the connection opened by TemplateUpdate_Open. Calling this method without
-        ' that call first leaves no open recordset to update.
-        Call clsDB.DB_Disconnect(cnn) '切断
+        Try
+            lobjConfig.Update()
+        Finally
+            ' This closes the connection opened by TemplateUpdate_Open. Calling this method without
+            ' that call first leaves no open recordset to update.
+            Call clsDB.DB_Disconnect(cnn) '切断
+        End Try
         clsDB = Nothing
 
     End Sub
