@@ -15,6 +15,7 @@ Public Class FontSelector
     Private R_OptData As String = ""
     Private R_Left As Integer = -1
     Private R_Top As Integer = -1
+    Private M_SampleFont As System.Drawing.Font = Nothing
 
     Public Sub New(Optional title As String = "", Optional defaultFont As String = "", Optional sampleText As String = "", Optional xPos As Integer = -1, Optional yPos As Integer = -1, Optional optMode As String = "", Optional optData As String = "")
 
@@ -105,7 +106,10 @@ Public Class FontSelector
             End If
             ' Size comes from the hidden NumericUpDown1 (1 to 99, default 14). If creation fails,
             ' the previous font stays.
-            LblSample.Font = New System.Drawing.Font(fntName, Convert.ToSingle(NumericUpDown1.Value))
+            Dim oldFont As System.Drawing.Font = M_SampleFont
+            M_SampleFont = New System.Drawing.Font(fntName, Convert.ToSingle(NumericUpDown1.Value))
+            LblSample.Font = M_SampleFont
+            If oldFont IsNot Nothing Then oldFont.Dispose()
         Catch ex As Exception
         End Try
     End Sub
