@@ -43,8 +43,8 @@ Public Class MessageDialog
     End Sub
     Private Sub Me_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '以下は表示前に動く
-        Me.Left = CInt(Sagyou_width / 2 - Me.Width / 2)
-        Me.Top = CInt(Sagyou_heigth / 2 - Me.Height / 2)
+        Me.Left = If(R_Left = -1, CInt(Sagyou_width / 2 - Me.Width / 2), R_Left)
+        Me.Top = If(R_Top = -1, CInt(Sagyou_heigth / 2 - Me.Height / 2), R_Top)
 
         LblMsg.Text = R_Prompt
 
