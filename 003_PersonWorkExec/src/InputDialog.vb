@@ -30,6 +30,9 @@ Public Class InputDialog
         Me.R_DefaultResponse = defaultResponse
         Me.R_Left = xPos
         Me.R_Top = yPos
+        If xPos = -1 AndAlso yPos = -1 Then
+            Me.StartPosition = FormStartPosition.CenterParent
+        End If
 
         Me.R_OptMode = optMode
         Me.R_OptData = optData
@@ -190,8 +193,8 @@ Public Class InputDialog
     End Sub
 
     Private Sub LblText_DoubleClick(sender As Object, e As EventArgs) Handles LblText.DoubleClick
-        Me.ResponseText = "PASSWORD_PLACEHOLDER"
-        Me.ResponseUser = "sample_user"
+        Me.ResponseText = Me.TxtInput.Text
+        Me.ResponseUser = Me.TxtUser.Text
         Me.Result = "OK"
         Me.UI_Info = "PicEye|" & If(Me.PicEyeOn.Visible, "On", "Off")
         Me.Close()
