@@ -895,10 +895,11 @@ Public Class InputPhoneDialog
     End Sub
 
     Public Shared Function CreateImage(ByVal filename As String) As Image
-        Dim fs As System.IO.FileStream = New System.IO.FileStream(filename, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-        Dim img As Image = Image.FromStream(fs)
-        fs.Close()
-        Return img
+        Using fs As System.IO.FileStream = New System.IO.FileStream(filename, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            Using img As Image = Image.FromStream(fs)
+                Return New Bitmap(img)
+            End Using
+        End Using
     End Function
 
     Private Sub BtnOk_Click(sender As Object, e As EventArgs) Handles BtnOk.Click
@@ -1657,7 +1658,7 @@ Public Class InputPhoneDialog
         'userに対して部門を選択
         Load_DepartFilter(userId)
         ' A blank first slot means nothing was saved, and the grid stays unfiltered.
-        If UserDepartList(1) = "" Then Exit Sub
+        If DepartColIndex < 0 OrElse UserDepartList(1) = "" Then Exit Sub
 
         Dim iItem As Integer
         Dim iUserDept As Integer
@@ -1711,9 +1712,9 @@ Public Class InputPhoneDialog
 
 
         Catch ex As Exception
-            ' A failed lookup counts as "no record", so Save_DepartFilter then takes the INSERT
-            ' path.
-            wRowCount = 0
+            ' A failed lookup counts as a found record, so Save_DepartFilter inserts no second row
+            ' for the user.
+            wRowCount = 1
 
         Finally
             w_ClassDB.DB_Disconnect(Cnn)
