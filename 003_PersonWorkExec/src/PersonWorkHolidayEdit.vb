@@ -936,6 +936,7 @@ Public Class PersonWorkHolidayEdit
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
         strAdd = ""
+        Dim saveOk As Boolean = True
         Try
             For r As Integer = saveRowIdx1 To saveRowIdx2
                 With PersonHoliday(r)
@@ -1009,6 +1010,7 @@ Public Class PersonWorkHolidayEdit
                                     "レコード追加",
                                     MessageBoxButtons.OK,
                                     MessageBoxIcon.Error)
+                    saveOk = False
                 Finally
                     cName = Nothing
                 End Try
@@ -1049,6 +1051,7 @@ Public Class PersonWorkHolidayEdit
                                     "レコード更新",
                                     MessageBoxButtons.OK,
                                     MessageBoxIcon.Error)
+                saveOk = False
             Finally
                 cDb.DB_Disconnect(Cnn)  'DB解放
                 cDb = Nothing
@@ -1061,7 +1064,7 @@ Public Class PersonWorkHolidayEdit
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 
-        Return True
+        Return saveOk
     End Function
     Private Function GetNameLineNumber() As Long
         Dim baseIndex As Long = 70010
@@ -1230,14 +1233,14 @@ Public Class PersonWorkHolidayEdit
     End Sub
     Public Shared Function CreateImage(ByVal filename As String) As Image
         ' ファイルを開く。 
-        Dim fs As System.IO.FileStream = New System.IO.FileStream(filename,
+        Using fs As System.IO.FileStream = New System.IO.FileStream(filename,
 System.IO.FileMode.Open, System.IO.FileAccess.Read)
-        ' Imageオブジェクトを作成する
-        Dim img As Image = Image.FromStream(fs)
-        ' ファイルを閉じる。 
-        fs.Close()
-        '戻り値を返す。 
-        Return img
+            ' Imageオブジェクトを作成する
+            Using srcImg As Image = Image.FromStream(fs)
+                '戻り値を返す。 
+                Return New Bitmap(srcImg)
+            End Using
+        End Using
     End Function
     Private Function GetSplitData(targetIndex As Integer,
                                   srcString As String,
