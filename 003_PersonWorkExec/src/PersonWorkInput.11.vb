@@ -636,7 +636,9 @@ Partial Public Class PersonWorkInput
 
             ' Nothing is sent when no slot was written.
             If logActuramt > 0 Then
-                LogSpool("Write")
+                If Not LogSpool("Write") Then
+                    MessageBox.Show("ログの書き込みに失敗しました。", caption, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                End If
             End If
 
             Cursor.Current = Cursors.Default
@@ -703,7 +705,7 @@ Partial Public Class PersonWorkInput
 
         Dim bmpSize As SizeF						'Bitmapサイズ
         ' The 1x1 bitmap only supplies a Graphics for measuring the text.
-        Using g As Graphics = Graphics.FromImage(New Bitmap(1, 1))
+        Using measureBmp As New Bitmap(1, 1), g As Graphics = Graphics.FromImage(measureBmp)
             bmpSize = g.MeasureString(srcText, fnt)
         End Using
 
@@ -725,6 +727,7 @@ Partial Public Class PersonWorkInput
                 targetImage = bmp.Clone()
             End Using
 
+            fnt.Dispose()
             Return targetImage
 
         End Using
@@ -756,6 +759,7 @@ Partial Public Class PersonWorkInput
 
                 Try
                     sss.JournalInsert_Multi(LogRecTbl)
+                    IsComp = True
 
                 Catch ex As Exception
                     IsComp = False
