@@ -312,9 +312,13 @@ Partial Public Class PersonWorkInput
             System.IO.FileAccess.Read _
         )
         ' fromStreamメソッドを用いた方法
-        Dim img As Image = Image.FromStream(fs)
-        fs.Close()
-        Return img
+        Try
+            Using img As Image = Image.FromStream(fs)
+                Return New Bitmap(img)
+            End Using
+        Finally
+            fs.Close()
+        End Try
     End Function
 
     Private Sub GridMain_ReDisp()
