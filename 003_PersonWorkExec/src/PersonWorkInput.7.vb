@@ -306,7 +306,7 @@ Partial Public Class PersonWorkInput
                                             LinkDiv = "2"
                                         End If
 
-                                        Call LogSpool("U", "Paste|Cal", LinkDiv, DateSerial(TargetDate.Year, TargetDate.Month, WeekDiff), "1", TantouCode, TantouName, TelNo, OldCode, OldName, OldTel)
+                                        Call LogSpool("U", "Paste|Cal", LinkDiv, DateSerial(TargetDate.Year, TargetDate.Month, WeekDiff), CStr(1 + ColName), TantouCode, TantouName, TelNo, OldCode, OldName, OldTel)
                                         UpdCount += 1
                                     End With
 
@@ -318,7 +318,7 @@ Partial Public Class PersonWorkInput
                 End If
             Next
 
-            If UpdCount > 0 Then Call LogSpool("Write")
+            If UpdCount > 0 AndAlso Not LogSpool("Write") Then MessageBox.Show("ログの書き込みに失敗しました。", ProcTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
             Cursor.Current = Cursors.Default
 
@@ -650,7 +650,7 @@ Partial Public Class PersonWorkInput
                 Next
             Next
 
-            If Updatecount > 0 Then Call LogSpool("Write")
+            If Updatecount > 0 AndAlso Not LogSpool("Write") Then MessageBox.Show("ログの書き込みに失敗しました。", ProcTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
             Cursor.Current = Cursors.Default
 
