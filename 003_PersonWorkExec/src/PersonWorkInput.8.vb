@@ -359,8 +359,8 @@ Partial Public Class PersonWorkInput
                 Next
 
                 ' Spooled log entries are written only when at least one position was changed.
-                If cn > 0 Then
-                    LogSpool("Write")
+                If cn > 0 AndAlso Not LogSpool("Write") Then
+                    MessageBox.Show("ログの書き込みに失敗しました。", Title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
 
                 Cursor.Current = Cursors.Default
@@ -605,8 +605,8 @@ Partial Public Class PersonWorkInput
                     Next
                 End If
 
-                If n_br > 0 Then
-                    LogSpool("Write")
+                If n_br > 0 AndAlso Not LogSpool("Write") Then
+                    MessageBox.Show("ログの書き込みに失敗しました。", "削除", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
 
                 ' Records are created again only when the delete reports success.
@@ -848,6 +848,7 @@ Partial Public Class PersonWorkInput
                 End If
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "削除", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     ''' <summary>
