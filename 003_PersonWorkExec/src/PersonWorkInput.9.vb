@@ -321,7 +321,7 @@ Partial Public Class PersonWorkInput
 
     ''' <summary>
     ''' An empty keyDiv matches rows of either link division. Any error, including a failed
-    ''' connection, returns False.
+    ''' connection, counts as found, so no caller inserts a second row for the key.
     ''' </summary>
     Private Function PersonRec_Exist(ByVal keyShiftCode As String, ByVal keyDate As String, ByVal keyDiv As String) As Boolean
         ' 存在チェック SQL
@@ -344,7 +344,7 @@ Partial Public Class PersonWorkInput
             End If
             rs.Close()
         Catch ex As Exception
-            cnt = 0
+            cnt = 1
         Finally
             cls_DB.DB_Disconnect(Cnn)
             cls_DB = Nothing
