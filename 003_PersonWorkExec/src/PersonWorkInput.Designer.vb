@@ -169,7 +169,7 @@ Partial Class PersonWorkInput
         Me.LblDate.Font = New System.Drawing.Font("游ゴシック", 24.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.LblDate.Location = New System.Drawing.Point(586, 9)
         Me.LblDate.Name = "LblDate"
-        Me.LblDate.Size = New System.Drawing.Size(202, CalendarBoxCount)
+        Me.LblDate.Size = New System.Drawing.Size(202, 40)
         Me.LblDate.TabIndex = 1039
         Me.LblDate.Tag = "縮小|有|"
         Me.LblDate.Text = "2024年 10月"
