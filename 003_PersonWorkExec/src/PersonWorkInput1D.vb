@@ -978,7 +978,11 @@ AskDelete:
         If mode = "All" Then
             msg = "担当者一覧から全ての担当者を削除します。"
         Else
-            targetName = StrNVL(GridSub.Item(TantouCol_Name, targetRow).Value)
+            If TantouCol_Name >= 0 Then
+                targetName = StrNVL(GridSub.Item(TantouCol_Name, targetRow).Value)
+            Else
+                targetName = TantouList(targetRow).TantouName
+            End If
             msg = "「" & targetName & "」を担当者一覧から削除します。"
         End If
         If MessageBox.Show(msg, "レコード削除", MessageBoxButtons.OKCancel,
@@ -1623,10 +1627,9 @@ AskDelete:
                 CheckRec.Close()
 
             Catch ex As Exception
-                cnt = 0
-                ' On an error the row is treated as absent, which sends Save_ChangeRec down the
-                ' insert path.
-                Return False
+                ' On an error the row is treated as present, so Save_ChangeRec inserts no second
+                ' row for the key.
+                Return True
             Finally
                 Call .DB_Disconnect(Cnn)
                 ClassFile = Nothing
@@ -2567,6 +2570,8 @@ AskDelete:
 
         'レコード配列の順番を変える⇒画面表示に反映 GridSub_Disp() を実行
         Dim LastIdx As Integer = TantouListRec.Length
+        ' A drop below the staff list moves the row to the end.
+        If newIdx > LastIdx - 1 Then newIdx = LastIdx - 1
         ' LastIdx is the record count, not the last index.
         Dim LineOrg(LastIdx - 1) As Integer
         For Idx As Integer = 0 To LastIdx - 1
