@@ -323,9 +323,13 @@ Partial Public Class PersonWorkInput3D
         If mode = "All" Then
             strMsg = "担当者一覧から全ての担当者を削除します。"
         Else
-            ' The name is read from the grid cell but the code is read from TantouList, so grid
-            ' row order must match TantouList.
-            targetName = StrNVL(GridSub(TantouCol_Name, delRow).Value)
+            ' The name is read from the grid cell when that column is configured, otherwise from
+            ' TantouList. The code is read from TantouList, so grid row order must match TantouList.
+            If TantouCol_Name >= 0 Then
+                targetName = StrNVL(GridSub(TantouCol_Name, delRow).Value)
+            Else
+                targetName = TantouList(delRow).TantouName
+            End If
             strMsg = "「" & targetName & "」を担当者一覧から削除します。"
         End If
 
