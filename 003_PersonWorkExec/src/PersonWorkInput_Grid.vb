@@ -667,20 +667,25 @@ Partial Public Class PersonWorkInput
                 rect.Width += sender.Columns(e.ColumnIndex + 1).Width
             End If
 
-            e.Graphics.FillRectangle(New SolidBrush(e.CellStyle.BackColor), rect)
+            Using backBrush As New SolidBrush(e.CellStyle.BackColor)
+                e.Graphics.FillRectangle(backBrush, rect)
+            End Using
 
             Dim writeString As String = e.FormattedValue.ToString()
 
             If writeString <> "" Then
-                Dim font As New Font(GridMain.Font.Name, GridMain.Font.Size + 1, fstyle)
+                Using font As New Font(GridMain.Font.Name, GridMain.Font.Size + 1, fstyle)
 
-                ' 文字列を描画する幅と高さを測定
-                Dim textSize As SizeF = e.Graphics.MeasureString(writeString, e.CellStyle.Font)
+                    ' 文字列を描画する幅と高さを測定
+                    Dim textSize As SizeF = e.Graphics.MeasureString(writeString, font)
 
-                ' セルの幅と高さと、文字列の幅と高さの差の 1/2 が中央揃えの場合の原点座標　セルの左上を原点とする座標
-                Dim point As New PointF(rect.X + (rect.Width - textSize.Width) / 2, rect.Y + (rect.Height - textSize.Height) / 2)
+                    ' セルの幅と高さと、文字列の幅と高さの差の 1/2 が中央揃えの場合の原点座標　セルの左上を原点とする座標
+                    Dim point As New PointF(rect.X + (rect.Width - textSize.Width) / 2, rect.Y + (rect.Height - textSize.Height) / 2)
 
-                e.Graphics.DrawString(writeString, font, New SolidBrush(e.CellStyle.ForeColor), point)
+                    Using textBrush As New SolidBrush(e.CellStyle.ForeColor)
+                        e.Graphics.DrawString(writeString, font, textBrush, point)
+                    End Using
+                End Using
 
             End If
 
@@ -689,11 +694,13 @@ Partial Public Class PersonWorkInput
             ' border.
             e.Graphics.DrawLine(penLine, rect.Left, rect.Top + rect.Height - 1, rect.Left + rect.Width - 1, rect.Top + rect.Height - 1)
             e.Graphics.DrawLine(penLine, rect.Left + rect.Width - 1, rect.Top, rect.Left + rect.Width - 1, rect.Top + rect.Height - 1)
+            penLine.Dispose()
 
             If IsVerticalSenOn = True Then
                 ' 列の間 
                 penLine = New Pen(GridMain.GridColor, 2)
                 e.Graphics.DrawLine(penLine, rect.Left + rect.Width - 2, rect.Top, rect.Left + rect.Width - 2, rect.Top + rect.Height - 1)
+                penLine.Dispose()
             End If
 
         End If
