@@ -181,12 +181,12 @@ Public Class PersonWorkNameEdit
         TxtBefore.Font = New Font(Grid_FontName, TxtBefore.Font.Size)
         TxtAfter.Font = New Font(Grid_FontName, TxtAfter.Font.Size)
 
-        If NameRec_Cnt < 0 Then
+        GridMain_Redisp()
+        If NameRec_Cnt <= 0 Then
             MessageBox.Show("設定項目データがありません。Nameマスタを確認してください。処理を終了します。", "設定読込", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.Close()
             Return
         End If
-        GridMain_Redisp()
 
         Me.Visible = True
         Cursor.Current = Cursors.Default
@@ -268,9 +268,13 @@ Public Class PersonWorkNameEdit
 
             '列幅変更 
             For i As Integer = 0 To GridMain.ColumnCount - 1
-                ' ColWidth01 is used for every column in either layout. It needs at least
-                ' ColumnCount entries: 15 here, against 10 or 15 columns.
-                GridMain.Columns(i).Width = ColWidth01(i) * Grid_Scale
+                ' ColWidth01 is used in the 部署直 layout and ColWidth otherwise. The hidden index
+                ' column has no ColWidth entry, so its width is left as it is.
+                If R_Proc = "部署直" Then
+                    GridMain.Columns(i).Width = ColWidth01(i) * Grid_Scale
+                ElseIf i < ColWidth.Length Then
+                    GridMain.Columns(i).Width = ColWidth(i) * Grid_Scale
+                End If
             Next i
 
             GridMain.RowHeadersWidth = 40.0F * Grid_Scale
@@ -569,8 +573,13 @@ Public Class PersonWorkNameEdit
                         .Item(ECol01.Name, rowsum).Value = NameRec(ix1).M09_namename
                         ' The Name cell is coloured only when both colour names are present.
                         If wColor1 <> "" AndAlso wColor2 <> "" Then
-                            .Item(ECol01.Name, rowsum).Style.BackColor = ColorTranslator.FromHtml(wColor1)
-                            .Item(ECol01.Name, rowsum).Style.ForeColor = ColorTranslator.FromHtml(wColor2)
+                            Try
+                                .Item(ECol01.Name, rowsum).Style.BackColor = ColorTranslator.FromHtml(wColor1)
+                                .Item(ECol01.Name, rowsum).Style.ForeColor = ColorTranslator.FromHtml(wColor2)
+                            Catch ex As Exception
+                                .Item(ECol01.Name, rowsum).Style.BackColor = Nothing
+                                .Item(ECol01.Name, rowsum).Style.ForeColor = Nothing
+                            End Try
                         End If
                         .Item(ECol01.ShortName, rowsum).Value = NameRec(ix1).M09_shortname1
                         ' shortname2 holds "WorkName1|DispColNo1|WorkName2|DispColNo2". Example:
@@ -1343,10 +1352,13 @@ Public Class PersonWorkNameEdit
 
                 For i As Integer = 0 To GridMain.RowCount - 1
                     For Each cell2 As DataGridViewCell In GridMain.Rows(i).Cells
-                        ' Only cells whose colour equals Color_Search are reset. They get the
-                        ' row's alternating background by row parity.
+                        ' Only cells whose colour equals Color_Search are reset. The 部署直 Name
+                        ' cell gets its record colours again; others get the row's alternating
+                        ' background by row parity.
                         If cell2.Style.BackColor = Color_Search Then
-                            If cell2.RowIndex Mod 2 = 0 Then
+                            If R_Proc = "部署直" AndAlso cell2.ColumnIndex = ECol01.Name Then
+                                GridMain_ColorChange(cell2.RowIndex)
+                            ElseIf cell2.RowIndex Mod 2 = 0 Then
                                 cell2.Style.BackColor = GridMain.RowsDefaultCellStyle.BackColor
                             Else
                                 cell2.Style.BackColor = GridMain.AlternatingRowsDefaultCellStyle.BackColor
