@@ -350,6 +350,8 @@ Public Class PersonWorkReportEdit
             cmd.Execute()
         Catch ex As Exception
             MessageBox.Show("日誌を更新できませんでした。" & vbCrLf & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Cursor.Current = Cursors.Default
+            Return False
         Finally
             b_clsDB.DB_Disconnect(Cnn)
 
@@ -358,8 +360,7 @@ Public Class PersonWorkReportEdit
 
         Dim aa As New DevClassLib.ClassPwReport
         Try
-            ' The insert runs even when the update above has shown an error, since that Catch only
-            ' reports it.
+            ' The insert runs only when the update above has succeeded; its Catch returns False.
             aa.ReportClear(Data_Report)
             With Data_Report
                 .M02_DelFlg = "0"
@@ -642,12 +643,12 @@ Public Class PersonWorkReportEdit
     End Sub
     Public Shared Function CreateImage(ByVal filename As String) As System.Drawing.Image
         'ファイルを開く
-        Dim fs As New System.IO.FileStream(filename, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-        'Imageオブジェクトを作成する
-        Dim img As System.Drawing.Image = System.Drawing.Image.FromStream(fs)
-        '閉じる
-        fs.Close()
-        Return img
+        Using fs As New System.IO.FileStream(filename, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            'Imageオブジェクトを作成する
+            Using src As System.Drawing.Image = System.Drawing.Image.FromStream(fs)
+                Return New System.Drawing.Bitmap(src)
+            End Using
+        End Using
     End Function
 
 
