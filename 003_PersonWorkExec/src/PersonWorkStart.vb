@@ -162,13 +162,13 @@ Public Class PersonWorkStart
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Lbl_Title.Top = 8
         Lbl_Title.Left = 10
-        Lbl_Title.Font = New Font(rPersonWorkStart(0).M90_yobi1, CSng(rPersonWorkStart(0).M90_yobi2))
+        If rPersonWorkStart IsNot Nothing Then Lbl_Title.Font = New Font(rPersonWorkStart(0).M90_yobi1, CSng(rPersonWorkStart(0).M90_yobi2))
         Lbl_User.Visible = False
         If r_namename <> "" Then
             Lbl_User.Text = "【" & r_namename & "】"
             Lbl_User.Top = Lbl_Title.Top
             Lbl_User.Left = Lbl_Title.Left + Lbl_Title.Width + 10
-            Lbl_User.Font = New Font(rPersonWorkStart(0).M90_yobi3, CSng(rPersonWorkStart(0).M90_yobi4), CType(CInt(Val(rPersonWorkStart(0).M90_yobi5)), FontStyle))
+            If rPersonWorkStart IsNot Nothing Then Lbl_User.Font = New Font(rPersonWorkStart(0).M90_yobi3, CSng(rPersonWorkStart(0).M90_yobi4), CType(CInt(Val(rPersonWorkStart(0).M90_yobi5)), FontStyle))
             Lbl_User.Visible = True
         End If
 
@@ -252,7 +252,7 @@ Public Class PersonWorkStart
         End Select
 
         '部署直Configの設定値で表示
-        Select Case rPersonWorkList(0).M90_yobi38
+        Select Case If(rPersonWorkList Is Nothing, "", rPersonWorkList(0).M90_yobi38)
             Case "1Month"
                 Btn_1Month.PerformClick()
             Case "3Day"
@@ -677,12 +677,15 @@ Public Class PersonWorkStart
     ''' </summary>
     Public Shared Function CreateImage(ByVal filename As String) As Image
         'イメージファイルの読み込み
-        Dim fs As New System.IO.FileStream(
+        Dim img As Image
+        Using fs As New System.IO.FileStream(
             filename,
             System.IO.FileMode.Open,
             System.IO.FileAccess.Read)
-        Dim img As Image = Image.FromStream(fs)
-        fs.Close()
+            Using src As Image = Image.FromStream(fs)
+                img = New Bitmap(src)
+            End Using
+        End Using
 
         Return img
     End Function
