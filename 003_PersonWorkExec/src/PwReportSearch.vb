@@ -337,8 +337,8 @@ Public Class PwReportSearch
 
     ''' <summary>
     ''' Reads the reports for the chosen scope and date range into ReportRec. If the count is above
-    ''' DefalutReadCnt and the user answers No, the last accepted selection is restored and read
-    ''' instead.
+    ''' DefalutReadCnt and the user answers No, the last accepted selection is restored and, when it
+    ''' differs from the refused one, read instead.
     ''' </summary>
     Private Sub ReportRec_Read()
         ReportRec = Nothing
@@ -411,6 +411,7 @@ Public Class PwReportSearch
                 ' the date range and 2 for person.
                 If Bak_ComboIndex = -1 Then Bak_ComboIndex = 0
                 If Bak_RadioIndex = -1 Then Bak_RadioIndex = 2
+                Dim sameSel As Boolean = (Bak_ComboIndex = Ini_ComboIndex AndAlso Bak_RadioIndex = Ini_RadioIndex)
                 CmbDateRange.SelectedIndex = Bak_ComboIndex
 
                 If Bak_RadioIndex = 0 Then
@@ -426,9 +427,13 @@ Public Class PwReportSearch
 
                 Flg_Shown = True
 
-                ' Reads again with the restored selection. If that is still above the limit, the
-                ' question is asked again.
-                Call GridMain_ReDisp()
+                ' Reads again with the restored selection when it differs from the refused one.
+                ' If that is still above the limit, the question is asked again.
+                If sameSel Then
+                    StatusMessage.Text = CStr(ReportRec_Cnt) & "件"
+                Else
+                    Call GridMain_ReDisp()
+                End If
 
                 Exit Sub
 
@@ -615,7 +620,7 @@ Public Class PwReportSearch
 
         If e.Button = MouseButtons.Right Then
             '選択されているか？
-            If e.RowIndex >= 0 Then
+            If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
                 '右クリック：メニュー
 
                 'セルを選択状態
@@ -1466,7 +1471,7 @@ Public Class PwReportSearch
         ' from row 0.
         If GridSearchBackText <> targetText Then
             Call GridMain_Disp()
-            GridSearchCol = 0
+            GridSearchCol = -1
             GridSearchRow = 0
             GridSearchBackText = targetText
         End If
@@ -1481,7 +1486,7 @@ Public Class PwReportSearch
         '検索
         For r As Integer = 0 To (GridMain.RowCount - 1)
             For c As Integer = 0 To (GridMain.ColumnCount - 1)
-                If GridMain.Columns(c).Visible AndAlso
+                If GridMain.Rows(r).Visible AndAlso GridMain.Columns(c).Visible AndAlso
                     StrNVL(GridMain(c, r).Value).Contains(targetText) Then
                     '集計
                     wMatchCnt += 1
@@ -1513,7 +1518,7 @@ Public Class PwReportSearch
                 wBak_Col = 0
             End If
             For c As Integer = wBak_Col To (GridMain.ColumnCount - 1)
-                If GridMain.Columns(c).Visible AndAlso
+                If GridMain.Rows(r).Visible AndAlso GridMain.Columns(c).Visible AndAlso
                     StrNVL(GridMain(c, r).Value).Contains(targetText) Then
                     'カーソルをcellに移動する
                     GridMain.CurrentCell = GridMain(c, r)
@@ -1531,7 +1536,7 @@ Public Class PwReportSearch
         '上記行以降になければ以前の行にカーソル移動
         For r As Integer = 0 To Math.Min(wBak_Row, GridMain.RowCount - 1)
             For c As Integer = 0 To (GridMain.ColumnCount - 1)
-                If GridMain.Columns(c).Visible AndAlso
+                If GridMain.Rows(r).Visible AndAlso GridMain.Columns(c).Visible AndAlso
                     StrNVL(GridMain(c, r).Value).ToString.Contains(targetText) Then
                     'カーソルをcellに移動する
                     GridMain.CurrentCell = GridMain(c, r)
@@ -1671,6 +1676,7 @@ Public Class PwReportSearch
                 Exit Sub
             End If
             Dim earchc As Color = Color.Red
+            Dim earchBrush As New SolidBrush(earchc)
 
             'セルの背景,枠を塗りつぶす
             'セルの標準のテキストの高さ
@@ -1791,7 +1797,7 @@ Public Class PwReportSearch
                             oneWordWidth = e.Graphics.MeasureString(oneword, e.CellStyle.Font).Width
                             If xCnt + oneWordWidth <= bounds.Width Then
                                 'bounds幅以内 文字追加
-                                e.Graphics.DrawString(oneword, e.CellStyle.Font, New SolidBrush(earchc), xPosi, yPosi)
+                                e.Graphics.DrawString(oneword, e.CellStyle.Font, earchBrush, xPosi, yPosi)
                                 xPosi += oneWordWidth
                                 xCnt += oneWordWidth
                                 Exit Do
@@ -1820,7 +1826,7 @@ Public Class PwReportSearch
                             Next
                             If tmpText <> "" Then
                                 '上記１文字ループの結果bounds幅内となった文字
-                                e.Graphics.DrawString(tmpText, e.CellStyle.Font, New SolidBrush(earchc), xPosi, yPosi)
+                                e.Graphics.DrawString(tmpText, e.CellStyle.Font, earchBrush, xPosi, yPosi)
                             End If
                             '改行
                             xPosi = bounds2.X
@@ -1887,6 +1893,7 @@ Row_OK:
 
             'クリップを元に戻す
             e.Graphics.ResetClip()
+            earchBrush.Dispose()
 
             ' Stops the grid from painting its own text over the custom text.
             e.Handled = True
@@ -1991,8 +1998,14 @@ Row_OK:
                                        System.IO.FileMode.Open,
                                        System.IO.FileAccess.Read)
         'Imageオブジェクトを作成する
-        Dim img As Image = Image.FromStream(fs)
-        fs.Close()
+        Dim img As Image
+        Try
+            Using src As Image = Image.FromStream(fs)
+                img = New Bitmap(src)
+            End Using
+        Finally
+            fs.Close()
+        End Try
 
         Return img
     End Function
