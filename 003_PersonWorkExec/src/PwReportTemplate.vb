@@ -296,12 +296,12 @@ Public Class PwReportTemplate
     '----------------------------------------------------------------------------
     Public Shared Function CreateImage(ByVal filename As String) As Image
 
-        Dim stream As New System.IO.FileStream( _
+        Using stream As New System.IO.FileStream( _
             filename, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-        Dim img As Image = Image.FromStream(stream)
-        stream.Close()
-
-        Return img
+            Using img As Image = Image.FromStream(stream)
+                Return New Bitmap(img)
+            End Using
+        End Using
     End Function
 
     '----------------------------------------------
@@ -372,7 +372,11 @@ Public Class PwReportTemplate
         'タブで使われていないものを削除する
         For Each tabPg As TabPage In TabControl1.TabPages
             If tabPg.Controls.Count = 0 Then
+                Dim pIdx As Integer = TabControl1.TabPages.IndexOf(tabPg)
                 TabControl1.TabPages.Remove(tabPg)
+                For ptr As Integer = 0 To tabIndexInfo_Cnt - 1
+                    If tabIndexInfo(ptr).Page > pIdx Then tabIndexInfo(ptr).Page -= 1
+                Next
             End If
         Next
 
@@ -1058,7 +1062,11 @@ Public Class PwReportTemplate
         If LinkPic <> "" Then
             Dim cts As Control() = Me.Controls.Find(LinkPic, True)
             If cts.Length > 0 Then
-                CType(cts(0), PictureBox).BackgroundImage = CreateImage(ParaTextBox.Text)
+                Try
+                    CType(cts(0), PictureBox).BackgroundImage = CreateImage(ParaTextBox.Text)
+                Catch ex As Exception
+                    CType(cts(0), PictureBox).BackgroundImage = Nothing
+                End Try
                 CType(cts(0), PictureBox).BackgroundImageLayout = ImageLayout.Zoom
             End If
         End If
@@ -1136,7 +1144,7 @@ Public Class PwReportTemplate
         End If
         If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Cursor = Cursors.WaitCursor
-            Dim cts As Control() = Me.Controls.Find(linkName, True)
+            Dim cts As Control() = If(linkName = "", New Control() {}, Me.Controls.Find(linkName, True))
             If cts.Length > 0 Then
                 ' Setting the path and then running TextLink refreshes the linked picture or
                 ' browser at once.
@@ -1318,6 +1326,7 @@ Public Class PwReportTemplate
                 Dim lineNo As Integer
                 Dim itemNo As Integer
                 Dim suffix As String
+                If arr.Length < 2 Then Return "NG"
                 Select Case arr(1).ToLower
                     Case "br"
                         If arr.Length < 2 Then Return "NG"
@@ -1416,7 +1425,8 @@ Public Class PwReportTemplate
                     ' non-numeric text is 0, such text matches a value of "0".
                     For line = 0 To InputLines_Cnt - 1
                         For item = 0 To InputLines(line).ItemCount - 1
-                            If Ht_Option.Contains(InputLines(line).ItemCtrlName(item)) Then
+                            If InputLines(line).ItemCtrlName(item) IsNot Nothing AndAlso
+                                Ht_Option.Contains(InputLines(line).ItemCtrlName(item)) Then
                                 InputLines(line).ItemOption(item) = Ht_Option(InputLines(line).ItemCtrlName(item)).ToString
                                 Dim parts As String() = InputLines(line).ItemOption(item).Split("|"c)
                                 If parts.Length >= 3 AndAlso
