@@ -5,6 +5,8 @@ Imports System.Net
 Partial Public Class TemplateBuilder
     Inherits System.Windows.Forms.Form
 
+    Private bTemplateSaveFailed As Boolean
+
     ''' <summary>
     ''' Suggests the first free name of the form baseName plus a number padded to two digits, trying
     ''' 01 to 999. For example, with Txt01 and Txt02 present, Txt03 is returned. Numbers from 100 up
@@ -152,6 +154,7 @@ Partial Public Class TemplateBuilder
         ShapeHandle_Init("Clear")
         If MessageBox.Show("変更内容を保存して終了します。", "処理確認", MessageBoxButtons.OKCancel, MessageBoxIcon.None) = Windows.Forms.DialogResult.OK Then
             Save_Template()
+            If bTemplateSaveFailed Then Exit Sub
 
             ' The size markers sit inside the template area, so adding the offset converts them
             ' back to template coordinates before comparing.
@@ -164,8 +167,8 @@ Partial Public Class TemplateBuilder
                     Save_FormSize()
                 End If
             End If
-            ' Save_Template reports its own errors, so the form closes whether or not every insert
-            ' succeeded.
+            ' Save_Template reports its own errors. After a failed save the form stays open, so the
+            ' layout can be saved again.
             Me.Close()
         End If
     End Sub
@@ -183,7 +186,9 @@ Partial Public Class TemplateBuilder
         config = New DevClassLib.ClassTemplate.TYPE_Template
         ' Must run before DB_Connect below, because Backup_Template connects and disconnects the
         ' same cnn.
+        bTemplateSaveFailed = False
         Backup_Template()
+        If bTemplateSaveFailed Then Exit Sub
         cDB.DB_Connect(cnn, HiKg, HiKan, "")
         Try
             ' An exception stops this loop at the failing control. Controls later in the array are
@@ -267,6 +272,7 @@ Partial Public Class TemplateBuilder
                 End If
             Next i
         Catch ex As Exception
+            bTemplateSaveFailed = True
             MessageBox.Show("保存に失敗しました。DBを確認してください。(" & Name & ")" & vbCrLf & ex.Message, "保存", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         cTemplate = Nothing
@@ -274,8 +280,8 @@ Partial Public Class TemplateBuilder
         cDB = Nothing
     End Sub
     ''' <summary>
-    ''' Deletes the rows of all five tab configs. Any database error is swallowed, so Save_Template
-    ''' goes on to insert regardless.
+    ''' Deletes the rows of all five tab configs. A database error is reported and marks the save
+    ''' as failed, so Save_Template inserts nothing.
     ''' </summary>
     Private Sub Backup_Template()
         Dim cDB As DevClassLib.ClassDB
@@ -291,7 +297,8 @@ Partial Public Class TemplateBuilder
                 cnn.Execute(delSQL)
             Next i
         Catch ex As Exception
-
+            bTemplateSaveFailed = True
+            MessageBox.Show("保存に失敗しました。DBを確認してください。(" & Name & ")" & vbCrLf & ex.Message, "保存", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         cDB.DB_Disconnect(cnn)
         cDB = Nothing
