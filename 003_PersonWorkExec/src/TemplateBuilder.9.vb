@@ -19,7 +19,8 @@ Partial Public Class TemplateBuilder
                     cmb.Items.Clear()
                     ' The text argument is not used for combo boxes; the list is rebuilt entirely
                     ' from the property grid.
-                    cmb.Items.AddRange(GetCmbItemsFromProperty)
+                    Dim cmbItems() As String = GetCmbItemsFromProperty()
+                    If cmbItems IsNot Nothing Then cmb.Items.AddRange(cmbItems)
 
                 Case "PICTUREBOX"
                     Dim picBox As PictureBox = CType(.Ctrl, PictureBox)
@@ -308,6 +309,11 @@ Partial Public Class TemplateBuilder
             Case MouseButtons.Left
                 Select Case Control.ModifierKeys
                     Case Keys.Shift, Keys.Control
+                        If bDrag Then
+                            bDrag = False
+                            Call Draw_Rectangle("Clear")
+                            Cursor.Current = Cursors.Default
+                        End If
                         Exit Sub
                 End Select
                 If PnlFormSize.Visible Then Exit Sub  '  サイズダイアログなら終了
