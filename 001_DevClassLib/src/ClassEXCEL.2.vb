@@ -618,14 +618,14 @@ Partial Public Class ClassExcel
                             Start = DataGridView.Rows.Count + Midasi_Gyo + 1
                             Konkai = CLng(objSheet.UsedRange.Rows.Count)
 
-                            .Range(CStr(Start) & ":" & CStr(Konkai)).Delete()
+                            If Konkai >= Start Then .Range(CStr(Start) & ":" & CStr(Konkai)).Delete()
 
                             ' Columns past the last header column (grid columns plus the optional
                             ' № column) are removed.
                             Start = DataGridView.Columns.Count + startcell + 1
                             Konkai = CLng(objSheet.UsedRange.Columns.Count)
 
-                            .Range(.Cells(1, Start), .Cells(1, Konkai)).EntireColumn.Delete()
+                            If Konkai >= Start Then .Range(.Cells(1, Start), .Cells(1, Konkai)).EntireColumn.Delete()
                         End With
                 End Select
             End If

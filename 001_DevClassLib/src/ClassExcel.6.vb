@@ -234,12 +234,12 @@ Partial Public Class ClassExcel
             '末尾の空白行を削除
             lLine = DataGridView.Rows.Count + sTopLeft_Row + 2
             lLastLine = objSheet.UsedRange.Rows.Count
-            objSheet.Range(lLine & ":" & lLastLine).Delete()
+            If lLastLine >= lLine Then objSheet.Range(lLine & ":" & lLastLine).Delete()
 
             '余分な空白列を削除
             lLine = sColumnCount + 1
             lLastLine = objSheet.UsedRange.Columns.Count
-            objSheet.Range(objSheet.Cells(1, lLine), objSheet.Cells(1, lLastLine)).EntireColumn.Delete()
+            If lLastLine >= lLine Then objSheet.Range(objSheet.Cells(1, lLine), objSheet.Cells(1, lLastLine)).EntireColumn.Delete()
 
             objSheet.Cells.Font.Name = FontName
             objSheet.Cells.Font.Size = FontSize
