@@ -194,6 +194,8 @@ Partial Public Class PersonWorkInput
 
 
         Dim CheckRecCount As Integer = TantouListRec.Length
+        ' A drop below the staff list moves the row to the end.
+        If newIdx > CheckRecCount - 1 Then newIdx = CheckRecCount - 1
         Dim OrgPosition(CheckRecCount - 1) As Integer
         For i As Integer = 0 To CheckRecCount - 1
             OrgPosition(i) = TantouListRec(i).M09_line

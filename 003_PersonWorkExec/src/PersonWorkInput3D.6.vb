@@ -220,6 +220,8 @@ Partial Public Class PersonWorkInput3D
     '［担当者の順番を変更して保存］
     Private Sub TantouList_RowChange(ByVal mode As String, ByVal oldIdx As Integer, ByVal newIdx As Integer)
         'oldIdx -> newIdx へ移動
+        ' A drop below the staff list moves the row to the end.
+        If newIdx > TantouListRec.Length - 1 Then newIdx = TantouListRec.Length - 1
 
         '現在のNumberをバックアップ
         Dim BAK_Number(TantouListRec.Length - 1) As Integer
