@@ -52,7 +52,11 @@ Partial Public Class PersonWorkInput
         If mode = "All" Then
             Msg = "担当者一覧から全ての担当者を削除します。"
         Else
-            Tantou = StrNVL(GridSub(TantouCol_Name, SelectRow).Value)
+            If TantouCol_Name >= 0 Then
+                Tantou = StrNVL(GridSub(TantouCol_Name, SelectRow).Value)
+            Else
+                Tantou = TantouList(SelectRow).TantouName
+            End If
             Msg = "「" & Tantou & "」を担当者一覧から削除します。"
         End If
         ' Cancelling returns False before any database access.
