@@ -661,8 +661,8 @@ Partial Public Class PersonWorkInput3D
             Rs.Close()
 
         Catch ex As Exception
-            ' Any error is treated as "no record". Callers then try an insert instead.
-            rc = 0
+            ' Any error is treated as a found record, so callers insert no second row for the key.
+            rc = 1
         Finally
             o.DB_Disconnect(Cnn)
             o = Nothing
