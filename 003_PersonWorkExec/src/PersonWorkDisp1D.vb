@@ -1266,13 +1266,13 @@ Public Class PersonWorkDisp1D
     End Sub
 
     Public Shared Function CreateImage(ByVal filename As String) As System.Drawing.Image
-        Dim FileStr As New FileStream(filename, _
+        Using FileStr As New FileStream(filename, _
             IO.FileMode.Open, IO.FileAccess.Read)
-        Dim Img As System.Drawing.Image = _
-            System.Drawing.Image.FromStream(FileStr)
-
-        FileStr.Close()
-        Return Img
+            Using Img As System.Drawing.Image = _
+                System.Drawing.Image.FromStream(FileStr)
+                Return New System.Drawing.Bitmap(Img)
+            End Using
+        End Using
     End Function
 
     Private Sub LblDate_Click(sender As Object, e As EventArgs) Handles LblDate.Click

@@ -1629,10 +1629,11 @@ Public Class PersonWorkReport
         End Try
     End Sub
     Private Function CreateImage(ByVal filename As String) As Image
-        Dim fs As New System.IO.FileStream(filename, IO.FileMode.Open, System.IO.FileAccess.Read)
-        Dim Ret = Image.FromStream(fs)
-        fs.Close()
-        Return Ret
+        Using fs As New System.IO.FileStream(filename, IO.FileMode.Open, System.IO.FileAccess.Read)
+            Using Ret = Image.FromStream(fs)
+                Return New Bitmap(Ret)
+            End Using
+        End Using
     End Function
 
     Private Sub Label_Hizuke_Click(sender As Object, e As EventArgs) Handles Label_Hizuke.Click
@@ -1719,6 +1720,8 @@ Public Class PersonWorkReport
 
         Catch ex As Exception
             MessageBox.Show("コメントを更新できませんでした。" & vbCrLf & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Cursor.Current = Cursors.Default
+            Return False
         Finally
             DB.DB_Disconnect(Cnn)
             DB = Nothing
