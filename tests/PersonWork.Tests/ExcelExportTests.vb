@@ -363,6 +363,14 @@ Public Class ExcelExportTests
                 Assert.Equal("救急外来 3名", ws.Cell("B2").GetString())
                 Assert.Equal(2, ws.LastRowUsed().RowNumber())
             End Using
+
+            ' A grid as wide as the template (60 columns) keeps its last column.
+            Dim names() As String = Enumerable.Range(1, 60).Select(Function(i) "項目" & i).ToArray()
+            Assert.Equal("OK", New ClassOutput().Excel_OutputPWJ("DataOutputPWJ_Silent", "Meiryo UI", 10, NewGrid(names, names), 1, "日誌", "12月",
+                                                                  optData2:="日誌一覧60.xlsx" & vbTab & place.Root))
+            Using wb As New XLWorkbook(Path.Combine(place.Root, "日誌一覧60.xlsx"))
+                Assert.Equal("項目60", wb.Worksheet(1).Cell(2, 60).GetString())
+            End Using
             Assert.Empty(replies.Messages)
         End Using
     End Sub

@@ -44,6 +44,15 @@ Public Class JournalSearchTests
                                     Function(c) c.R > 200 AndAlso c.G < 80 AndAlso c.B < 80)
                 End Using
 
+                ' A term in every date: only the rows the filter shows count, and the cursor starts at the first of them.
+                Dim firstShown As Integer = search.GridMain.Rows.GetFirstRow(DataGridViewElementStates.Visible)
+                search.TxtSearch.Text = Left(CStr(search.GridMain(0, firstShown).Value), 4)
+                CallHandler(search, "GridMain_Search", search.TxtSearch.Text)
+                Assert.Equal("3 件", search.LblSearchMsg.Text)
+                Assert.Equal(New Point(0, firstShown), search.GridMain.CurrentCellAddress)
+                search.TxtSearch.Text = "外来処置"
+                CallHandler(search, "GridMain_Search", "外来処置")
+
                 CallHandler(search, "GridMain_Transfer")
                 Assert.Equal("外来処置 2件。特記事項なし。", entry.TxtBody.Text)
                 CallHandler(search, "GridMain_Copy")

@@ -133,6 +133,9 @@ Public Class MonthInputTests
                 Assert.Contains("貼付範囲(黄色のセル)：当月 6 ～ 13 日", replies.Messages(0))
                 Assert.Equal("夏川 秋野  春山 秋野", String.Join(" ", {6, 7, 8, 9, 13}.Select(Function(d) DayDuty(place, "1", d).Split("|"c)(1).Split("　"c)(0))))
                 Assert.Equal("夏川　二郎", input.GridMain(0, 4).Value)
+                ' Pasted on slot 2 of Sunday 6 December, the journal names slot 2.
+                Paste(input, 0, 5, "貼り付け (定型カレンダー)", "春山" & vbCrLf)
+                Assert.Equal("2|春山　一郎", Assert.Single(place.Query("SELECT DataNo || '|' || Value2 FROM M20_PwJournal WHERE InputTypeSub = 'Cal' AND TargetDate LIKE '2026/12/06%' AND Value2 LIKE '春山%'")))
 
                 ' The next month: its calendar reaches into February, whose rows are made in turn.
                 input.BtnDateNext.PerformClick()

@@ -6,7 +6,8 @@ Imports DevClassLib
 ''' </summary>
 Public Class PwReportTests
 
-    ' Rule: ReportInsert writes a text holding a quote as it is, and the journal's read (mode 11) gives it back.
+    ' Rule: ReportInsert writes a text holding a quote and the tenth spare field as they are, and the journal's
+    ' read (mode 11) gives them back.
     <Fact>
     Public Sub ReportInsert_TextWithAQuote_IsReadBackByTheJournalView()
         Using place As New TestPlace
@@ -23,6 +24,7 @@ Public Class PwReportTests
             rec.M02_DayReport = "急患 1名（it's ok）"
             rec.M02_Yobi(1) = "秋野　三郎"
             rec.M02_Yobi(2) = "01:00|02:00|2026/12/16"
+            rec.M02_Yobi(10) = "予備10"
             rec.M02_AddDate = "2026/12/16 02:10:00"
             rep.ReportInsert(rec)
 
@@ -32,8 +34,8 @@ Public Class PwReportTests
             Assert.Equal(3, rep.GetRecordCount())
             Dim got = rep.Get_Back_Report(2)
             Assert.Equal(3, got.M02_Number)
-            Assert.Equal({"6030", "急患 1名（it's ok）", "秋野　三郎", "01:00|02:00|2026/12/16", "2026/12/16 02:10:00"},
-                         {got.M02_ShiftCode, got.M02_DayReport, got.M02_Yobi(1), got.M02_Yobi(2), got.M02_AddDate})
+            Assert.Equal({"6030", "急患 1名（it's ok）", "秋野　三郎", "01:00|02:00|2026/12/16", "予備10", "2026/12/16 02:10:00"},
+                         {got.M02_ShiftCode, got.M02_DayReport, got.M02_Yobi(1), got.M02_Yobi(2), got.M02_Yobi(10), got.M02_AddDate})
         End Using
     End Sub
 

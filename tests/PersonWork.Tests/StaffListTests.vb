@@ -74,6 +74,10 @@ Public Class StaffListTests
                 Assert.Contains("「春山　一郎」を担当者一覧から削除します。", replies.Messages)
                 Assert.Equal({"10003", "10002"}, place.Query(StaffOf6030))
 
+                ' Dropped on an empty row below the list: 秋野 moves to the end.
+                Drop(input, 0, 5)
+                Assert.Equal({"10002", "10003"}, place.Query(StaffOf6030))
+
                 ' Delete all: cancelled first, then confirmed; other shifts keep their staff.
                 replies.ButtonFor = Function(text) 1
                 RunMenu(input, "MenuSub", "一括削除")
