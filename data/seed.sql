@@ -64,7 +64,7 @@ INSERT INTO M90_Config (devicechange, configname, number, value, remarks, line, 
 INSERT INTO M90_Config (devicechange, configname, number, value, remarks, line, yobi14, yobi15, adddate, addid, addterminal) VALUES ('', 'PersonWorkInput3Day', 0, '日当直者設定　３日表示', '３日入力', 670, '738', '1100', '2026/12/01 09:00:00', 'setup', 'SETUP');
 -- PersonWorkHolidayEdit row 0: yobi1 = hospitals offered for 二次救 / 小児救急 (the code's own default names real places).
 INSERT INTO M90_Config (devicechange, configname, number, value, remarks, line, yobi1, adddate, addid, addterminal) VALUES ('', 'PersonWorkHolidayEdit', 0, '休日・二次救設定', '', 700, '当院|東病院|西病院|南病院', '2026/12/01 09:00:00', 'setup', 'SETUP');
--- Library-only Excel jobs (J19): UsageGuidePrint row 0 (legend layout: yobi1 first row, yobi2 row height, yobi3/yobi4 font,
+-- Library-only Excel jobs: UsageGuidePrint row 0 (legend layout: yobi1 first row, yobi2 row height, yobi3/yobi4 font,
 -- yobi5-yobi9 cell columns 'icon|name|text1|text2|text3' for legend positions 1-5, yobi10/yobi11 icon height/width,
 -- yobi12 picture columns, yobi13 legend items per row); DevIcon rows (yobi1 '1' plain item, devicechange = category 1-4,
 -- remarks = name, yobi3-5 texts, yobi20 icon file); DevArrangeLabelPrint (row 0 general, rows 1.. one label item each:

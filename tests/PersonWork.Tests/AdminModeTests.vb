@@ -3,13 +3,13 @@ Imports System.Text.RegularExpressions
 Imports PersonWorkExec
 
 ''' <summary>
-''' J13 admin mode: PersonWorkStart's 管理者メニュー asks the admin password (InputDialog), checks the
+''' Admin mode: PersonWorkStart's 管理者メニュー asks the admin password (InputDialog), checks the
 ''' licence once (CheckLicense: the shipped trial database gets its expiry on the first admin login),
 ''' shows the admin buttons, and on close offers the database backup (BackupMDB).
 ''' </summary>
 Public Class AdminModeTests
 
-    ' J13 job: a wrong password is refused, the admin password shows the admin buttons and starts the trial; backup on close.
+    ' Job: a wrong password is refused, the admin password shows the admin buttons and starts the trial; backup on close.
     <Fact>
     Public Sub AdminPasswordShowsAdminButtonsStartsTheTrialAndBackupIsWrittenOnClose()
         Using place As New TestPlace, replies As New Replies
@@ -43,7 +43,7 @@ Public Class AdminModeTests
         End Using
     End Sub
 
-    ' J13 rule (CheckLicense): one case per branch of the trial check.
+    ' Rule (CheckLicense): one case per branch of the trial check.
     <Fact>
     Public Sub LicenceCheckRefusesExpiredTrialsBadDatesAndAClockSetBack()
         Using place As New TestPlace, replies As New Replies
@@ -71,7 +71,7 @@ Public Class AdminModeTests
         End Using
     End Sub
 
-    ' J13 rule (BackupMDB): asked only after admin mode, No writes nothing, Yes copies and drops its own old copies.
+    ' Rule (BackupMDB): asked only after admin mode, No writes nothing, Yes copies and drops its own old copies.
     <Fact>
     Public Sub BackupIsOfferedOnlyAfterAdminModeAndDropsItsOwnCopiesOlderThan180Days()
         Using place As New TestPlace, replies As New Replies

@@ -1,11 +1,11 @@
 Imports DevClassLib
 
 ''' <summary>
-''' J19 library: the change log (ChangeLog) through ClassChangeLog, whose calls have no caller in the program.
+''' Library: the change log (ChangeLog) through ClassChangeLog, whose calls have no caller in the program.
 ''' </summary>
 Public Class ChangeLogTests
 
-    ' J19: ChangeLogInsert (no caller in the program), read back by its record key.
+    ' ChangeLogInsert (no caller in the program), read back by its record key.
     <Fact>
     Public Sub ChangeLogInsert_IsReadBackByRecordKey()
         Using place As New TestPlace
@@ -30,7 +30,7 @@ Public Class ChangeLogTests
         End Using
     End Sub
 
-    ' J19 error path: a record key that is not a number reads nothing.
+    ' Error path: a record key that is not a number reads nothing.
     <Fact>
     Public Sub ChangeLogGetRows_NonNumericKey_GivesNG()
         Using place As New TestPlace

@@ -7,7 +7,7 @@ Imports DevClassLib
 ''' </summary>
 Public Class CommonTests
 
-    ' J1 rule: settings are key=value lines; a second read replaces them; a missing key is "", a missing file NG.
+    ' Rule: settings are key=value lines; a second read replaces them; a missing key is "", a missing file NG.
     <Fact>
     Public Sub Settings_AreReadFromTheIniFileAndReadAgain()
         Using place As New TestPlace
@@ -32,7 +32,7 @@ Public Class CommonTests
         Assert.Equal("", ClassCommon.GetSplitData("X", "a|1|X"))
     End Sub
 
-    ' Rules: sheet names (J18) lose the characters a file name cannot hold; the 横 paste (J5) transposes ragged rows.
+    ' Rules: sheet names lose the characters a file name cannot hold; the 横 paste transposes ragged rows.
     <Fact>
     Public Sub MakeValidFileName_AndTranspose()
         Assert.Equal("2026_12　日当直表_a_b", ClassCommon.MakeValidFileName("2026/12　日当直表:a?b", "_"))
@@ -42,7 +42,7 @@ Public Class CommonTests
         Assert.Equal({"3", ""}, t(2))
     End Sub
 
-    ' J13 rule: no key file (PH-Key.ini) is no error, its keys are "".
+    ' Rule: no key file (PH-Key.ini) is no error, its keys are "".
     <Fact>
     Public Sub GetKeyRead_MissingFile_GivesEmptyKeys()
         Using place As New TestPlace
@@ -52,7 +52,7 @@ Public Class CommonTests
         End Using
     End Sub
 
-    ' J3 rule (sign-in): 0 ok, 1 unknown user, 2 wrong password, and the user's name.
+    ' Rule (sign-in): 0 ok, 1 unknown user, 2 wrong password, and the user's name.
     <Fact>
     Public Sub UserAuthorization_OkUnknownUserWrongPassword()
         Using place As New TestPlace

@@ -48,7 +48,7 @@ Public Class ConfigTests
         End Using
     End Sub
 
-    ' J9/J18 rule: the column settings (Row_Config*) as the journal and the label print read them.
+    ' Rule: the column settings (Row_Config*) as the journal and the label print read them.
     <Fact>
     Public Sub RowConfig_ReadsTheReportColumnsAsPersonWorkReportDoes()
         Using place As New TestPlace

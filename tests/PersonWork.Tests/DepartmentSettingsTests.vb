@@ -1,13 +1,13 @@
 Imports PersonWorkExec
 
 ''' <summary>
-''' J14 部署直設定 (PersonWorkNameEdit over the K06 rows of M09_Name), opened as the admin button
+''' 部署直設定 (PersonWorkNameEdit over the K06 rows of M09_Name), opened as the admin button
 ''' Btn_PersonWork does: names and display orders edited in the grid, colours through ColorDialog2,
 ''' the display order previewed in GridPreview, the standby label colours kept in M90_Config.
 ''' </summary>
 Public Class DepartmentSettingsTests
 
-    ' J14 job: names and orders saved at the end of an edit, colours, preview, standby label colours.
+    ' Job: names and orders saved at the end of an edit, colours, preview, standby label colours.
     <Fact>
     Public Sub EditedNamesColoursAndOrdersAreSavedAndPreviewed()
         Using place As New TestPlace, replies As New Replies
@@ -45,7 +45,7 @@ Public Class DepartmentSettingsTests
         End Using
     End Sub
 
-    ' J14 rule (GridPreview): order 0-654 as typed; blank or invalid orders are left out.
+    ' Rule (GridPreview): order 0-654 as typed; blank or invalid orders are left out.
     <Fact>
     Public Sub PreviewOrdersByNumberAndLeavesOutBlankOrInvalidOrders()
         Using place As New TestPlace
@@ -71,7 +71,7 @@ Public Class DepartmentSettingsTests
         End Using
     End Sub
 
-    ' J14 mend: a menu action on a cell left in edit mode (Mono, after a left then a right click) stays when
+    ' A menu action on a cell left in edit mode (Mono, after a left then a right click) stays when
     ' the edit ends; コピー copies the cell (Mono ignores Ctrl+C), so 貼り付け writes it.
     <Fact>
     Public Sub MenuActionsOnACellBeingEditedStayAndCopyCopiesTheCell()

@@ -1,14 +1,14 @@
 Imports PersonWorkExec
 
 ''' <summary>
-''' J9 the duty journal (PersonWorkReport): for a date it shows the director grid (K61) and the
+''' The duty journal (PersonWorkReport): for a date it shows the director grid (K61) and the
 ''' shifts' grids (K06, by the grid number in startdate/enddate), each entry under its staff line;
 ''' 日直/当直 switch, previous/next day, the zoom choice, and the director's comment, saved for the
 ''' day and shown on every later day until a newer one.
 ''' </summary>
 Public Class DutyJournalTests
 
-    ' J9 job: grids per shift, 日直/当直, zoom, previous/next, the director's comment saved and carried forward.
+    ' Job: grids per shift, 日直/当直, zoom, previous/next, the director's comment saved and carried forward.
     <Fact>
     Public Sub JournalShowsTheShiftsEntriesAcrossBandsDaysAndZoomAndKeepsTheDirectorsComment()
         Using place As New TestPlace, replies As New Replies
@@ -55,7 +55,7 @@ Public Class DutyJournalTests
         End Using
     End Sub
 
-    ' J9 rule: the director grid has a slot for every K61 row, the last one too.
+    ' Rule: the director grid has a slot for every K61 row, the last one too.
     <Fact>
     Public Sub DirectorGridShowsTheEntriesOfEveryK61Row()
         Using place As New TestPlace, replies As New Replies

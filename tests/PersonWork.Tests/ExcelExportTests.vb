@@ -5,18 +5,18 @@ Imports DevClassLib
 Imports PersonWorkExec
 
 ''' <summary>
-''' J18/J19 Excel exports through the Excel stand-in (stubs/Excel): each export is called as its
+''' Excel exports through the Excel stand-in (stubs/Excel): each export is called as its
 ''' caller calls it and the written workbook (or CSV) is read back. Dialogs are answered by Replies
 ''' (its Choices answer Excel_PersonWork's output dialog); "display only" makes the stand-in write the
 ''' shown workbook to Output\&lt;template&gt;_&lt;time&gt;.xlsx under the working folder.
 ''' </summary>
 Public Class ExcelExportTests
 
-    ' ---- Excel_PersonWork from the views (J18) ------------------------------------------------
+    ' ---- Excel_PersonWork from the views ------------------------------------------------
     ' The trial database disables the Excel buttons of the views and the journal, so those tests call
     ' the button's handler; the journal search's button stays enabled and is clicked.
 
-    ' J18 1D (J2 Excel button): the screenshot of the view, pasted at 65%.
+    ' 1D (Excel button): the screenshot of the view, pasted at 65%.
     <Fact>
     Public Sub OneDayViewExportPastesTheScreenshot()
         Using place As New TestPlace, replies As New Replies(2)
@@ -36,7 +36,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' J18 1M (J4): the month grid under its two header rows.
+    ' 1M: the month grid under its two header rows.
     <Fact>
     Public Sub OneMonthViewExportWritesTheMonthGrid()
         Using place As New TestPlace, replies As New Replies(2)
@@ -58,7 +58,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' J18 3D (J6): the three grids one under another.
+    ' 3D: the three grids one under another.
     <Fact>
     Public Sub ThreeDayViewExportWritesTheThreeGridsOneUnderAnother()
         Using place As New TestPlace, replies As New Replies(2)
@@ -80,7 +80,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' J18 1DR hard copy (J9): the journal window pasted, the list sheet deleted.
+    ' 1DR hard copy: the journal window pasted, the list sheet deleted.
     <Fact>
     Public Sub JournalExportHardCopyPastesTheJournalWindow()
         Using place As New TestPlace, replies As New Replies(1, 2)
@@ -99,7 +99,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' J18 1DR list (J9): the grids side by side, the hard copy sheet deleted.
+    ' 1DR list: the grids side by side, the hard copy sheet deleted.
     <Fact>
     Public Sub JournalExportListPutsTheGridsInTwoColumns()
         Using place As New TestPlace, replies As New Replies(2, 2)
@@ -120,7 +120,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' J18 SR list (J11): the hits, numbered, with the search term in red.
+    ' SR list: the hits, numbered, with the search term in red.
     <Fact>
     Public Sub JournalSearchExportListsTheHitsWithTheSearchTermInRed()
         Using place As New TestPlace, replies As New Replies(2, 2)
@@ -149,7 +149,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' J18 SR hard copy (J11): the search window pasted.
+    ' SR hard copy: the search window pasted.
     <Fact>
     Public Sub JournalSearchExportHardCopyPastesTheSearchWindow()
         Using place As New TestPlace, replies As New Replies(1, 2)
@@ -172,7 +172,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' J18 error path: a missing template is reported and nothing is written.
+    ' Error path: a missing template is reported and nothing is written.
     <Fact>
     Public Sub ExcelPersonWorkWithoutItsTemplateIsNGWithTheMessage()
         Using place As New TestPlace, replies As New Replies(2)
@@ -185,7 +185,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' J18 branch: the output choice closed unanswered ends the export.
+    ' Branch: the output choice closed unanswered ends the export.
     <Fact>
     Public Sub ExcelPersonWorkClosedWithoutAChoiceIsNGAndOpensNothing()
         Using place As New TestPlace, replies As New Replies(0)
@@ -196,9 +196,9 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' ---- ClassExcel library calls (J19) -------------------------------------------------------
+    ' ---- ClassExcel library calls -------------------------------------------------------
 
-    ' J19 Excel_Print: the grid under its title, saved where the user chose.
+    ' Excel_Print: the grid under its title, saved where the user chose.
     <Fact>
     Public Sub ExcelPrintWritesTheGridUnderItsTitleToTheChosenFile()
         Using place As New TestPlace, replies As New Replies()
@@ -231,7 +231,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' J19 Excel_LabelPrint: the device fields in the cells the label config names.
+    ' Excel_LabelPrint: the device fields in the cells the label config names.
     <Fact>
     Public Sub LabelPrintFillsTheLabelSheetFromTheDeviceAndTheLabelConfig()
         Using place As New TestPlace, replies As New Replies()
@@ -256,7 +256,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' J19 Excel_UsageGuidePrint: the icon legend laid out from the DevIcon config.
+    ' Excel_UsageGuidePrint: the icon legend laid out from the DevIcon config.
     <Fact>
     Public Sub UsageGuidePrintLaysTheIconLegendOutFromTheConfig()
         Using place As New TestPlace, replies As New Replies()
@@ -274,7 +274,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' J19 Get_SheetName: the sheet names of a workbook.
+    ' Get_SheetName: the sheet names of a workbook.
     <Fact>
     Public Sub GetSheetNameListsTheSheetsOfAWorkbook()
         Using place As New TestPlace
@@ -284,7 +284,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' J19 error path: a missing workbook is NG with no names.
+    ' Error path: a missing workbook is NG with no names.
     <Fact>
     Public Sub GetSheetNameOfAMissingFileIsNG()
         Using place As New TestPlace
@@ -294,7 +294,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' J19 excelToDt2: every row and column of the sheet (the column count mend), blanks as DBNull.
+    ' excelToDt2: every row and column of the sheet (the column count mend), blanks as DBNull.
     <Fact>
     Public Sub ExcelToDt2ReadsEverySheetRowIntoTheTable()
         Using place As New TestPlace, replies As New Replies()
@@ -321,9 +321,9 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' ---- ClassOutput library calls (J19) ------------------------------------------------------
+    ' ---- ClassOutput library calls ------------------------------------------------------
 
-    ' J19 Excel_Output: rows numbered, TEL links, saved through the save dialog (no Excel window to activate).
+    ' Excel_Output: rows numbered, TEL links, saved through the save dialog (no Excel window to activate).
     <Fact>
     Public Sub ExcelOutputNumbersTheRowsAndSavesWhereTheUserChose()
         Using place As New TestPlace, replies As New Replies()
@@ -347,7 +347,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' J19 Excel_OutputPWJ silent: saved to the given name and folder, no dialog.
+    ' Excel_OutputPWJ silent: saved to the given name and folder, no dialog.
     <Fact>
     Public Sub ExcelOutputPWJSilentSavesToTheGivenNameAndFolder()
         Using place As New TestPlace, replies As New Replies()
@@ -375,7 +375,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' J19 Excel_OutputPWJ: asks for the file (no Excel window to activate) and saves there.
+    ' Excel_OutputPWJ: asks for the file (no Excel window to activate) and saves there.
     <Fact>
     Public Sub ExcelOutputPWJAsksForTheFileAndSavesThere()
         Using place As New TestPlace, replies As New Replies()
@@ -392,7 +392,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' J19 error path: the silent output without its template is NG, no message.
+    ' Error path: the silent output without its template is NG, no message.
     <Fact>
     Public Sub ExcelOutputPWJSilentWithoutTheTemplateIsNGWithoutAMessage()
         Using place As New TestPlace, replies As New Replies()
@@ -404,7 +404,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' J19 CSV_Output silent: Shift_JIS lines, and OK as its result.
+    ' CSV_Output silent: Shift_JIS lines, and OK as its result.
     <Fact>
     Public Sub CsvOutputSilentWritesShiftJisLinesToTheFolder()
         Using place As New TestPlace
@@ -417,7 +417,7 @@ Public Class ExcelExportTests
         End Using
     End Sub
 
-    ' J19 error path: an empty grid writes no file.
+    ' Error path: an empty grid writes no file.
     <Fact>
     Public Sub CsvOutputSilentOfAnEmptyGridIsNG()
         Using place As New TestPlace

@@ -1,12 +1,12 @@
 Imports PersonWorkExec
 
 ''' <summary>
-''' J17 help (DevHelp), opened as PersonWorkStart.Btn_Help_Click opens it: New DevHelp("K08") kept in
+''' Help (DevHelp), opened as PersonWorkStart.Btn_Help_Click opens it: New DevHelp("K08") kept in
 ''' MainProc.cDevHelp. It lists the M09_Name rows of that division (its window: WindowRestoreTests).
 ''' </summary>
 Public Class HelpTests
 
-    ' J17 job: the K08 rows in line order, counted.
+    ' Job: the K08 rows in line order, counted.
     <Fact>
     Public Sub HelpListsTheSeededHelpRowsInLineOrder()
         Using place As New TestPlace
@@ -25,7 +25,7 @@ Public Class HelpTests
         End Using
     End Sub
 
-    ' J17 branch: no rows, an empty list and the message.
+    ' Branch: no rows, an empty list and the message.
     <Fact>
     Public Sub DivisionWithoutRowsShowsAnEmptyListAndSaysSo()
         Using place As New TestPlace

@@ -1,12 +1,12 @@
 Imports PersonWorkExec
 
 ''' <summary>
-''' J15 二次救 休日設定 (PersonWorkHolidayEdit), opened as the admin button Btn_2Emergency does: one
+''' 二次救 休日設定 (PersonWorkHolidayEdit), opened as the admin button Btn_2Emergency does: one
 ''' K07 row of M09_Name per month (namecode yyyyMM, yobiN = "休診日|二次救|二次救|小児救" of day N).
 ''' </summary>
 Public Class HolidayCalendarTests
 
-    ' J15 job: 休診日, hospitals, copy/paste (the Mono copy mend), delete, the month's delete-all.
+    ' Job: 休診日, hospitals, copy/paste (the Mono copy mend), delete, the month's delete-all.
     <Fact>
     Public Sub ClosedDaysHospitalsCopyPasteAndDeletesAreSavedAsK07Rows()
         Using place As New TestPlace, replies As New Replies
@@ -38,7 +38,7 @@ Public Class HolidayCalendarTests
         End Using
     End Sub
 
-    ' J15 rule: a month without a row gets one on its first change, line 70010 + 10 per month since
+    ' Rule: a month without a row gets one on its first change, line 70010 + 10 per month since
     ' 2024/01; months past 74990 share 74995 and months before 2024/01 share 70005 (one case a branch).
     <Theory>
     <InlineData("2027/02/01", 70380)>

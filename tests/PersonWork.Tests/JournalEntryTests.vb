@@ -1,7 +1,7 @@
 Imports PersonWorkExec
 
 ''' <summary>
-''' J10 the journal entry (PersonWorkReportEdit), opened from a journal slot's menu 日誌入力 after the
+''' The journal entry (PersonWorkReportEdit), opened from a journal slot's menu 日誌入力 after the
 ''' sign-in: saving marks the slot's live row deleted (delflg '9'), inserts the new text with the
 ''' writer's name and times, and the journal shows it at once.
 ''' </summary>
@@ -10,7 +10,7 @@ Public Class JournalEntryTests
     Private Const Slot1 As String = "SELECT delflg || '|' || username || '|' || yobi1 || '|' || dayreport FROM M02_PersonWorkReport " &
                                     "WHERE startdate = '2026/12/15' AND shiftcode = '6030' AND linkdivision = '2' AND [number] = 1 ORDER BY delflg, dayreport"
 
-    ' J10 job: sign-in from the journal menu, the entry rewritten, the journal shows it at once.
+    ' Job: sign-in from the journal menu, the entry rewritten, the journal shows it at once.
     <Fact>
     Public Sub SignedInUserRewritesAnEntryFromTheJournalMenuAndTheJournalShowsIt()
         Using place As New TestPlace, replies As New Replies
@@ -39,7 +39,7 @@ Public Class JournalEntryTests
         End Using
     End Sub
 
-    ' J10 rule: each save leaves one live row a slot; an unchanged text is refused.
+    ' Rule: each save leaves one live row a slot; an unchanged text is refused.
     <Fact>
     Public Sub EachSaveLeavesOneLiveRowPerSlotAndAnUnchangedTextIsNotSaved()
         Using place As New TestPlace, replies As New Replies

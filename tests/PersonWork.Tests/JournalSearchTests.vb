@@ -1,13 +1,13 @@
 Imports PersonWorkExec
 
 ''' <summary>
-''' J11 the journal search (PwReportSearch), opened by the entry's 検索: the person, shift or all
+''' The journal search (PwReportSearch), opened by the entry's 検索: the person, shift or all
 ''' scope over a date range, a question before reading more rows than the limit, column filters, the
 ''' search term (count, cursor and red text), and transfer or copy of an entry into the entry.
 ''' </summary>
 Public Class JournalSearchTests
 
-    ' J11 job: scope, dates, header filter, the term in red, transfer and copy.
+    ' Job: scope, dates, header filter, the term in red, transfer and copy.
     <Fact>
     Public Sub SearchNarrowsByScopeDateAndColumnFindsATermAndTransfersOrCopiesIt()
         Using place As New TestPlace, replies As New Replies
@@ -63,7 +63,7 @@ Public Class JournalSearchTests
         End Using
     End Sub
 
-    ' J11 rule: more rows than the limit are read only after はい; いいえ keeps the last scope.
+    ' Rule: more rows than the limit are read only after はい; いいえ keeps the last scope.
     <Fact>
     Public Sub MoreRowsThanTheLimitAreReadOnlyAfterYes()
         Using place As New TestPlace, replies As New Replies

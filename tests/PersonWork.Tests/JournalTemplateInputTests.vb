@@ -1,13 +1,13 @@
 Imports PersonWorkExec
 
 ''' <summary>
-''' J12 the template input (PwReportTemplate), opened by the entry's テンプレート入力: one tab per
+''' The template input (PwReportTemplate), opened by the entry's テンプレート入力: one tab per
 ''' M91_Template ReportForm1..5 with the controls of its rows, and 転送 turns the open tab into report
 ''' lines (row|item tags, labels and values joined) and hands them to the entry.
 ''' </summary>
 Public Class JournalTemplateInputTests
 
-    ' J12 job: tabs from ReportForm1..5, the open tab transferred into the entry and saved.
+    ' Job: tabs from ReportForm1..5, the open tab transferred into the entry and saved.
     <Fact>
     Public Sub TemplateTabsAreFilledAndTheOpenTabIsTransferredIntoTheEntry()
         Using place As New TestPlace, replies As New Replies
@@ -33,7 +33,7 @@ Public Class JournalTemplateInputTests
         End Using
     End Sub
 
-    ' J12 rule: list items from the row or its spare fields; an empty tab sends nothing.
+    ' Rule: list items from the row or its spare fields; an empty tab sends nothing.
     <Fact>
     Public Sub ListsComeFromTheRowOrItsSpareFieldsAndAnEmptyTabSendsNothing()
         Using place As New TestPlace, replies As New Replies

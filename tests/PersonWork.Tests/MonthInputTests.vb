@@ -1,15 +1,15 @@
 Imports PersonWorkExec
 
 ''' <summary>
-''' J5 month input (PersonWorkInput) for 内科当直 (6030), December 2026, opened as the 1-month view opens
-''' it (its staff list, J8: StaffListTests). The list layout is the first one (nothing saved yet):
+''' Month input (PersonWorkInput) for 内科当直 (6030), December 2026, opened as the 1-month view opens
+''' it (its staff list: StaffListTests). The list layout is the first one (nothing saved yet):
 ''' days 1-15 in rows 0-14 on the left, 16-31 on the right; columns 4/5 日直 slots 1/2, 6/7 当直 slots 1/2
 ''' (13-16 on the right). A user assigns by choosing a cell, then dropping a staff row on itself.
 ''' Message boxes are answered by Replies (OK / はい unless a test says otherwise).
 ''' </summary>
 Public Class MonthInputTests
 
-    ' J5 job: assign with the phone choice, saved and journalled, counts, the cursor on the next day (Mono mend).
+    ' Job: assign with the phone choice, saved and journalled, counts, the cursor on the next day (Mono mend).
     <Fact>
     Public Sub AssignWithPhoneChoiceSavesJournalsCountsAndMovesToTheNextDay()
         Using place As New TestPlace, replies As New Replies
@@ -46,7 +46,7 @@ Public Class MonthInputTests
         End Using
     End Sub
 
-    ' J5 rule: replacing and doubling a person are asked first; declined, nothing changes.
+    ' Rule: replacing and doubling a person are asked first; declined, nothing changes.
     <Fact>
     Public Sub ReplacingAndDoublingAPersonAskFirst()
         Using place As New TestPlace, replies As New Replies
@@ -74,7 +74,7 @@ Public Class MonthInputTests
         End Using
     End Sub
 
-    ' J5 paste: plain, 縦, 横 and with phone marks; unknown names reported; コピー copies the cell (Mono mend).
+    ' Paste: plain, 縦, 横 and with phone marks; unknown names reported; コピー copies the cell (Mono mend).
     <Fact>
     Public Sub PastePlainVerticalHorizontalAndWithPhoneFillTheBands()
         Using place As New TestPlace, replies As New Replies
@@ -110,7 +110,7 @@ Public Class MonthInputTests
         End Using
     End Sub
 
-    ' J5 calendar layout: the calendar paste, and the rows of the months it shows are made.
+    ' Calendar layout: the calendar paste, and the rows of the months it shows are made.
     <Fact>
     Public Sub CalendarLayoutTakesACalendarPasteAndANewMonthGetsItsRows()
         Using place As New TestPlace, replies As New Replies
@@ -147,7 +147,7 @@ Public Class MonthInputTests
         End Using
     End Sub
 
-    ' J5 mend: a right click on a column header of the calendar layout opens the header menu (Mono raises
+    ' A right click on a column header of the calendar layout opens the header menu (Mono raises
     ' only ColumnHeaderMouseClick there); its 開始曜日切替 starts the weeks on Monday.
     <Fact>
     Public Sub HeaderRightClickOpensTheHeaderMenuWithTheFirstWeekdaySwitch()
@@ -170,7 +170,7 @@ Public Class MonthInputTests
         End Using
     End Sub
 
-    ' J5 auto-set, then delete one cell and a whole band.
+    ' Auto-set, then delete one cell and a whole band.
     <Fact>
     Public Sub AutoSetThenDeleteACellAndTheWholeNightBand()
         Using place As New TestPlace, replies As New Replies
@@ -202,7 +202,7 @@ Public Class MonthInputTests
         End Using
     End Sub
 
-    ' J5/J6: a changed input reopens the 3-day view on its day (mend); the input reopens in its place and layout.
+    ' A changed input reopens the 3-day view on its day (mend); the input reopens in its place and layout.
     <Fact>
     Public Sub ClosingReopensTheThreeDayViewOnTheDayAndTheInputWhereItWas()
         Using place As New TestPlace, replies As New Replies

@@ -1,7 +1,7 @@
 Imports PersonWorkExec
 
 ''' <summary>
-''' J3 the 1-day input (PersonWorkInput1D), opened from a shift's cell of the 1-day view after the
+''' The 1-day input (PersonWorkInput1D), opened from a shift's cell of the 1-day view after the
 ''' sign-in (a K01 user and password, or the admin password): a staff member dropped on his own row of
 ''' the staff list fills the selected slot (the program's plain click), 電話番号付 shifts then offer
 ''' their phone list, a phoneless doctor takes the chosen common PHS, and a slot is deleted from its
@@ -12,7 +12,7 @@ Public Class OneDayInputTests
 
     Private Const NightRow As String = "SELECT workday14 FROM M01_PersonWork WHERE shiftcode = '6030' AND startdate = '2026/12' AND linkdivision = '2'"
 
-    ' J3 job: sign-in, replace after the question, phone choice, doubling refused, the view reopens showing it.
+    ' Job: sign-in, replace after the question, phone choice, doubling refused, the view reopens showing it.
     <Fact>
     Public Sub SignedInUserSetsADoctorAndPhoneAndTheViewShowsIt()
         Using place As New TestPlace, replies As New Replies
@@ -53,13 +53,13 @@ Public Class OneDayInputTests
         End Using
     End Sub
 
-    ' J3 branches: admin sign-in, a 休診日 marked as a holiday, the common PHS for a phoneless doctor, delete from the slot menu.
+    ' Branches: admin sign-in, a 休診日 marked as a holiday, the common PHS for a phoneless doctor, delete from the slot menu.
     <Fact>
     Public Sub AdminSetsAPhonelessDoctorWithTheCommonPhsAndDeletesASlot()
         Using place As New TestPlace, replies As New Replies
             place.Execute("INSERT INTO M09_Name (namedivision, namecode, namename, shortname1, linkdivision1, linkdivision2, line, yobi3, yobi4) " &
                           "VALUES ('K03', '10077', '電話　無子', '電話無子', '6030', '内科当直', 30200, '', '')")
-            ' 14 December made a 休診日, the name the holiday editor (J15) writes.
+            ' 14 December made a 休診日, the name the holiday editor writes.
             place.Execute("UPDATE M09_Name SET yobi14 = '休診日' || yobi14 WHERE namedivision = 'K07' AND namecode = '202612'")
             replies.SignIns.Enqueue({"", "admin"})
             Dim view As PersonWorkDisp1D = OpenView()

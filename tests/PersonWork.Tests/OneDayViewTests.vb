@@ -1,14 +1,14 @@
 Imports PersonWorkExec
 
 ''' <summary>
-''' J2 the 1-day roster view (PersonWorkDisp1D): the duties of every shift for one day, previous/next
+''' The 1-day roster view (PersonWorkDisp1D): the duties of every shift for one day, previous/next
 ''' day, a date picked in the calendar (PwCalendar, also the journal's), and the view following the clock (day-shift start brings it
 ''' back to today; the evening switch swaps the band colours). The shifts' cells are labels whose Tag
 ''' names the shift code and band; the seeded K06 rows retarget those the designer left incomplete.
 ''' </summary>
 Public Class OneDayViewTests
 
-    ' J2 job: every shift of the day, next/previous day, 二次救 and 休診日.
+    ' Job: every shift of the day, next/previous day, 二次救 and 休診日.
     <Fact>
     Public Sub ShowsEveryShiftOfTheDayAndMovesDayByDay()
         Using place As New TestPlace, replies As New Replies
@@ -57,7 +57,7 @@ Public Class OneDayViewTests
         End Using
     End Sub
 
-    ' J2 rules: before the day-shift start the day before; a date picked in the calendar; the clock's switches.
+    ' Rules: before the day-shift start the day before; a date picked in the calendar; the clock's switches.
     <Fact>
     Public Sub CalendarPicksTheDayAndTheClockBringsBackToday()
         Using place As New TestPlace, replies As New Replies
@@ -107,7 +107,7 @@ Public Class OneDayViewTests
         End Using
     End Sub
 
-    ' J2 rule (PwCalendar): a click on a blank box picks nothing; closed without a pick it is not OK.
+    ' Rule (PwCalendar): a click on a blank box picks nothing; closed without a pick it is not OK.
     <Fact>
     Public Sub CalendarBlankBoxOrClosePicksNothing()
         Dim cl As New PwCalendar("", #12/14/2026#, 120, 300)

@@ -1,13 +1,13 @@
 Imports PersonWorkExec
 
 ''' <summary>
-''' J4 one-month roster view (PersonWorkDispM1) and the way it opens J5 (PersonWorkInput).
+''' One-month roster view (PersonWorkDispM1) and the way it opens the month input (PersonWorkInput).
 ''' The seeded database is the trial one, so the view's Load ends with the trial message about the
 ''' Excel button; Replies answers it.
 ''' </summary>
 Public Class OneMonthViewTests
 
-    ' J4 job: the month's duties and holidays, then the month input opened from a duty.
+    ' Job: the month's duties and holidays, then the month input opened from a duty.
     <Fact>
     Public Sub OneMonthViewShowsSeededDutiesAndOpensMonthInput()
         Using place As New TestPlace, replies As New Replies
@@ -49,7 +49,7 @@ Public Class OneMonthViewTests
         End Using
     End Sub
 
-    ' J4 rule: the next month shows its own days and holidays.
+    ' Rule: the next month shows its own days and holidays.
     <Fact>
     Public Sub NextMonthShowsThatMonthWithItsHolidays()
         Using place As New TestPlace, replies As New Replies

@@ -1,12 +1,12 @@
 Imports DevClassLib
 
 ''' <summary>
-''' J19 library: the roster (M01_PersonWork) through ClassPersonWork's Insert (the inputs make a missing
+''' Library: the roster (M01_PersonWork) through ClassPersonWork's Insert (the inputs make a missing
 ''' month with it) and Update calls (no caller in the program: the inputs update with their own SQL).
 ''' </summary>
 Public Class PersonWorkTests
 
-    ' J19: an inserted month row is read back field by field; an update writes the opened row only.
+    ' An inserted month row is read back field by field; an update writes the opened row only.
     <Fact>
     Public Sub PersonWorkInsertIsReadBackAndUpdateWritesTheOpenedRow()
         Using place As New TestPlace
@@ -51,7 +51,7 @@ Public Class PersonWorkTests
         End Using
     End Sub
 
-    ' J19 error path: opening a row that does not exist for update is NG.
+    ' Error path: opening a row that does not exist for update is NG.
     <Fact>
     Public Sub PersonWorkUpdateOpen_NoRow_GivesNG()
         Using place As New TestPlace

@@ -1,7 +1,7 @@
 Imports DevClassLib
 
 ''' <summary>
-''' J19 library: the roster journal (M20_PwJournal) through ClassPwJournal, which the inputs (J3, J5, J7)
+''' Library: the roster journal (M20_PwJournal) through ClassPwJournal, which the inputs
 ''' journal each change with; JournalGetRows has no caller in the program.
 ''' </summary>
 Public Class PwJournalTests
@@ -27,7 +27,7 @@ Public Class PwJournalTests
         Return rec
     End Function
 
-    ' J19: JournalInsert with GetNewRecordKey's next key, read back by JournalGetRows (no caller in the program).
+    ' JournalInsert with GetNewRecordKey's next key, read back by JournalGetRows (no caller in the program).
     <Fact>
     Public Sub JournalInsert_WithTheNextKey_IsReadBack()
         Using place As New TestPlace

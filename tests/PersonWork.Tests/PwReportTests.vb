@@ -1,7 +1,7 @@
 Imports DevClassLib
 
 ''' <summary>
-''' Library: the duty journal entries (M02_PersonWorkReport) through ClassPwReport. The journal (J9-J11)
+''' Library: the duty journal entries (M02_PersonWorkReport) through ClassPwReport. The journal
 ''' reads them through the same calls; these cases are the ones its tests do not meet.
 ''' </summary>
 Public Class PwReportTests

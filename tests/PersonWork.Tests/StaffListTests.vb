@@ -1,17 +1,17 @@
 Imports PersonWorkExec
 
 ''' <summary>
-''' J8 the staff list of a shift (K03 rows of M09_Name) as the input forms keep it: people added from
+''' The staff list of a shift (K03 rows of M09_Name) as the input forms keep it: people added from
 ''' the phone book (InputPhoneDialog over M01_Phone, with search and the department filter), rows
 ''' reordered by dragging, one row or all rows deleted, the display order (line) new staff get, and
 ''' new person / staff edit / common phone edit through PersonWorkPersonEdit, which answers through the
-''' parent's NotifyProcess. The 1-day input (J3) and the month input (J5) each keep their own list code.
+''' parent's NotifyProcess. The 1-day input and the month input each keep their own list code.
 ''' </summary>
 Public Class StaffListTests
 
     Private Const StaffOf6030 As String = "SELECT namecode FROM M09_Name WHERE namedivision = 'K03' AND linkdivision1 = '6030' ORDER BY line"
 
-    ' J8 job, from the 1-day input: the phone book's search and filter, then adding a doctor.
+    ' Job, from the 1-day input: the phone book's search and filter, then adding a doctor.
     <Fact>
     Public Sub PhoneBookSearchAndFilterAddADoctorAndRefuseOneAlreadyListed()
         Using place As New TestPlace, replies As New Replies
@@ -57,7 +57,7 @@ Public Class StaffListTests
         End Using
     End Sub
 
-    ' J8 rule (1-day input): a drag reorders the rows keeping their lines; delete one, delete all (after Cancel, OK).
+    ' Rule (1-day input): a drag reorders the rows keeping their lines; delete one, delete all (after Cancel, OK).
     <Fact>
     Public Sub StaffRowsAreReorderedByDragAndDeletedOneOrAll()
         Using place As New TestPlace, replies As New Replies
@@ -94,7 +94,7 @@ Public Class StaffListTests
         End Using
     End Sub
 
-    ' J8 rule (1-day input): a new staff line starts at 30010 and stops at 39990.
+    ' Rule (1-day input): a new staff line starts at 30010 and stops at 39990.
     <Fact>
     Public Sub NewStaffLinesStayBetween30010And39990()
         Using place As New TestPlace, replies As New Replies
@@ -111,7 +111,7 @@ Public Class StaffListTests
         End Using
     End Sub
 
-    ' J8 from the month input (its own list code, PersonWorkInput.4/.5): add (one refused, line kept
+    ' From the month input (its own list code, PersonWorkInput.4/.5): add (one refused, line kept
     ' under 39990), delete one, reorder by drag, delete all.
     <Fact>
     Public Sub MonthInputStaffListAddsFromThePhoneBookDeletesReordersAndDeletesAll()
@@ -156,7 +156,7 @@ Public Class StaffListTests
         End Using
     End Sub
 
-    ' J8 新規入力 (PersonWorkPersonEdit, mode 担当者入力1D): the new person joins the shift's list.
+    ' 新規入力 (PersonWorkPersonEdit, mode 担当者入力1D): the new person joins the shift's list.
     <Fact>
     Public Sub NewPersonIsAddedToTheOneDayInputStaffList()
         Using place As New TestPlace, replies As New Replies
@@ -186,7 +186,7 @@ Public Class StaffListTests
         End Using
     End Sub
 
-    ' J8 担当者修正 (mode 担当者編集1D): the staff row is renamed and the list shows it.
+    ' 担当者修正 (mode 担当者編集1D): the staff row is renamed and the list shows it.
     <Fact>
     Public Sub StaffEditRenamesTheStaffRowAndTheListShowsIt()
         Using place As New TestPlace, replies As New Replies
@@ -215,7 +215,7 @@ Public Class StaffListTests
         End Using
     End Sub
 
-    ' J8 番号変更 (mode 共通電話番号編集) from the month input: blank boxes are left out, the input takes the numbers.
+    ' 番号変更 (mode 共通電話番号編集) from the month input: blank boxes are left out, the input takes the numbers.
     <Fact>
     Public Sub CommonPhoneEditSavesTheShiftNumbersAndTheMonthInputTakesThem()
         Using place As New TestPlace, replies As New Replies

@@ -2,13 +2,13 @@ Imports System.IO
 Imports PersonWorkExec
 
 ''' <summary>
-''' J1 the start: PersonWorkStart loads with the shipped settings and database, greets the user whose
+''' The start: PersonWorkStart loads with the shipped settings and database, greets the user whose
 ''' code is the first command-line argument, lays out the toolbar and opens the default view; closed
 ''' with its × button it keeps the view shown, which the next start opens instead.
 ''' </summary>
 Public Class StartTests
 
-    ' J1 job: greeting, toolbar at the top (Mono mend), the settings' default view; the shown view saved on close.
+    ' Job: greeting, toolbar at the top (Mono mend), the settings' default view; the shown view saved on close.
     <Fact>
     Public Sub StartGreetsTheUserLaysOutTheToolbarAndOpensTheDefaultView()
         Using place As New TestPlace, replies As New Replies
@@ -40,7 +40,7 @@ Public Class StartTests
         End Using
     End Sub
 
-    ' J1 rule: the saved view wins over the settings' default view.
+    ' Rule: the saved view wins over the settings' default view.
     <Fact>
     Public Sub NextStartReopensTheViewShownWhenTheToolbarWasClosed()
         Using place As New TestPlace, replies As New Replies

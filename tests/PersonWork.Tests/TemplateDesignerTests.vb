@@ -2,13 +2,13 @@ Imports DevClassLib
 Imports PersonWorkExec
 
 ''' <summary>
-''' J16 テンプレート変更 (TemplateBuilder over the M91_Template rows ReportForm, ReportForm1..5), opened
-''' as the admin button BtnTemplateEdit does; the journal template input (PwReportTemplate, J12)
+''' テンプレート変更 (TemplateBuilder over the M91_Template rows ReportForm, ReportForm1..5), opened
+''' as the admin button BtnTemplateEdit does; the journal template input (PwReportTemplate)
 ''' builds its tabs from the rows it saves.
 ''' </summary>
 Public Class TemplateDesignerTests
 
-    ' J16 job: add, move, resize, undo, copy, delete, list, colours, font, size, saved and shown in J12.
+    ' Job: add, move, resize, undo, copy, delete, list, colours, font, size, saved and shown in the template input.
     <Fact>
     Public Sub DesignedControlsListColoursFontAndSizeAreSavedAndShownInTheTemplateInput()
         Using place As New TestPlace, replies As New Replies
@@ -78,7 +78,7 @@ Public Class TemplateDesignerTests
         End Using
     End Sub
 
-    ' J16 rule: save writes every control back in its own columns; deleting with only the tab selected is refused.
+    ' Rule: save writes every control back in its own columns; deleting with only the tab selected is refused.
     <Fact>
     Public Sub SaveWritesEveryControlBackInItsOwnColumnsAndKeepsTheTabs()
         Using place As New TestPlace, replies As New Replies
@@ -104,7 +104,7 @@ Public Class TemplateDesignerTests
         End Using
     End Sub
 
-    ' J16 mend: 削除, from the button or the control's menu, is undone by 元に戻す; the property grid leaves the deleted control.
+    ' 削除, from the button or the control's menu, is undone by 元に戻す; the property grid leaves the deleted control.
     <Fact>
     Public Sub DeleteFromTheButtonOrTheMenuCanBeUndone()
         Using place As New TestPlace, replies As New Replies

@@ -1,12 +1,12 @@
 Imports DevClassLib
 
 ''' <summary>
-''' J19 library: journal templates (M91_Template) through ClassTemplate's insert, update and delete (no caller
-''' in the program; its reads are covered by the template input J12 and designer J16).
+''' Library: journal templates (M91_Template) through ClassTemplate's insert, update and delete (no caller
+''' in the program; its reads are covered by the template input and designer).
 ''' </summary>
 Public Class TemplateTests
 
-    ' J19: TemplateInsert / TemplateUpdate / TemplateDelete (no caller in the program) by line.
+    ' TemplateInsert / TemplateUpdate / TemplateDelete (no caller in the program) by line.
     <Fact>
     Public Sub TemplateInsertUpdateDelete_ByLine()
         Using place As New TestPlace
@@ -41,7 +41,7 @@ Public Class TemplateTests
         End Using
     End Sub
 
-    ' J19 error path: no row to open for update is NG.
+    ' Error path: no row to open for update is NG.
     <Fact>
     Public Sub TemplateUpdateOpen_NoRow_GivesNG()
         Using place As New TestPlace

@@ -59,7 +59,7 @@ Friend Module TestUtil
         Return CStr(place.Query("SELECT workday" & day & " FROM M01_PersonWork WHERE shiftcode = '6030' AND startdate = '" & month & "' AND linkdivision = '" & band & "'")(0))
     End Function
 
-    ' ---- the duty journal (J9-J12) ----
+    ' ---- the duty journal ----
 
     ''' <summary>The journal of a day; a user code counts as the user the program was started with.</summary>
     Friend Function OpenJournal(day As Date, user As String) As PersonWorkReport

@@ -1,14 +1,14 @@
 Imports PersonWorkExec
 
 ''' <summary>
-''' J7 three-day input (PersonWorkInput3D) for 内科当直 (6030), opened as the 3-day view opens it. Each day
+''' Three-day input (PersonWorkInput3D) for 内科当直 (6030), opened as the 3-day view opens it. Each day
 ''' has four labels: 日直 slots 1/2, 当直 slots 1/2 (labels 0-3 the first day, 4-7 the second, 8-11 the
 ''' third). A user clicks a label, then drops a staff row on itself; message boxes are answered by
 ''' Replies (OK / はい unless a test says otherwise).
 ''' </summary>
 Public Class ThreeDayInputTests
 
-    ' J7 job: across the month end (the missing month made), assign with phone choice, saved and journalled.
+    ' Job: across the month end (the missing month made), assign with phone choice, saved and journalled.
     <Fact>
     Public Sub AssignAcrossTheMonthEndWithPhoneChoiceSavesAndJournals()
         Using place As New TestPlace, replies As New Replies
@@ -40,7 +40,7 @@ Public Class ThreeDayInputTests
         End Using
     End Sub
 
-    ' J7 rules: replacing and doubling are asked first; delete from the slot menu.
+    ' Rules: replacing and doubling are asked first; delete from the slot menu.
     <Fact>
     Public Sub ReplacingOrDoublingAskFirstAndDeleteClearsASlot()
         Using place As New TestPlace, replies As New Replies
@@ -73,7 +73,7 @@ Public Class ThreeDayInputTests
         End Using
     End Sub
 
-    ' J7/J6: the reference cleared on every close (mend); after a change the view reopens on the input's day.
+    ' The reference cleared on every close (mend); after a change the view reopens on the input's day.
     <Fact>
     Public Sub ClosingReopensTheViewAfterAChangeAndTheInputWhereItWas()
         Using place As New TestPlace, replies As New Replies

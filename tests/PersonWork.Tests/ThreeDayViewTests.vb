@@ -1,13 +1,13 @@
 Imports PersonWorkExec
 
 ''' <summary>
-''' J6 three-day roster view (PersonWorkDisp3D) and the way it opens J7 (PersonWorkInput3D).
+''' Three-day roster view (PersonWorkDisp3D) and the way it opens the 3-day input (PersonWorkInput3D).
 ''' The seeded database is the trial one, so the view's Load ends with the trial message about the
 ''' Excel button; Replies answers it.
 ''' </summary>
 Public Class ThreeDayViewTests
 
-    ' J6 job: three days of duties, then the 3-day input opened from a shift.
+    ' Job: three days of duties, then the 3-day input opened from a shift.
     <Fact>
     Public Sub ThreeDayViewShowsSeededDutyAndOpensThreeDayInput()
         Using place As New TestPlace, replies As New Replies
@@ -48,7 +48,7 @@ Public Class ThreeDayViewTests
         End Using
     End Sub
 
-    ' J6 rule: days across the month end read both months; next moves three days.
+    ' Rule: days across the month end read both months; next moves three days.
     <Fact>
     Public Sub ThreeDaysCrossingTheMonthEndReadBothMonthsAndNextMovesThreeDays()
         Using place As New TestPlace, replies As New Replies

@@ -3,12 +3,12 @@ Imports DevClassLib
 Imports PersonWorkExec
 
 ''' <summary>
-''' J20 the forms reopen where they were closed (ClassCommon.All_UNload on close, All_load on the next
+''' The forms reopen where they were closed (ClassCommon.All_UNload on close, All_load on the next
 ''' Load, one file per form under 資料先Path + ConfigPath).
 ''' </summary>
 Public Class WindowRestoreTests
 
-    ' J20 job: each form, moved (and resized), is saved on close and restored by its next Load.
+    ' Job: each form, moved (and resized), is saved on close and restored by its next Load.
     <Fact>
     Public Sub FormsReopenWhereTheyWereClosed()
         Using place As New TestPlace, replies As New Replies
@@ -41,7 +41,7 @@ Public Class WindowRestoreTests
         End Using
     End Sub
 
-    ' J20 rule (ClassCommon): nothing saved gives Top = Left = -1; the extra values come back as saved.
+    ' Rule (ClassCommon): nothing saved gives Top = Left = -1; the extra values come back as saved.
     <Fact>
     Public Sub NothingSavedGivesMinusOneAndTheSavedValuesComeBack()
         Using place As New TestPlace
