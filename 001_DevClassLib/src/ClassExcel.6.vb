@@ -31,7 +31,7 @@ Partial Public Class ClassExcel
         Dim lLastLine As Long
 
         Dim rRowCellColor() As System.Drawing.Color    '行の文字色
-        Dim rolumnCellColor() As System.Drawing.Color   '列の色
+        Dim rColumnCellColor() As System.Drawing.Color   '列の色
         Dim DefaultHeaderColor As System.Drawing.Color
         DefaultHeaderColor = DataGridView.ColumnHeadersDefaultCellStyle.BackColor
 
@@ -60,7 +60,7 @@ Partial Public Class ClassExcel
             objWorkBook.Sheets(1).Name = ClassCommon.MakeValidFileName(sSheetName, "_")
 
             '見出し
-            ReDim rolumnCellColor(sColumnCount)      '列の色
+            ReDim rColumnCellColor(sColumnCount)      '列の色
 
             With DataGridView
                 Dim colD As System.Windows.Forms.DataGridViewColumn
@@ -76,9 +76,9 @@ Partial Public Class ClassExcel
                     ' Comparing to Nothing tests for Color.Empty, meaning the header has no
                     ' colour of its own, so the grid default is used.
                     If colD.HeaderCell.Style.BackColor = Nothing Then
-                        rolumnCellColor(sCol) = DefaultHeaderColor
+                        rColumnCellColor(sCol) = DefaultHeaderColor
                     Else
-                        rolumnCellColor(sCol) = colD.HeaderCell.Style.BackColor
+                        rColumnCellColor(sCol) = colD.HeaderCell.Style.BackColor
                     End If
                 Next
             End With
@@ -208,7 +208,7 @@ Partial Public Class ClassExcel
             '列の色を設定
             For sCol As Integer = 0 To sColumnCount - 1
                 'ヘッダーセル
-                objSheet.Range(objSheet.Cells(sTopLeft_Row, sCol + 1), objSheet.Cells(sTopLeft_Row + 1, sCol + 1)).Interior.Color = rolumnCellColor(sCol)
+                objSheet.Range(objSheet.Cells(sTopLeft_Row, sCol + 1), objSheet.Cells(sTopLeft_Row + 1, sCol + 1)).Interior.Color = rColumnCellColor(sCol)
             Next
 
             '行の色を設定

@@ -161,22 +161,22 @@ Public Class ColorDialog2
         Return retName
     End Function
     Private Sub ColorChip_Hilight(Optional mode As String = "")
-        Dim targterColor As Color
+        Dim targetColor As Color
         Select Case mode
-            Case "B" : targterColor = R_BackColor
-            Case "F" : targterColor = R_ForeColor
+            Case "B" : targetColor = R_BackColor
+            Case "F" : targetColor = R_ForeColor
             Case Else
                 ' With no mode given, the highlighted chip follows the active radio button.
                 If RBtnBack.Checked Then
-                    targterColor = R_BackColor
+                    targetColor = R_BackColor
                 Else
-                    targterColor = R_ForeColor
+                    targetColor = R_ForeColor
                 End If
         End Select
 
 
         For ii As Integer = 0 To ColorsList.Count - 1
-            If flpColorCollection1.Controls.Item(ii).BackColor = targterColor Then
+            If flpColorCollection1.Controls.Item(ii).BackColor = targetColor Then
                 ' Selecting a chip also rewrites R_BackColor or R_ForeColor and its name from that
                 ' chip's text. Highlighting therefore replaces the caller's value for the active
                 ' side whenever a chip matches.

@@ -80,7 +80,7 @@ Public Class PersonWorkDisp1D
     Private TaikiLabelForeColorName As String
     Private TaikiLabelCtrlNames() As String
 
-    Private Set_SfiftCode As String
+    Private Set_ShiftCode As String
     Private Set_LabelTag As String
     Sub New()
 
@@ -528,7 +528,7 @@ Public Class PersonWorkDisp1D
         Dim name_line() As String
         Dim mctl() As String
         Dim wData() As String
-        Dim newHolyday As String
+        Dim dayOfMonth As String
         Dim newHH As String
 
         newday = Now.AddDays(r_addNissu)
@@ -558,7 +558,7 @@ Public Class PersonWorkDisp1D
         ' This resets the weekday colours. The holiday check further down must run after it so its
         ' red colouring wins.
         Frm_InitialConfig()
-        newHolyday = newday.ToString("dd")
+        dayOfMonth = newday.ToString("dd")
         ClsPW.KeyD_PersonWork.M01_startdate = newday.ToString("yyyy/MM")
         If ClsPW.PersonWorkGetRows(10) = "OK" Then
             ' GetRecordCount is a count, unlike the other readers here, which return an upper
@@ -604,7 +604,7 @@ Public Class PersonWorkDisp1D
 
         ' A non-empty first field of the day record marks a holiday. If either of the next two
         ' fields equals M90_yobi23, the rescue label is shown with M90_yobi24.
-        wData = Split(R_NameNenTuki(0).yobiTbl(newHolyday), "|")
+        wData = Split(R_NameNenTuki(0).yobiTbl(dayOfMonth), "|")
         If wData.Length >= 3 Then
             If wData(0) <> "" Then
                 Lbl_Holiday.Visible = True
@@ -630,7 +630,7 @@ Public Class PersonWorkDisp1D
                         If mctl(1) = rPersonWorkJournall(i).M01_shiftCode And mctl(3) = rPersonWorkJournall(i).M01_linkdivision Then
                             ' M01_workday is zero-based by day of month. The "dd" string is
                             ' coerced to a number, e.g. "05" gives index 4.
-                            xl_line = Split(rPersonWorkJournall(i).M01_workday(Val(newHolyday - 1)), "|")
+                            xl_line = Split(rPersonWorkJournall(i).M01_workday(Val(dayOfMonth - 1)), "|")
 
                             If xl_line.Length >= 2 Then
 
@@ -744,7 +744,7 @@ Public Class PersonWorkDisp1D
         If mctl.Length > 2 Then
             If mctl(2) = "Bd" And mctl(1) <> "精神科輪番" Then
                 sender.backcolor = Color.FromName(rPersonWork1day(0).M90_yobi32)
-                Set_SfiftCode = Trim(mctl(1))
+                Set_ShiftCode = Trim(mctl(1))
 
                 Dim vPos As Point = Cursor.Position
                 ' Items are rebuilt on each click, and their text must match the Case strings in
@@ -782,10 +782,10 @@ Public Class PersonWorkDisp1D
                 Dim LeftX, TopY As Integer
                 SignInPosition(Me, ContextMenuStrip1, Val(rPersonWorkList(0).M90_yobi21), Val(rPersonWorkList(0).M90_yobi20), LeftX, TopY)
 
-                ' Set_SfiftCode comes from the clicked label. Sfift_idx also addresses R_Name
+                ' Set_ShiftCode comes from the clicked label. Shift_idx also addresses R_Name
                 ' because SectionDataIn keeps the two arrays parallel.
-                Dim Sfift_idx As Integer = Array.IndexOf(rShiftCode, Set_SfiftCode)
-                If InputUserPass(rShiftName(Sfift_idx) & "の利用者情報を入力してください。", "利用者認証", LeftX, TopY, "UserEmpty", "") = False Then
+                Dim Shift_idx As Integer = Array.IndexOf(rShiftCode, Set_ShiftCode)
+                If InputUserPass(rShiftName(Shift_idx) & "の利用者情報を入力してください。", "利用者認証", LeftX, TopY, "UserEmpty", "") = False Then
                     Initial_LabelColor()
                     Exit Sub
                 End If
@@ -795,11 +795,11 @@ Public Class PersonWorkDisp1D
                         ' Any open editor is closed so only one instance stays on the shared
                         ' reference.
                         cPersonWorkInput?.Close()
-                        cPersonWorkInput = New PersonWorkInput("", newday, R_Name(Sfift_idx).M09_namecode, AuthenticatedUserID, "", "")
+                        cPersonWorkInput = New PersonWorkInput("", newday, R_Name(Shift_idx).M09_namecode, AuthenticatedUserID, "", "")
                         cPersonWorkInput.Show()
                     Case Else
                         cPersonWorkInput1D?.Close()
-                        cPersonWorkInput1D = New PersonWorkInput1D("", newday, R_Name(Sfift_idx).M09_namecode, AuthenticatedUserID, Set_LabelTag, "")
+                        cPersonWorkInput1D = New PersonWorkInput1D("", newday, R_Name(Shift_idx).M09_namecode, AuthenticatedUserID, Set_LabelTag, "")
                         cPersonWorkInput1D.Show()
                 End Select
 
@@ -1276,11 +1276,10 @@ Public Class PersonWorkDisp1D
     End Function
 
     Private Sub LblDate_Click(sender As Object, e As EventArgs) Handles LblDate.Click
-        ' xpos is built from vertical measures and ypos from horizontal ones, which places the
-        ' calendar 5 pixels under the date label.
-        Dim xpos As Integer = Me.Top + SystemInformation.CaptionHeight + LblDate.Top + LblDate.Height + 5
-        Dim ypos As Integer = Me.Left + LblDate.Left
-        Dim cl As New PwCalendar("", newday, xpos, ypos, "", "")
+        ' The calendar is placed 5 pixels under the date label.
+        Dim calTop As Integer = Me.Top + SystemInformation.CaptionHeight + LblDate.Top + LblDate.Height + 5
+        Dim calLeft As Integer = Me.Left + LblDate.Left
+        Dim cl As New PwCalendar("", newday, calTop, calLeft, "", "")
         Dim selectedDay As Date
 
         cl.ShowDialog()

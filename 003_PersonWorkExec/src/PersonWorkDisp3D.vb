@@ -49,7 +49,7 @@ Public Class PersonWorkDisp3D
     Private Grid_FontName As String
     Private Grid_FontSize As Single
 
-    Private Set_SfiftCode As String = ""            'クリックされた部署直
+    Private Set_ShiftCode As String = ""            'クリックされた部署直
     Private Set_Date As Date                        'クリックされた日
 
     Sub New()
@@ -552,9 +552,9 @@ Public Class PersonWorkDisp3D
 
     Private Sub LblDate_Click(sender As Object, e As EventArgs) Handles LblDate.Click
         ' カレンダーは日付の下に表示する
-        Dim xpos As Integer = Me.Top + SystemInformation.CaptionHeight + LblDate.Top + LblDate.Height + 5
-        Dim ypos As Integer = Me.Left + LblDate.Left
-        Dim cl As New PwCalendar("", Start_NewDay, xpos, ypos, "", "")
+        Dim calTop As Integer = Me.Top + SystemInformation.CaptionHeight + LblDate.Top + LblDate.Height + 5
+        Dim calLeft As Integer = Me.Left + LblDate.Left
+        Dim cl As New PwCalendar("", Start_NewDay, calTop, calLeft, "", "")
         Dim selectedDay As Date
 
         cl.ShowDialog()
@@ -577,7 +577,7 @@ Public Class PersonWorkDisp3D
         Dim wCode As String = CStr(grid.Columns(e.ColumnIndex).Tag)
         If wCode = "" Then Exit Sub
 
-        Set_SfiftCode = wCode
+        Set_ShiftCode = wCode
         ' 見出しをクリックした場合は先頭日
         Set_Date = Start_NewDay.AddDays(Math.Max(0, e.RowIndex))
 
@@ -597,20 +597,20 @@ Public Class PersonWorkDisp3D
                 Dim LeftX, TopY As Integer
                 SignInPosition(Me, ContextMenuStrip1, Val(rPersonWorkList(0).M90_yobi21), Val(rPersonWorkList(0).M90_yobi20), LeftX, TopY)
 
-                Dim Sfift_idx As Integer = Array.IndexOf(rShiftCode, Set_SfiftCode)
-                If InputUserPass(rShiftName(Sfift_idx) & "の利用者情報を入力してください。", "利用者認証", LeftX, TopY, "UserEmpty", "") = False Then
+                Dim Shift_idx As Integer = Array.IndexOf(rShiftCode, Set_ShiftCode)
+                If InputUserPass(rShiftName(Shift_idx) & "の利用者情報を入力してください。", "利用者認証", LeftX, TopY, "UserEmpty", "") = False Then
                     Exit Sub
                 End If
 
                 Select Case ClickedItem
                     Case "日当直者設定 (1か月)"
                         cPersonWorkInput?.Close()
-                        cPersonWorkInput = New PersonWorkInput("", Set_Date, Set_SfiftCode, AuthenticatedUserID, "", "")
+                        cPersonWorkInput = New PersonWorkInput("", Set_Date, Set_ShiftCode, AuthenticatedUserID, "", "")
                         cPersonWorkInput.Show()
                     Case Else
                         ' ３日表示と同じ３日間を入力する
                         cPersonWorkInput3D?.Close()
-                        cPersonWorkInput3D = New PersonWorkInput3D("", Start_NewDay, Set_SfiftCode, AuthenticatedUserID, "", "")
+                        cPersonWorkInput3D = New PersonWorkInput3D("", Start_NewDay, Set_ShiftCode, AuthenticatedUserID, "", "")
                         cPersonWorkInput3D.Show()
                 End Select
 

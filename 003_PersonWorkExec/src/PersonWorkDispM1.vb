@@ -38,7 +38,7 @@ Public Class PersonWorkDispM1
     '次の見出しの無い列と結合して rShiftName の名前を付ける。
     Private Const FixCols As Integer = 4
 
-    Private Set_SfiftCode As String
+    Private Set_ShiftCode As String
     Private Set_Day As Date
 
     Private Sub Me_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -373,7 +373,7 @@ Public Class PersonWorkDispM1
         If e.RowIndex < 0 OrElse e.ColumnIndex < FixCols Then Exit Sub
 
         GridMain.CurrentCell = GridMain.Rows(e.RowIndex).Cells(e.ColumnIndex)
-        Set_SfiftCode = Split(GridMain.Columns(e.ColumnIndex).Tag, "|")(0)
+        Set_ShiftCode = Split(GridMain.Columns(e.ColumnIndex).Tag, "|")(0)
         Set_Day = GridMain.Rows(e.RowIndex).Tag
 
         Dim vPos As Point = Cursor.Position
@@ -391,23 +391,23 @@ Public Class PersonWorkDispM1
                 Dim LeftX, TopY As Integer
                 SignInPosition(Me, ContextMenuStrip1, Val(rPersonWorkList(0).M90_yobi21), Val(rPersonWorkList(0).M90_yobi20), LeftX, TopY)
 
-                Dim Sfift_idx As Integer = -1
+                Dim Shift_idx As Integer = -1
                 For i As Integer = 0 To R_Name_Cnt
-                    If R_Name(i).M09_namecode.Trim = Set_SfiftCode Then
-                        Sfift_idx = i
+                    If R_Name(i).M09_namecode.Trim = Set_ShiftCode Then
+                        Shift_idx = i
                         Exit For
                     End If
                 Next
-                If Sfift_idx = -1 Then Exit Sub
+                If Shift_idx = -1 Then Exit Sub
 
-                If InputUserPass(R_Name(Sfift_idx).M09_namename & "の利用者情報を入力してください。", "利用者認証", LeftX, TopY, "UserEmpty", "") = False Then
+                If InputUserPass(R_Name(Shift_idx).M09_namename & "の利用者情報を入力してください。", "利用者認証", LeftX, TopY, "UserEmpty", "") = False Then
                     Exit Sub
                 End If
 
                 ' Any open editor is closed so only one instance stays on the shared reference. The
                 ' input form saves with its own month; on close it reopens this view on that month.
                 cPersonWorkInput?.Close()
-                cPersonWorkInput = New PersonWorkInput("", Set_Day, R_Name(Sfift_idx).M09_namecode, AuthenticatedUserID, "", "")
+                cPersonWorkInput = New PersonWorkInput("", Set_Day, R_Name(Shift_idx).M09_namecode, AuthenticatedUserID, "", "")
                 cPersonWorkInput.Show()
         End Select
 
@@ -424,11 +424,10 @@ Public Class PersonWorkDispM1
     End Sub
 
     Private Sub LblDate_Click(sender As Object, e As EventArgs) Handles LblDate.Click
-        ' As in the 1-day view: the first position is vertical and the second horizontal, which places
-        ' the calendar 5 pixels under the date label.
-        Dim xpos As Integer = Me.Top + SystemInformation.CaptionHeight + LblDate.Top + LblDate.Height + 5
-        Dim ypos As Integer = Me.Left + LblDate.Left
-        Dim cl As New PwCalendar("", TargetDate, xpos, ypos, "", "")
+        ' As in the 1-day view, the calendar is placed 5 pixels under the date label.
+        Dim calTop As Integer = Me.Top + SystemInformation.CaptionHeight + LblDate.Top + LblDate.Height + 5
+        Dim calLeft As Integer = Me.Left + LblDate.Left
+        Dim cl As New PwCalendar("", TargetDate, calTop, calLeft, "", "")
         Dim selectedDay As Date
 
         cl.ShowDialog()

@@ -559,7 +559,7 @@ Partial Public Class PersonWorkInput
             ' The journal buffer is reset and given a new start key before anything is spooled.
             LogSpool("Clear")
 
-            Dim logActuramt As Integer = 0
+            Dim logCount As Integer = 0
             Dim backCode As String = ""
             Dim backName As String = ""
             Dim backTel As String = ""
@@ -609,7 +609,7 @@ Partial Public Class PersonWorkInput
                         targetTantou_Code, targetTantou_Name, targetTantou_Tel, backCode, backName, backTel)
                         ' This counts calls, not entries. LogSpool itself drops entries whose
                         ' code, name and phone are unchanged.
-                        logActuramt += 1
+                        logCount += 1
                     End If
                 End If
 
@@ -629,13 +629,13 @@ Partial Public Class PersonWorkInput
                     targetDiv = "2"
                     LogSpool("U", "AutoSet", targetDiv, DateSerial(TargetDate.Year, TargetDate.Month, targetCol), CStr(1 + dataIndex),
                         targetTantou_Code, targetTantou_Name, targetTantou_Tel, backCode, backName, backTel)
-                    logActuramt += 1
+                    logCount += 1
                 End If
 
             Next
 
             ' Nothing is sent when no slot was written.
-            If logActuramt > 0 Then
+            If logCount > 0 Then
                 If Not LogSpool("Write") Then
                     MessageBox.Show("ログの書き込みに失敗しました。", caption, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If

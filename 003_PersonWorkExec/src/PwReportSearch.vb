@@ -1671,12 +1671,11 @@ Public Class PwReportSearch
             '改行,半角スペースを区切り文字にしてすべてのblock間の検索文字に色をつける
 
             Dim value As String = e.FormattedValue.ToString
-            Dim earchw As String = TxtSearch.Text
-            If earchw = "" Then
+            Dim searchText As String = TxtSearch.Text
+            If searchText = "" Then
                 Exit Sub
             End If
-            Dim earchc As Color = Color.Red
-            Dim earchBrush As New SolidBrush(earchc)
+            Dim searchBrush As New SolidBrush(Color.Red)
 
             'セルの背景,枠を塗りつぶす
             'セルの標準のテキストの高さ
@@ -1726,14 +1725,14 @@ Public Class PwReportSearch
 
                 ' A line without the search text is not split. It is wrapped as one black run at
                 ' nextRow.
-                If hitLine.Contains(earchw) = False Then
+                If hitLine.Contains(searchText) = False Then
                     '１行ごとループ：１行の描画とリターン
                     GoTo nextRow
                 End If
                 ' Splitting on the search text leaves the pieces between matches, and each match
                 ' sits between piece n and piece n + 1. For example, "xAx" searched for "A" gives
                 ' {"x","x"}, and one red "A" is drawn after the first piece.
-                tmpinfo = hitLine.Split({earchw}, StringSplitOptions.None)
+                tmpinfo = hitLine.Split({searchText}, StringSplitOptions.None)
                 contln = 0
                 For n As Integer = 0 To tmpinfo.Length - 1
                     oneword = tmpinfo(n)
@@ -1791,13 +1790,13 @@ Public Class PwReportSearch
                         xPosi -= 4.0F
                     End If
                     If n < tmpinfo.Length - 1 Then
-                        'earchc
-                        oneword = earchw
+                        '検索語（赤）
+                        oneword = searchText
                         Do Until oneword = ""
                             oneWordWidth = e.Graphics.MeasureString(oneword, e.CellStyle.Font).Width
                             If xCnt + oneWordWidth <= bounds.Width Then
                                 'bounds幅以内 文字追加
-                                e.Graphics.DrawString(oneword, e.CellStyle.Font, earchBrush, xPosi, yPosi)
+                                e.Graphics.DrawString(oneword, e.CellStyle.Font, searchBrush, xPosi, yPosi)
                                 xPosi += oneWordWidth
                                 xCnt += oneWordWidth
                                 Exit Do
@@ -1826,7 +1825,7 @@ Public Class PwReportSearch
                             Next
                             If tmpText <> "" Then
                                 '上記１文字ループの結果bounds幅内となった文字
-                                e.Graphics.DrawString(tmpText, e.CellStyle.Font, earchBrush, xPosi, yPosi)
+                                e.Graphics.DrawString(tmpText, e.CellStyle.Font, searchBrush, xPosi, yPosi)
                             End If
                             '改行
                             xPosi = bounds2.X
@@ -1893,7 +1892,7 @@ Row_OK:
 
             'クリップを元に戻す
             e.Graphics.ResetClip()
-            earchBrush.Dispose()
+            searchBrush.Dispose()
 
             ' Stops the grid from painting its own text over the custom text.
             e.Handled = True

@@ -114,16 +114,16 @@ Module UserSignIn
     Friend Sub SignInPosition(ByVal form As Form, ByVal menu As ContextMenuStrip, ByVal width As Double, ByVal height As Double, ByRef LeftX As Integer, ByRef TopY As Integer)
         Dim MitotalWidth As Single = 0
         Dim vMonitor As String = "L"
-        Dim vMonitortCount As Single = 0
+        Dim vMonitorCount As Single = 0
         Dim Screen_ As System.Windows.Forms.Screen
         For Each Screen_ In System.Windows.Forms.Screen.AllScreens
             MitotalWidth += Screen_.Bounds.Width
             ' A screen at negative X lies left of the primary one. With a single screen, vMonitor
             ' is cleared below.
             If Screen_.Bounds.X < 0 Then vMonitor = "R"
-            vMonitortCount += 1
+            vMonitorCount += 1
         Next
-        If vMonitortCount = 1 Then vMonitor = ""
+        If vMonitorCount = 1 Then vMonitor = ""
 
         Dim vScreen As System.Windows.Forms.Screen = System.Windows.Forms.Screen.FromControl(form)
         LeftX = menu.Left
