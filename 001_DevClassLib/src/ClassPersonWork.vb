@@ -49,7 +49,7 @@ Public Class ClassPersonWork
 
     Public Sub New()
         Call PersonWorkFieldSet()
-        ReDim KeyD_PersonWork.M01_Yobi(19)
+        ReDim KeyD_PersonWork.M01_Yobi(Yobi_su)
         KeyIN_PersonWork = ""
         KeyAndOr = ""
         KeyMaskStatus = ""

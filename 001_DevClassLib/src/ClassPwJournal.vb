@@ -47,8 +47,7 @@ Public Class ClassPwJournal
 
 
     ''' <summary>
-    ''' The Yobi loops elsewhere use the literal bounds 0 To 2, not this constant, so changing it
-    ''' alone resizes nothing.
+    ''' The number of Yobi fields: M20_Yobi runs from 0 to Yobi_Cnt - 1.
     ''' </summary>
     Public Const Yobi_Cnt As Integer = 3
 
@@ -81,7 +80,7 @@ Public Class ClassPwJournal
 		Call JournalFieldSet()
 
 		'予備の初期化
-		ReDim KeyD_Journal.M20_Yobi(2)
+		ReDim KeyD_Journal.M20_Yobi(Yobi_Cnt - 1)
 
 		KeyIN_Journal = "" 	'キー情報の初期化
 	End Sub
@@ -119,7 +118,7 @@ Public Class ClassPwJournal
 
         ' Fills slots 20 to 22 with Yobi1, Yobi2 and Yobi3, which JournalGetRows reads back into
         ' M20_Yobi(0) to M20_Yobi(2).
-        For i = 0 To 2
+        For i = 0 To Yobi_Cnt - 1
             FieldNames(20 + i) = "Yobi" & (1 + i)
         Next
 
@@ -230,7 +229,7 @@ Public Class ClassPwJournal
                 With Back_Journal(i)
                     .M20_Yobi = Nothing
                     ' Each element needs its own three-slot Yobi array before values are assigned.
-                    ReDim .M20_Yobi(2)
+                    ReDim .M20_Yobi(Yobi_Cnt - 1)
 
                     ' Type_Null turns a database NULL into a single space, so loaded fields are
                     ' never Nothing.
@@ -256,7 +255,7 @@ Public Class ClassPwJournal
                     .M20_Before3 = Type_Null(RowsArray(19, i))
 
                     Dim j As Integer
-                    For j = 0 To 2
+                    For j = 0 To Yobi_Cnt - 1
                         .M20_Yobi(j) = Type_Null(RowsArray(20 + j, i))
                     Next
                     .M20_AddDate = Type_Null(RowsArray(23, i))
@@ -341,10 +340,10 @@ DB_DisConnect:
 	''' </summary>
 	Public Sub JournalClear(ByRef targetPhoneRec As Type_PwJournal)
 
-		ReDim targetPhoneRec.M20_Yobi(2)
+		ReDim targetPhoneRec.M20_Yobi(Yobi_Cnt - 1)
 
 		Dim n As Integer
-		For n = 0 To 2
+		For n = 0 To Yobi_Cnt - 1
 			targetPhoneRec.M20_Yobi(n) = ""
 		Next
 
@@ -385,9 +384,9 @@ DB_DisConnect:
 		' have at least three Yobi slots.
 		ParaB = ParaA
         '配列は手動で転送
-        ReDim ParaB.M20_Yobi(2)
+        ReDim ParaB.M20_Yobi(Yobi_Cnt - 1)
         Dim i As Integer
-		For i = 0 To 2
+		For i = 0 To Yobi_Cnt - 1
 			ParaB.M20_Yobi(i) = ParaA.M20_Yobi(i)
 		Next
     End Sub
@@ -469,7 +468,7 @@ DB_DisConnect:
         recSet.Fields("Before3").Value = updateRecord.M20_Before3
 
 		' updateRecord.M20_Yobi needs at least three elements.
-		For i = 0 To 2
+		For i = 0 To Yobi_Cnt - 1
 			recSet.Fields("Yobi" & (1 + i)).Value = updateRecord.M20_Yobi(i)
 		Next
 
@@ -527,7 +526,7 @@ DB_DisConnect:
 			strSql = strSql & ",Before3"
 
 			Dim n As Integer
-			For n = 0 To 2
+			For n = 0 To Yobi_Cnt - 1
 				strSql = strSql & ",Yobi" & (1 + n)
 			Next
 
@@ -559,7 +558,7 @@ DB_DisConnect:
 			strSql = strSql & "','" & EscapeSql(targetRec.M20_Before3)
 
 			Dim k As Integer
-			For k = 0 To 2
+			For k = 0 To Yobi_Cnt - 1
 
 				strSql = strSql & "','" & EscapeSql(targetRec.M20_Yobi(k))
 			Next
@@ -622,7 +621,7 @@ DB_DisConnect:
                         strSql = strSql & ",Before2"
                         strSql = strSql & ",Before3"
                         Dim n As Integer
-                        For n = 0 To 2
+                        For n = 0 To Yobi_Cnt - 1
                             strSql = strSql & ",Yobi" & (1 + n)
                         Next
                         strSql = strSql & ",AddDate"
@@ -652,7 +651,7 @@ DB_DisConnect:
                         strSql = strSql & "','" & EscapeSql(.M20_Before3)
 
                         Dim k As Integer
-                        For k = 0 To 2
+                        For k = 0 To Yobi_Cnt - 1
 
                             strSql = strSql & "','" & EscapeSql(.M20_Yobi(k))
                         Next

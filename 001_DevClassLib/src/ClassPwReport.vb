@@ -77,7 +77,7 @@ Public Class ClassPwReport
         ' FieldNames must be set before any GetRows call, because it fixes the column positions
         ' that ReportGetRows reads by index.
         TablelFieldSet()
-        ReDim KeyD_Report.M02_Yobi(10)
+        ReDim KeyD_Report.M02_Yobi(Yobi_Cnt)
         KeyIN_Report = ""
     End Sub
     Private Sub TablelFieldSet()
@@ -381,7 +381,7 @@ PhoneGetRows_ErrEnd:
     Public Sub ReportClear(ByRef targetPhoneRec As Type_PwReport)
         '----- PhoneRecをクリアする。
 
-        ReDim targetPhoneRec.M02_Yobi(10)
+        ReDim targetPhoneRec.M02_Yobi(Yobi_Cnt)
         Dim k As Integer
         For k = 0 To Yobi_Cnt
             targetPhoneRec.M02_Yobi(k) = ""

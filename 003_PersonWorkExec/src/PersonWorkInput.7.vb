@@ -345,7 +345,7 @@ Partial Public Class PersonWorkInput
 
                         ' Walks the 42 cells of a six-week calendar. RowIndex is the week's row
                         ' with Mod 3 = 0, so the name goes 1 + slot rows below it.
-                        For WeekIndex As Integer = 0 To 41
+                        For WeekIndex As Integer = 0 To CalendarBoxCount - 1
                             RowIndex = (WeekIndex \ 7) * 3
                             If Day_LinkDiv = "1" Then
                                 ColIndex = WeekIndex Mod 7

@@ -166,7 +166,7 @@ Partial Public Class PersonWorkInput
             If ChkCalendarSeparate.Checked = True Then
 
                 ' 42 cells cover six weeks of seven days, the most any month can span.
-                For inDx = 0 To 41
+                For inDx = 0 To CalendarBoxCount - 1
                     ' In the separate layout each week has three rows: the day number, then two
                     ' name rows. Columns 0 to 6 hold one calendar and columns 7 to 13 the other.
                     rowIndex = (inDx \ 7) * 3
@@ -246,7 +246,7 @@ Partial Public Class PersonWorkInput
 
             Else
 
-                For inDx = 0 To 41
+                For inDx = 0 To CalendarBoxCount - 1
                     ' In the combined layout each week has four rows: day number, titles, then two
                     ' name rows. Each day takes two columns, the even one for Col1 and the odd one
                     ' for Col2.
@@ -369,7 +369,7 @@ Partial Public Class PersonWorkInput
 
             If ChkCalendarSeparate.Checked = True Then
 
-                For inDx = 0 To 41
+                For inDx = 0 To CalendarBoxCount - 1
                     rowIndex = (inDx \ 7) * 3
                     ColDate = inDx Mod 7
                     KeyOfs = inDx - Me.CalendarFirstWeek + 2
@@ -414,7 +414,7 @@ Partial Public Class PersonWorkInput
 
             Else
 
-                For inDx = 0 To 41
+                For inDx = 0 To CalendarBoxCount - 1
                     rowIndex = (inDx \ 7) * 4
                     ColDate = (inDx Mod 7) * 2
                     KeyOfs = inDx - Me.CalendarFirstWeek + 2

@@ -249,7 +249,7 @@ Partial Public Class TemplateBuilder
                                             ' Shrinking stops at 10: a height of 11 becomes 10,
                                             ' then further Up presses do nothing, while growing
                                             ' has no upper limit.
-                                            If wCtrl.Height > 10 Then
+                                            If wCtrl.Height > MIN_CtrlHeight Then
                                                 wCtrl.Height -= 1
                                                 .CtrlHeight = wCtrl.Height
                                             End If
@@ -257,7 +257,7 @@ Partial Public Class TemplateBuilder
                                             wCtrl.Height += 1
                                             .CtrlHeight = wCtrl.Height
                                         Case Keys.Left
-                                            If wCtrl.Width > 10 Then
+                                            If wCtrl.Width > MIN_CtrlWidth Then
                                                 wCtrl.Width -= 1
                                                 .CtrlWidth = wCtrl.Width
                                             End If
@@ -291,7 +291,7 @@ Partial Public Class TemplateBuilder
                                     ' The undo entry is added before the limit check, so it is
                                     ' added even when the height stays at 10.
                                     Undo_Add("サイズ高さ", CtrlTargetIndex)
-                                    If wCtrl.Height > 10 Then
+                                    If wCtrl.Height > MIN_CtrlHeight Then
                                         wCtrl.Height -= 1
                                         .CtrlHeight = wCtrl.Height
                                     End If
@@ -302,7 +302,7 @@ Partial Public Class TemplateBuilder
                                 Case Keys.Left
                                     Undo_Add("サイズ幅", CtrlTargetIndex)
                                     ' The same limit of 10 applies to width as to height.
-                                    If wCtrl.Width > 10 Then
+                                    If wCtrl.Width > MIN_CtrlWidth Then
                                         wCtrl.Width -= 1
                                         .CtrlWidth = wCtrl.Width
                                     End If

@@ -64,7 +64,7 @@ Partial Public Class TemplateBuilder
                     If ctl.ForeColor.Trim = "" Then ctl.ForeColor = "Black"
                     If ctl.BackColor.Trim = "" Then ctl.BackColor = "LightYellow"
                     If ctl.FontName.Trim = "" Then ctl.FontName = DEFAULT_FONT_NAME
-                    If ctl.FontSize <= 0 Then ctl.FontSize = 11.25
+                    If ctl.FontSize <= 0 Then ctl.FontSize = DEFAULT_FONT_SIZE
                     ctl.Ctrl = lbl
                     lbl.Name = ctl.CtrlName
                     lbl.Text = ctl.CtrlText
@@ -129,7 +129,7 @@ Partial Public Class TemplateBuilder
                     If ctl.ForeColor.Trim = "" Then ctl.ForeColor = "Black"
                     If ctl.BackColor.Trim = "" Then ctl.BackColor = "White"
                     If ctl.FontName.Trim = "" Then ctl.FontName = DEFAULT_FONT_NAME
-                    If ctl.FontSize <= 0 Then ctl.FontSize = 11.25
+                    If ctl.FontSize <= 0 Then ctl.FontSize = DEFAULT_FONT_SIZE
                     ctl.Ctrl = txt
                     txt.Name = ctl.CtrlName
                     txt.Text = ctl.CtrlText
@@ -176,7 +176,7 @@ Partial Public Class TemplateBuilder
                     If ctl.ForeColor.Trim = "" Then ctl.ForeColor = "Black"
                     If ctl.BackColor.Trim = "" Then ctl.BackColor = "WhiteSmoke"
                     If ctl.FontName.Trim = "" Then ctl.FontName = DEFAULT_FONT_NAME
-                    If ctl.FontSize <= 0 Then ctl.FontSize = 11.25
+                    If ctl.FontSize <= 0 Then ctl.FontSize = DEFAULT_FONT_SIZE
                     ctl.Ctrl = chk
                     chk.Name = ctl.CtrlName
                     chk.Text = ctl.CtrlText
@@ -230,7 +230,7 @@ Partial Public Class TemplateBuilder
                     If ctl.ForeColor.Trim = "" Then ctl.ForeColor = "Black"
                     If ctl.BackColor.Trim = "" Then ctl.BackColor = "WhiteSmoke"
                     If ctl.FontName.Trim = "" Then ctl.FontName = DEFAULT_FONT_NAME
-                    If ctl.FontSize <= 0 Then ctl.FontSize = 11.25
+                    If ctl.FontSize <= 0 Then ctl.FontSize = DEFAULT_FONT_SIZE
                     ctl.Ctrl = cmb
                     cmb.Name = ctl.CtrlName
                     cmb.Text = ""
@@ -285,7 +285,7 @@ Partial Public Class TemplateBuilder
                         ctl.Status = "Add"
                     End If
                     If ctl.FontName.Trim = "" Then ctl.FontName = DEFAULT_FONT_NAME
-                    If ctl.FontSize <= 0 Then ctl.FontSize = 11.25
+                    If ctl.FontSize <= 0 Then ctl.FontSize = DEFAULT_FONT_SIZE
                     ctl.Ctrl = pic
                     pic.Name = ctl.CtrlName
                     pic.Width = ctl.CtrlWidth
@@ -343,7 +343,7 @@ Partial Public Class TemplateBuilder
                         ctl.Status = "Add"
                     End If
                     If ctl.FontName.Trim = "" Then ctl.FontName = DEFAULT_FONT_NAME
-                    If ctl.FontSize <= 0 Then ctl.FontSize = 11.25
+                    If ctl.FontSize <= 0 Then ctl.FontSize = DEFAULT_FONT_SIZE
                     ctl.Ctrl = web
                     web.Name = ctl.CtrlName
                     web.Width = ctl.CtrlWidth
@@ -401,7 +401,7 @@ Partial Public Class TemplateBuilder
                         ctl.Status = "Add"
                     End If
                     If ctl.FontName.Trim = "" Then ctl.FontName = DEFAULT_FONT_NAME
-                    If ctl.FontSize <= 0 Then ctl.FontSize = 11.25
+                    If ctl.FontSize <= 0 Then ctl.FontSize = DEFAULT_FONT_SIZE
                     ctl.Ctrl = btn
                     btn.Name = ctl.CtrlName
                     btn.Text = ctl.CtrlText

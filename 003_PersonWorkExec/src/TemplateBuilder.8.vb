@@ -547,7 +547,7 @@ Partial Public Class TemplateBuilder
                 Dim targetName As Control = .Ctrl   'ctrlの命名規則は"(tab", ...)
                 ' Empty name and size of 0 or less fall back to DEFAULT_FONT_NAME at 11.25.
                 If newFontName = "" Then newFontName = DEFAULT_FONT_NAME   'プロパティの登録クリア時
-                If newFontSize <= 0 Then newFontSize = 11.25               'プロパティの登録クリア時上に同じ
+                If newFontSize <= 0 Then newFontSize = DEFAULT_FONT_SIZE               'プロパティの登録クリア時上に同じ
                 ' The style is always Regular, so bold or italic on the control is dropped.
                 targetName.Font = New Font(newFontName, newFontSize, FontStyle.Regular)
 
