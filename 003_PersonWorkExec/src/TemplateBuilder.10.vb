@@ -343,7 +343,7 @@ Partial Public Class TemplateBuilder
                         .Other3 = strValue.Trim()
                         StatusUpdate("Edit (個別設定3)")
 
-                    Case YobiOtherStart 'その他4
+                    Case 24 'その他4
                         .Other4 = strValue.Trim()
                         StatusUpdate("Edit (属性)")
 

@@ -416,15 +416,13 @@ Partial Public Class TemplateBuilder
                 MsgAdvice = "個別設定2 ※独自項目"
             Case 23
                 MsgAdvice = "個別設定3 ※独自項目"
-            ' These constants are used here as row numbers (24 and 27). Changing them moves these
-            ' help texts to other rows.
-            Case YobiOtherStart
+            Case 24
                 MsgAdvice = "属性 ※独自項目"
             Case 25
                 MsgAdvice = "複数コントロールを連携させたり特殊な表示を行う際のコマンド指定（連携:FileSearch/連携:ペア/連携:引数 等）"
             Case 26
                 MsgAdvice = "連携時の関連コントロール名や追加情報等"
-            Case YobiOtherCnt
+            Case 27
                 MsgAdvice = "カーソルの移動順"
             ' Rows 28 to 54 share one message. Rows not listed clear the label.
             Case 28 To 54

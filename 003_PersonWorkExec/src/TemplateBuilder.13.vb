@@ -96,9 +96,7 @@ Partial Public Class TemplateBuilder
             ' Copies of this structure share one YobiOther array. ReDim gives this instance a new
             ' array, so clearing it leaves a copy's entries alone.
             ReDim YobiOther(YobiOtherCnt - 1)
-            ' This loop writes indexes 0 to 26, so YobiOtherCnt must be at least 27 or the
-            ' assignment throws. Any slot above 26 is left as Nothing, not "".
-            For i As Integer = 0 To 26
+            For i As Integer = 0 To YobiOtherCnt - 1
                 YobiOther(i) = ""
             Next
             Me.Status = ""

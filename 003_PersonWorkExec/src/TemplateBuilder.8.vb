@@ -222,23 +222,20 @@ Partial Public Class TemplateBuilder
                         GridProperty.Item(1, 22).Value = .Other2
                         GridProperty.Item(0, 23).Value = "個別設定3 (yobi19)"
                         GridProperty.Item(1, 23).Value = .Other3
-                        GridProperty.Item(0, YobiOtherStart + 0).Value = "属性 (yobi20)"
-                        GridProperty.Item(1, YobiOtherStart + 0).Value = .Other4
-                        GridProperty.Item(0, YobiOtherStart + 1).Value = "関連設定名 (yobi21)"
-                        GridProperty.Item(1, YobiOtherStart + 1).Value = .RelationName
-                        GridProperty.Item(0, YobiOtherStart + 2).Value = "関連設定ﾃﾞｰﾀ (yobi22)"
-                        GridProperty.Item(1, YobiOtherStart + 2).Value = .RelationData
-                        ' YobiOtherCnt (27) is used here as a row index, giving TabIndex the row
-                        ' between the three YobiOtherStart rows (24 to 26) and the YobiOther
-                        ' block.
-                        GridProperty.Item(0, YobiOtherCnt).Value = "TabIndex (yobi23)"
-                        GridProperty.Item(1, YobiOtherCnt).Value = If(.TabIndex = Nothing OrElse .TabIndex = 0, "", CStr(.TabIndex))
-                        For i As Integer = 0 To 26
+                        GridProperty.Item(0, 24).Value = "属性 (yobi20)"
+                        GridProperty.Item(1, 24).Value = .Other4
+                        GridProperty.Item(0, 25).Value = "関連設定名 (yobi21)"
+                        GridProperty.Item(1, 25).Value = .RelationName
+                        GridProperty.Item(0, 26).Value = "関連設定ﾃﾞｰﾀ (yobi22)"
+                        GridProperty.Item(1, 26).Value = .RelationData
+                        GridProperty.Item(0, 27).Value = "TabIndex (yobi23)"
+                        GridProperty.Item(1, 27).Value = If(.TabIndex = Nothing OrElse .TabIndex = 0, "", CStr(.TabIndex))
+                        For i As Integer = 0 To YobiOtherCnt - 1
                             ' Rows 28 to 54 hold the 27 YobiOther entries, but their labels run
                             ' from yobi24 to yobi50 (i = 0 gives row 28 labelled yobi24), so a row
                             ' number and its label number always differ by four.
-                            GridProperty.Item(0, YobiOtherStart + 4 + i).Value = "その他 (yobi" & YobiOtherStart + i & ")"
-                            GridProperty.Item(1, YobiOtherStart + 4 + i).Value = .YobiOther(i)
+                            GridProperty.Item(0, 28 + i).Value = "その他 (yobi" & YobiOtherStart + i & ")"
+                            GridProperty.Item(1, 28 + i).Value = .YobiOther(i)
                         Next
                         GridProperty.Item(0, 55).Value = "最終更新項目"
                         GridProperty.Item(1, 55).Value = .Status

@@ -186,7 +186,7 @@ Partial Class TemplateBuilder
         CmbControls.FormattingEnabled = True
         CmbControls.Location = New Point(4, 3)
         CmbControls.Name = "CmbControls"
-        CmbControls.Size = New Size(169, YobiOtherCnt)
+        CmbControls.Size = New Size(169, 27)
         CmbControls.Sorted = True
         CmbControls.TabIndex = 1004
         ' 
@@ -314,7 +314,7 @@ Partial Class TemplateBuilder
         LblPropertyHeader.ForeColor = Color.Gray
         LblPropertyHeader.Location = New Point(179, 3)
         LblPropertyHeader.Name = "LblPropertyHeader"
-        LblPropertyHeader.Size = New Size(117, YobiOtherStart)
+        LblPropertyHeader.Size = New Size(117, 24)
         LblPropertyHeader.TabIndex = 1104
         LblPropertyHeader.Text = "複数選択モード"
         ' 
@@ -323,7 +323,7 @@ Partial Class TemplateBuilder
         BtnAdd1.Font = New Font("Meiryo UI", 9F, FontStyle.Regular, GraphicsUnit.Point, CByte(128))
         BtnAdd1.Location = New Point(48, 3)
         BtnAdd1.Name = "BtnAdd1"
-        BtnAdd1.Size = New Size(62, YobiOtherStart)
+        BtnAdd1.Size = New Size(62, 24)
         BtnAdd1.TabIndex = 1091
         BtnAdd1.Text = "ラベル"
         BtnAdd1.UseVisualStyleBackColor = True
@@ -343,7 +343,7 @@ Partial Class TemplateBuilder
         BtnAdd2.Font = New Font("Meiryo UI", 9F, FontStyle.Regular, GraphicsUnit.Point, CByte(128))
         BtnAdd2.Location = New Point(110, 3)
         BtnAdd2.Name = "BtnAdd2"
-        BtnAdd2.Size = New Size(62, YobiOtherStart)
+        BtnAdd2.Size = New Size(62, 24)
         BtnAdd2.TabIndex = 1093
         BtnAdd2.Text = "テキスト"
         BtnAdd2.UseVisualStyleBackColor = True
@@ -353,7 +353,7 @@ Partial Class TemplateBuilder
         BtnAdd3.Font = New Font("Meiryo UI", 9F, FontStyle.Regular, GraphicsUnit.Point, CByte(128))
         BtnAdd3.Location = New Point(172, 3)
         BtnAdd3.Name = "BtnAdd3"
-        BtnAdd3.Size = New Size(62, YobiOtherStart)
+        BtnAdd3.Size = New Size(62, 24)
         BtnAdd3.TabIndex = 1094
         BtnAdd3.Text = "チェック"
         BtnAdd3.UseVisualStyleBackColor = True
@@ -363,7 +363,7 @@ Partial Class TemplateBuilder
         BtnAdd4.Font = New Font("Meiryo UI", 9F, FontStyle.Regular, GraphicsUnit.Point, CByte(128))
         BtnAdd4.Location = New Point(234, 3)
         BtnAdd4.Name = "BtnAdd4"
-        BtnAdd4.Size = New Size(62, YobiOtherStart)
+        BtnAdd4.Size = New Size(62, 24)
         BtnAdd4.TabIndex = 1095
         BtnAdd4.Text = "コンボ"
         BtnAdd4.UseVisualStyleBackColor = True
@@ -373,7 +373,7 @@ Partial Class TemplateBuilder
         BtnAdd5.Font = New Font("Meiryo UI", 9F, FontStyle.Regular, GraphicsUnit.Point, CByte(128))
         BtnAdd5.Location = New Point(48, 28)
         BtnAdd5.Name = "BtnAdd5"
-        BtnAdd5.Size = New Size(62, YobiOtherStart)
+        BtnAdd5.Size = New Size(62, 24)
         BtnAdd5.TabIndex = 1096
         BtnAdd5.Text = "ピクチャー"
         BtnAdd5.UseVisualStyleBackColor = True
@@ -383,7 +383,7 @@ Partial Class TemplateBuilder
         BtnAdd6.Font = New Font("Meiryo UI", 9F, FontStyle.Regular, GraphicsUnit.Point, CByte(128))
         BtnAdd6.Location = New Point(110, 28)
         BtnAdd6.Name = "BtnAdd6"
-        BtnAdd6.Size = New Size(62, YobiOtherStart)
+        BtnAdd6.Size = New Size(62, 24)
         BtnAdd6.TabIndex = 1097
         BtnAdd6.Text = "ブラウザ"
         BtnAdd6.UseVisualStyleBackColor = True
@@ -393,7 +393,7 @@ Partial Class TemplateBuilder
         BtnAdd7.Font = New Font("Meiryo UI", 9F, FontStyle.Regular, GraphicsUnit.Point, CByte(128))
         BtnAdd7.Location = New Point(172, 28)
         BtnAdd7.Name = "BtnAdd7"
-        BtnAdd7.Size = New Size(62, YobiOtherStart)
+        BtnAdd7.Size = New Size(62, 24)
         BtnAdd7.TabIndex = 1098
         BtnAdd7.Text = "ボタン"
         BtnAdd7.UseVisualStyleBackColor = True
@@ -518,7 +518,7 @@ Partial Class TemplateBuilder
         BtnCopy.ForeColor = Color.Green
         BtnCopy.Location = New Point(3, 3)
         BtnCopy.Name = "BtnCopy"
-        BtnCopy.Size = New Size(65, YobiOtherStart)
+        BtnCopy.Size = New Size(65, 24)
         BtnCopy.TabIndex = 1109
         BtnCopy.Text = "複製"
         BtnCopy.UseVisualStyleBackColor = True
@@ -543,7 +543,7 @@ Partial Class TemplateBuilder
         BtnItemEdit.ForeColor = Color.FromArgb(CByte(0), CByte(0), CByte(192))
         BtnItemEdit.Location = New Point(3, 28)
         BtnItemEdit.Name = "BtnItemEdit"
-        BtnItemEdit.Size = New Size(65, YobiOtherStart)
+        BtnItemEdit.Size = New Size(65, 24)
         BtnItemEdit.TabIndex = 1111
         BtnItemEdit.Text = "一覧編集"
         BtnItemEdit.UseVisualStyleBackColor = True
@@ -555,7 +555,7 @@ Partial Class TemplateBuilder
         BtnDelete.ForeColor = Color.FromArgb(CByte(192), CByte(0), CByte(0))
         BtnDelete.Location = New Point(73, 3)
         BtnDelete.Name = "BtnDelete"
-        BtnDelete.Size = New Size(65, YobiOtherStart)
+        BtnDelete.Size = New Size(65, 24)
         BtnDelete.TabIndex = 1110
         BtnDelete.Text = "削除"
         BtnDelete.UseVisualStyleBackColor = True
@@ -646,7 +646,7 @@ Partial Class TemplateBuilder
         LblFormWidth.Font = New Font("Meiryo UI", 11.25F, FontStyle.Regular, GraphicsUnit.Point, CByte(128))
         LblFormWidth.Location = New Point(107, 6)
         LblFormWidth.Name = "LblFormWidth"
-        LblFormWidth.Size = New Size(88, YobiOtherStart)
+        LblFormWidth.Size = New Size(88, 24)
         LblFormWidth.TabIndex = 1
         LblFormWidth.Text = "幅：XXX"
         ' 
@@ -655,7 +655,7 @@ Partial Class TemplateBuilder
         LblFormHeight.Font = New Font("Meiryo UI", 11.25F, FontStyle.Regular, GraphicsUnit.Point, CByte(128))
         LblFormHeight.Location = New Point(9, 6)
         LblFormHeight.Name = "LblFormHeight"
-        LblFormHeight.Size = New Size(88, YobiOtherStart)
+        LblFormHeight.Size = New Size(88, 24)
         LblFormHeight.TabIndex = 0
         LblFormHeight.Text = "高さ：XXX"
         ' 
