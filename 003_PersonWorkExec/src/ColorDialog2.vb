@@ -636,10 +636,9 @@ Public Class ColorDialog2
         Dim retData As String = ""
         Try
             Dim w_data() As String = srcString.Split(delimiter)
-            Dim w_pcnt As Integer = CInt(w_data.Length)
             ' An index past the end returns "". A negative index throws, and the exception is
             ' caught, so it also returns "".
-            If targetIndex < w_pcnt Then
+            If targetIndex < w_data.Length Then
                 retData = w_data(targetIndex)
             End If
         Catch ex As Exception

@@ -284,8 +284,7 @@ Public Class GridPreview
         Dim ret As String = ""
         Try
             Dim spData() As String = srcString.Split(CChar(delimiter))
-            Dim dataCnt As Integer = CInt(spData.Length)
-            If (targetIndex < dataCnt) Then ret = spData(targetIndex)
+            If (targetIndex < spData.Length) Then ret = spData(targetIndex)
         Catch ex As Exception
         End Try
         Return ret

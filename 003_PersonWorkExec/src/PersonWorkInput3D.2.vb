@@ -159,7 +159,7 @@ Partial Public Class PersonWorkInput3D
         Dim EmgTimeName As String = PersonWorkConfig.M90_yobi24 ' 時間外
 
         For col As Integer = 0 To DayLabelTable.Length - 1
-            Dim colDate As Date = CDate(TargetDate.AddDays(col))
+            Dim colDate As Date = TargetDate.AddDays(col)
             DayLabelTable(col).Text = colDate.ToString("d日")
             WeekLabelTable(col).Text = colDate.ToString("(ddd)")
             ' PersonHoliday keeps the start month in row 0 and the following month in row 1. Three

@@ -1560,11 +1560,10 @@ Public Class PersonWorkReport
 
     Private Sub Screen_Caputure(ByRef R_MyImage As Bitmap)
         Application.DoEvents()
-        Dim MyImage = New Bitmap(Me.Width, Me.Height)
-        Using g As Graphics = Graphics.FromImage(MyImage)
+        R_MyImage = New Bitmap(Me.Width, Me.Height)
+        Using g As Graphics = Graphics.FromImage(R_MyImage)
             g.CopyFromScreen(Me.Location, Point.Empty, Me.Size)
         End Using
-        R_MyImage = MyImage
     End Sub
 
     Private Function GetUserName(ByVal userCode As String) As String

@@ -677,17 +677,14 @@ Public Class PersonWorkStart
     ''' </summary>
     Public Shared Function CreateImage(ByVal filename As String) As Image
         'イメージファイルの読み込み
-        Dim img As Image
         Using fs As New System.IO.FileStream(
             filename,
             System.IO.FileMode.Open,
             System.IO.FileAccess.Read)
             Using src As Image = Image.FromStream(fs)
-                img = New Bitmap(src)
+                Return New Bitmap(src)
             End Using
         End Using
-
-        Return img
     End Function
 
     Private Function CheckLicense() As Integer
