@@ -39,19 +39,19 @@ Partial Public Class ClassExcel
         Select Case Proc
             Case "1D"
                 MsgTitle = "１日表示 「Excel出力」"
-                XslFile = "１日表示.xlsx" '元のEXECLファイル
+                XslFile = "１日表示.xlsx" '元のEXCELファイル
                 SaveXls = "１日表示日当直表(" & TargetDate & ").xlsx" '出力時のファイル名
             Case "3D"
                 MsgTitle = "３日表示 「Excel出力」"
-                XslFile = "３日表示.xlsx" '元のEXECLファイル
+                XslFile = "３日表示.xlsx" '元のEXCELファイル
                 SaveXls = "３日表示日当直表(" & TargetDate & ").xlsx" '出力時のファイル名
             Case "1M"
                 MsgTitle = "１か月表示 「Excel出力」"
-                XslFile = "１か月表示.xlsx" '元のEXECLファイル
+                XslFile = "１か月表示.xlsx" '元のEXCELファイル
                 SaveXls = "１か月表示日当直表(" & TargetDate & ").xlsx" '出力時のファイル名
             Case "1DR"
                 MsgTitle = "日当直日誌  表示 「Excel出力」"
-                XslFile = "日当直日誌.xlsx" '元のEXECLファイル
+                XslFile = "日当直日誌.xlsx" '元のEXCELファイル
                 ' 1 gives the hard-copy file name, 2 adds ToNityoku, and any other sheet number
                 ' uses the date alone.
                 Select Case SheetsNo
@@ -64,7 +64,7 @@ Partial Public Class ClassExcel
                 End Select
             Case "SR"
                 MsgTitle = "日誌検索 「Excel出力」"
-                XslFile = "日誌検索.xlsx" '元のEXECLファイル
+                XslFile = "日誌検索.xlsx" '元のEXCELファイル
                 Select Case SheetsNo
                     Case 1
                         SaveXls = "日誌検索(" & TargetDate & ")" & ToNityoku & "ﾊｰﾄﾞｺﾋﾟｰ.xlsx" '出力時のファイル名
