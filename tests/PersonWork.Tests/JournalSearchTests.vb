@@ -1,13 +1,13 @@
 Imports PersonWorkExec
 
 ''' <summary>
-''' J11 the journal search (PwReportSearch), opened by the entry's 検索: the person, shift or all
+''' The journal search (PwReportSearch), opened by the entry's 検索: the person, shift or all
 ''' scope over a date range, a question before reading more rows than the limit, column filters, the
 ''' search term (count, cursor and red text), and transfer or copy of an entry into the entry.
 ''' </summary>
 Public Class JournalSearchTests
 
-    ' J11 job: scope, dates, header filter, the term in red, transfer and copy.
+    ' Job: scope, dates, header filter, the term in red, transfer and copy.
     <Fact>
     Public Sub SearchNarrowsByScopeDateAndColumnFindsATermAndTransfersOrCopiesIt()
         Using place As New TestPlace, replies As New Replies
@@ -44,6 +44,15 @@ Public Class JournalSearchTests
                                     Function(c) c.R > 200 AndAlso c.G < 80 AndAlso c.B < 80)
                 End Using
 
+                ' A term in every date: only the rows the filter shows count, and the cursor starts at the first of them.
+                Dim firstShown As Integer = search.GridMain.Rows.GetFirstRow(DataGridViewElementStates.Visible)
+                search.TxtSearch.Text = Left(CStr(search.GridMain(0, firstShown).Value), 4)
+                CallHandler(search, "GridMain_Search", search.TxtSearch.Text)
+                Assert.Equal("3 件", search.LblSearchMsg.Text)
+                Assert.Equal(New Point(0, firstShown), search.GridMain.CurrentCellAddress)
+                search.TxtSearch.Text = "外来処置"
+                CallHandler(search, "GridMain_Search", "外来処置")
+
                 CallHandler(search, "GridMain_Transfer")
                 Assert.Equal("外来処置 2件。特記事項なし。", entry.TxtBody.Text)
                 CallHandler(search, "GridMain_Copy")
@@ -54,7 +63,7 @@ Public Class JournalSearchTests
         End Using
     End Sub
 
-    ' J11 rule: more rows than the limit are read only after はい; いいえ keeps the last scope.
+    ' Rule: more rows than the limit are read only after はい; いいえ keeps the last scope.
     <Fact>
     Public Sub MoreRowsThanTheLimitAreReadOnlyAfterYes()
         Using place As New TestPlace, replies As New Replies
