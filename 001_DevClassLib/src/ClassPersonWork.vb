@@ -278,12 +278,10 @@ PEnd:
 
             Try
                 .Update()
-            Catch
+            Finally
                 objDB.DB_Disconnect(Cnn)
-                Throw
             End Try
         End With
-        objDB.DB_Disconnect(Cnn)
         objDB = Nothing
     End Sub
 
@@ -341,11 +339,9 @@ PEnd:
         SqlCmd = SqlCmd & "')"
         Try
             Cnn.Execute(SqlCmd)
-        Catch
+        Finally
             objDB.DB_Disconnect(Cnn)
-            Throw
         End Try
-        objDB.DB_Disconnect(Cnn)
         objDB = Nothing
     End Sub
 
