@@ -636,9 +636,7 @@ Partial Public Class PersonWorkInput
 
             ' Nothing is sent when no slot was written.
             If logCount > 0 Then
-                If Not LogSpool("Write") Then
-                    MessageBox.Show("ログの書き込みに失敗しました。", caption, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                End If
+                LogSpool("Write")
             End If
 
             Cursor.Current = Cursors.Default
@@ -762,6 +760,7 @@ Partial Public Class PersonWorkInput
                     IsComp = True
 
                 Catch ex As Exception
+                    MessageBox.Show("ログの書き込みに失敗しました。", "ログ書込", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     IsComp = False
                 End Try
 

@@ -318,7 +318,7 @@ Partial Public Class PersonWorkInput
                 End If
             Next
 
-            If UpdCount > 0 AndAlso Not LogSpool("Write") Then MessageBox.Show("ログの書き込みに失敗しました。", ProcTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            If UpdCount > 0 Then Call LogSpool("Write")
 
             Cursor.Current = Cursors.Default
 
@@ -650,7 +650,7 @@ Partial Public Class PersonWorkInput
                 Next
             Next
 
-            If Updatecount > 0 AndAlso Not LogSpool("Write") Then MessageBox.Show("ログの書き込みに失敗しました。", ProcTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            If Updatecount > 0 Then Call LogSpool("Write")
 
             Cursor.Current = Cursors.Default
 

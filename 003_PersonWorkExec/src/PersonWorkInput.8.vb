@@ -359,8 +359,8 @@ Partial Public Class PersonWorkInput
                 Next
 
                 ' Spooled log entries are written only when at least one position was changed.
-                If cn > 0 AndAlso Not LogSpool("Write") Then
-                    MessageBox.Show("ログの書き込みに失敗しました。", Title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                If cn > 0 Then
+                    LogSpool("Write")
                 End If
 
                 Cursor.Current = Cursors.Default
@@ -605,8 +605,8 @@ Partial Public Class PersonWorkInput
                     Next
                 End If
 
-                If n_br > 0 AndAlso Not LogSpool("Write") Then
-                    MessageBox.Show("ログの書き込みに失敗しました。", "削除", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                If n_br > 0 Then
+                    LogSpool("Write")
                 End If
 
                 ' Records are created again only when the delete reports success.
