@@ -895,11 +895,7 @@ Public Class InputPhoneDialog
     End Sub
 
     Public Shared Function CreateImage(ByVal filename As String) As Image
-        Using fs As System.IO.FileStream = New System.IO.FileStream(filename, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-            Using img As Image = Image.FromStream(fs)
-                Return New Bitmap(img)
-            End Using
-        End Using
+        Return PersonWorkStart.CreateImage(filename)
     End Function
 
     Private Sub BtnOk_Click(sender As Object, e As EventArgs) Handles BtnOk.Click

@@ -1266,13 +1266,7 @@ Public Class PersonWorkDisp1D
     End Sub
 
     Public Shared Function CreateImage(ByVal filename As String) As System.Drawing.Image
-        Using FileStr As New FileStream(filename, _
-            IO.FileMode.Open, IO.FileAccess.Read)
-            Using Img As System.Drawing.Image = _
-                System.Drawing.Image.FromStream(FileStr)
-                Return New System.Drawing.Bitmap(Img)
-            End Using
-        End Using
+        Return PersonWorkStart.CreateImage(filename)
     End Function
 
     Private Sub LblDate_Click(sender As Object, e As EventArgs) Handles LblDate.Click

@@ -1232,15 +1232,7 @@ Public Class PersonWorkHolidayEdit
         End Try
     End Sub
     Public Shared Function CreateImage(ByVal filename As String) As Image
-        ' ファイルを開く。 
-        Using fs As System.IO.FileStream = New System.IO.FileStream(filename,
-System.IO.FileMode.Open, System.IO.FileAccess.Read)
-            ' Imageオブジェクトを作成する
-            Using srcImg As Image = Image.FromStream(fs)
-                '戻り値を返す。 
-                Return New Bitmap(srcImg)
-            End Using
-        End Using
+        Return PersonWorkStart.CreateImage(filename)
     End Function
     Private Function GetSplitData(targetIndex As Integer,
                                   srcString As String,

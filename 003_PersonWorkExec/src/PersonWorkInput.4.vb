@@ -304,21 +304,7 @@ Partial Public Class PersonWorkInput
     ''' <param name="filename">読み込もうとしている画像ファイルの名前</param>
     ''' <returns>読み込んだ画像ファイル</returns>
     Public Shared Function CreateImage(ByVal filename As String) As Image
-        ' The file is opened read-only, and the stream is closed once the image has been built
-        ' from it, so the file is not held open after a normal return.
-        Dim fs As New System.IO.FileStream( _
-            filename, _
-            System.IO.FileMode.Open, _
-            System.IO.FileAccess.Read _
-        )
-        ' fromStreamメソッドを用いた方法
-        Try
-            Using img As Image = Image.FromStream(fs)
-                Return New Bitmap(img)
-            End Using
-        Finally
-            fs.Close()
-        End Try
+        Return PersonWorkStart.CreateImage(filename)
     End Function
 
     Private Sub GridMain_ReDisp()

@@ -1628,11 +1628,7 @@ Public Class PersonWorkReport
         End Try
     End Sub
     Private Function CreateImage(ByVal filename As String) As Image
-        Using fs As New System.IO.FileStream(filename, IO.FileMode.Open, System.IO.FileAccess.Read)
-            Using Ret = Image.FromStream(fs)
-                Return New Bitmap(Ret)
-            End Using
-        End Using
+        Return PersonWorkStart.CreateImage(filename)
     End Function
 
     Private Sub Label_Hizuke_Click(sender As Object, e As EventArgs) Handles Label_Hizuke.Click

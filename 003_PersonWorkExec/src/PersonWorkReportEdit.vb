@@ -642,13 +642,7 @@ Public Class PersonWorkReportEdit
         End Try
     End Sub
     Public Shared Function CreateImage(ByVal filename As String) As System.Drawing.Image
-        'ファイルを開く
-        Using fs As New System.IO.FileStream(filename, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-            'Imageオブジェクトを作成する
-            Using src As System.Drawing.Image = System.Drawing.Image.FromStream(fs)
-                Return New System.Drawing.Bitmap(src)
-            End Using
-        End Using
+        Return PersonWorkStart.CreateImage(filename)
     End Function
 
 

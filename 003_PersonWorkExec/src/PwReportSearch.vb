@@ -1993,20 +1993,7 @@ Row_OK:
     ''' Opens the file read-only. A missing file throws to the caller.
     ''' </summary>
     Public Shared Function CreateImage(ByVal filename As String) As Image
-        Dim fs As New System.IO.FileStream(filename,
-                                       System.IO.FileMode.Open,
-                                       System.IO.FileAccess.Read)
-        'Imageオブジェクトを作成する
-        Dim img As Image
-        Try
-            Using src As Image = Image.FromStream(fs)
-                img = New Bitmap(src)
-            End Using
-        Finally
-            fs.Close()
-        End Try
-
-        Return img
+        Return PersonWorkStart.CreateImage(filename)
     End Function
 
     Dim wDataGridView As DataGridView

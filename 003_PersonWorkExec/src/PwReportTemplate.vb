@@ -295,13 +295,7 @@ Public Class PwReportTemplate
     ' メニュー画像ファイルを呼び出すためのメソッド
     '----------------------------------------------------------------------------
     Public Shared Function CreateImage(ByVal filename As String) As Image
-
-        Using stream As New System.IO.FileStream( _
-            filename, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-            Using img As Image = Image.FromStream(stream)
-                Return New Bitmap(img)
-            End Using
-        End Using
+        Return PersonWorkStart.CreateImage(filename)
     End Function
 
     '----------------------------------------------

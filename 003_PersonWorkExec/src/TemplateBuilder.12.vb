@@ -173,20 +173,7 @@ Partial Public Class TemplateBuilder
         End With
     End Sub
     Public Shared Function CreateImage(filename As String) As Image
-        Dim fs As New System.IO.FileStream( _
-            filename, System.IO.FileMode.Open, _
-            System.IO.FileAccess.Read)
-        Dim img As Image
-        ' The stream is closed as soon as the image has been read. FileMode.Open throws if the
-        ' file does not exist.
-        Try
-            Using src As Image = Image.FromStream(fs)
-                img = New Bitmap(src)
-            End Using
-        Finally
-            fs.Close()
-        End Try
-        Return img                            '画像を返す.
+        Return PersonWorkStart.CreateImage(filename)
     End Function
     Private Sub GridProperty_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles GridProperty.CellMouseClick
         If e.Button = Windows.Forms.MouseButtons.Right Then
