@@ -159,7 +159,9 @@ Partial Public Class ClassExcel
                 objWorkBook.Sheets(2).cells.ClearContents            'シートクリア
             ElseIf Proc = "FacilityAssetsMeisai" Then
                 For i As Integer = 1 To SheetsCnt
+                    objWorkBook.Sheets(i).cells.ClearContents            'シートクリア
                 Next
+                objSheet = objWorkBook.Sheets(1)
             Else
                 objSheet = objWorkBook.Sheets(1)
                 objWorkBook.Sheets(1).cells.ClearContents            'シートクリア
@@ -217,8 +219,8 @@ Partial Public Class ClassExcel
 
                     '一覧シート
                     objWorkBook.Sheets(2).Name = sSheetName
-                Else
-                    '一覧シート
+                ElseIf sSheetName <> "" Then
+                    '一覧シート（タイトルが空ならテンプレートのシート名のまま）
                     objWorkBook.Sheets(1).Name = sSheetName
                 End If
 

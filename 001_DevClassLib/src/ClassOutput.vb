@@ -965,14 +965,14 @@ Public Class ClassOutput
             End If
 
             Dim stb As New StringBuilder()
+            ' A field holding a comma, a double quote or a line break is quoted, its quotes doubled.
+            Dim csvField As Func(Of String, String) = Function(s) If(s.IndexOfAny({","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0, """" & s.Replace("""", """""") & """", s)
 
             ' --- ヘッダー行を書き込み ---
             If Not optMode.Contains("NoHeader") Then
-                ' Fields are joined as they are, with no quoting, so a comma or line break
-                ' inside a header or value becomes extra fields or lines.
                 Dim headers As String() = dataGridView.Columns.
                                                     Cast(Of DataGridViewColumn).
-                                                    Select(Function(column) column.HeaderText).
+                                                    Select(Function(column) csvField(column.HeaderText)).
                                                     ToArray()
                 stb.AppendLine(String.Join(",", headers))
             End If
@@ -983,7 +983,7 @@ Public Class ClassOutput
                 ' placeholder in the grid is written as a line of empty fields.
                 Dim cells As String() = row.Cells.
                                       Cast(Of DataGridViewCell).
-                                      Select(Function(cell) If(IsDBNull(cell.Value), "", CStr(cell.Value))).
+                                      Select(Function(cell) csvField(If(IsDBNull(cell.Value), "", CStr(cell.Value)))).
                                       ToArray()
                 stb.AppendLine(String.Join(",", cells))
             Next

@@ -37,7 +37,7 @@ Public Class PersonWorkDisp1D
     Dim R_DemoDepart As String
 
     Private R_Name() As ClassName.TYPE_Name
-    Private R_Name_Cnt As Short
+    Private R_Name_Cnt As Short = -1
     Private R_NameReadFlg As Short
     Private R_NameNenTuki() As ClassName.TYPE_Name
     Private R_NameNenTuki_Cnt As Short
@@ -313,7 +313,7 @@ Public Class PersonWorkDisp1D
             Dim mctl() As String = Split(Me.Controls(imCnt).Tag, "|")
             Dim mylbl As Label
 
-            If mctl.Length >= 2 Then
+            If mctl.Length >= 3 Then
                 If TypeName(Me.Controls.Item(imCnt)) = "Label" And mctl(1) <> "" And mctl(2) <> "" Then
                     mylbl = Me.Controls.Item(imCnt)
                     mylbl.Text = ""
@@ -441,7 +441,7 @@ Public Class PersonWorkDisp1D
 
         For imCnt As Integer = 0 To Me.Controls.Count - 1
             mctl = Split(Me.Controls(imCnt).Tag, "|")
-            If mctl.Length >= 2 Then
+            If mctl.Length >= 3 Then
                 ' Only labels of the inactive band get the M90_yobi20 text colour: band 1 at
                 ' night, band 2 during the day. Body labels first take their own colour back;
                 ' headers take theirs in Radio_1Day_Checked.
@@ -573,7 +573,7 @@ Public Class PersonWorkDisp1D
         End If
         For imCnt As Integer = 0 To Me.Controls.Count - 1
             mctl = Split(Me.Controls(imCnt).Tag, "|")
-            If mctl.Length >= 2 Then
+            If mctl.Length >= 3 Then
                 If TypeName(Me.Controls.Item(imCnt)) = "Label" And (mctl(0) = "拡大" Or mctl(0) = "待機") And mctl(2) = "Hd" Then
                     If Trim(mctl(1)) <> "" Then
                         Dim idx As Integer = Array.IndexOf(rShiftCode, mctl(1))
@@ -588,7 +588,7 @@ Public Class PersonWorkDisp1D
                                 If TaikiLabelCtrlNames.Contains(Me.Controls(imCnt).Name) Then
                                     Me.Controls(imCnt).BackColor = Color.FromName(TaikiLabelBackColorName)
                                     Me.Controls(imCnt).ForeColor = Color.FromName(TaikiLabelForeColorName)
-                                Else
+                                ElseIf wData.Length >= 2 Then
                                     Me.Controls(imCnt).BackColor = Color.FromName(wData(0))
                                     Me.Controls(imCnt).ForeColor = Color.FromName(wData(1))
                                 End If
@@ -623,7 +623,7 @@ Public Class PersonWorkDisp1D
 
         For imCnt As Integer = 0 To Me.Controls.Count - 1
             mctl = Split(Me.Controls(imCnt).Tag, "|")
-            If mctl.Length >= 2 Then
+            If mctl.Length >= 3 Then
                 If TypeName(Me.Controls.Item(imCnt)) = "Label" And (mctl(0) = "拡大" Or mctl(0) = "待機") And mctl(2) = "Bd" Then
                     For i As Integer = 0 To rPersonWorkJournall_Cnt - 1
 
@@ -766,7 +766,7 @@ Public Class PersonWorkDisp1D
         For imCnt As Integer = 0 To Me.Controls.Count - 1
 
             mctl = Split(Me.Controls(imCnt).Tag, "|")
-            If mctl.Length >= 2 Then
+            If mctl.Length >= 3 Then
                 If TypeName(Me.Controls.Item(imCnt)) = "Label" And (mctl(0) = "拡大" Or mctl(0) = "待機") And mctl(2) = "Bd" Then
                     mylbl = Me.Controls.Item(imCnt)
                     mylbl.BackColor = Color.White
@@ -1133,7 +1133,7 @@ Public Class PersonWorkDisp1D
                     Continue For
             End Select
             mctl = Split(フォーム.Controls(i).Tag, "|")
-            If mctl.Length >= 2 Then
+            If mctl.Length >= 3 Then
 
                 Dim cFonts As Font = フォーム.Controls(i).Font
 

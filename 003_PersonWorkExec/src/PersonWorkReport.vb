@@ -684,7 +684,7 @@ Public Class PersonWorkReport
                 Dim II_pos As Integer = System.Array.IndexOf(rPwReportSiftCode, R_Name61(i).M09_namecode)
 
                 R_ReportDataKbn = Para_DataKbn
-                Call Disp_NameTel(MeisaiGridView, Tmp_Name(0), Tmp_Name(1), Trim(R_61ShiftCode(i)), Trim(R_61ShiftName(i)), Tmp_LinkDivision(0), Tmp_LinkDivision(1), Tmp_LinkDivision(2), k, II_pos, 1)
+                Call Disp_NameTel(MeisaiGridView, Tmp_Name(0), If(Tmp_Name.Length >= 2, Tmp_Name(1), "Black"), Trim(R_61ShiftCode(i)), Trim(R_61ShiftName(i)), Tmp_LinkDivision(0), Tmp_LinkDivision(1), If(Tmp_LinkDivision.Length >= 3, Tmp_LinkDivision(2), ""), k, II_pos, 1)
                 k += 1
             End If
         Next
@@ -795,11 +795,11 @@ Public Class PersonWorkReport
                     End If
                     R_ReportDataKbn = Para_DataKbn
                     If Trim(Tmp_LinkDivision(1)) <> "" Then
-                        Call Disp_NameTel(MeisaiGridView, Tmp_Name(0), Tmp_Name(1), Trim(R_06ShiftCode(WorkPos06)), Trim(R_06ShiftName(WorkPos06)), Tmp_LinkDivision(0), Tmp_LinkDivision(1), Tmp_LinkDivision(2), k, II_pos, 1)
+                        Call Disp_NameTel(MeisaiGridView, Tmp_Name(0), If(Tmp_Name.Length >= 2, Tmp_Name(1), "Black"), Trim(R_06ShiftCode(WorkPos06)), Trim(R_06ShiftName(WorkPos06)), Tmp_LinkDivision(0), Tmp_LinkDivision(1), Tmp_LinkDivision(2), k, II_pos, 1)
                         k += 1
                     End If
-                    If Trim(Tmp_LinkDivision(4)) <> "" Then
-                        Call Disp_NameTel(MeisaiGridView, Tmp_Name(0), Tmp_Name(1), Trim(R_06ShiftCode(WorkPos06)), Trim(R_06ShiftName(WorkPos06)), Tmp_LinkDivision(3), Tmp_LinkDivision(4), Tmp_LinkDivision(5), k, II_pos + 1, 2)
+                    If Tmp_LinkDivision.Length >= 6 AndAlso Trim(Tmp_LinkDivision(4)) <> "" Then
+                        Call Disp_NameTel(MeisaiGridView, Tmp_Name(0), If(Tmp_Name.Length >= 2, Tmp_Name(1), "Black"), Trim(R_06ShiftCode(WorkPos06)), Trim(R_06ShiftName(WorkPos06)), Tmp_LinkDivision(3), Tmp_LinkDivision(4), Tmp_LinkDivision(5), k, II_pos + 1, 2)
                         k += 1
                     End If
                 End If
@@ -1190,7 +1190,7 @@ Public Class PersonWorkReport
                 AuthenticatedUserID = wUsr
                 AuthenticatedPassword = wPassInput
                 Exit Do  ' ユーザ・パスワードとも一致した
-            ElseIf wPassInput = wPass Then
+            ElseIf wPass <> "" AndAlso wPassInput = wPass Then
                 AuthenticatedUserID = "#Admin"
                 AuthenticatedPassword = wPassInput
                 Exit Do  ' 管理者ユーザとして認証された

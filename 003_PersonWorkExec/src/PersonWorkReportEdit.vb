@@ -326,6 +326,7 @@ Public Class PersonWorkReportEdit
         '//------------------------------------------------------------------------------
         '//-----------------   データ削除   -----------------
         Dim b_clsDB As New DevClassLib.ClassDB
+        Dim wDeleteDate As String = Now.ToString("yyyy/MM/dd HH:mm:ss")
         Try
 
             b_clsDB.DB_Connect(Cnn, HiKg, HiKan)
@@ -339,7 +340,7 @@ Public Class PersonWorkReportEdit
             cmd.ActiveConnection = Cnn
             cmd.CommandText = sql
             With cmd.Parameters
-                .Append(cmd.CreateParameter("updatedate", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, Now.ToString("yyyy/MM/dd HH:mm:ss")))
+                .Append(cmd.CreateParameter("updatedate", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, wDeleteDate))
                 .Append(cmd.CreateParameter("updateid", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, System.Environment.UserName))
                 .Append(cmd.CreateParameter("updateterminal", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, System.Net.Dns.GetHostName))
                 .Append(cmd.CreateParameter("startdate", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, R_TargetDate.ToString("yyyy/MM/dd")))
@@ -360,7 +361,8 @@ Public Class PersonWorkReportEdit
 
         Dim aa As New DevClassLib.ClassPwReport
         Try
-            ' The insert runs only when the update above has succeeded; its Catch returns False.
+            ' The insert runs only when the update above has succeeded; its Catch puts the rows marked
+            ' deleted above back in use and returns False, so a failed save keeps the old report.
             aa.ReportClear(Data_Report)
             With Data_Report
                 .M02_DelFlg = "0"
@@ -400,6 +402,25 @@ Public Class PersonWorkReportEdit
             wReturn = True
         Catch ex As Exception
             MessageBox.Show("日誌を保存できませんでした。" & vbCrLf & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Dim r_clsDB As New DevClassLib.ClassDB
+            Try
+                r_clsDB.DB_Connect(Cnn, HiKg, HiKan)
+                Dim cmd As New ADODB.Command
+                cmd.ActiveConnection = Cnn
+                cmd.CommandText = "UPDATE M02_PersonWorkReport SET delflg = '0' " &
+                        "WHERE delflg = '9' AND updatedate = ? AND startdate = ? AND shiftcode = ? AND linkdivision = ? AND [number] = ?"
+                With cmd.Parameters
+                    .Append(cmd.CreateParameter("updatedate", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, wDeleteDate))
+                    .Append(cmd.CreateParameter("startdate", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, R_TargetDate.ToString("yyyy/MM/dd")))
+                    .Append(cmd.CreateParameter("shiftcode", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, If(R_ShiftCode, "")))
+                    .Append(cmd.CreateParameter("linkdivision", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, If(R_LinkDiv, "")))
+                    .Append(cmd.CreateParameter("number", ADODB.DataTypeEnum.adInteger, ADODB.ParameterDirectionEnum.adParamInput, 0, R_UserNo))
+                End With
+                cmd.Execute()
+            Catch
+            Finally
+                r_clsDB.DB_Disconnect(Cnn)
+            End Try
 
             wReturn = False
         Finally

@@ -85,8 +85,8 @@ Module UserSignIn
                 Exit Do
             Else
                 ' After user authentication fails, the typed text is compared with the manager
-                ' password from config. A match signs in as "#Admin".
-                If outData = ManagerPass Then
+                ' password from config. A match signs in as "#Admin"; a blank config password matches nothing.
+                If ManagerPass <> "" AndAlso outData = ManagerPass Then
                     AuthenticatedUserID = "#Admin"
                     AuthenticatedPassword = outData
                     Exit Do

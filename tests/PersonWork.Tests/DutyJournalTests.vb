@@ -73,4 +73,23 @@ Public Class DutyJournalTests
             End Try
         End Using
     End Sub
+
+    ' Rule: short fields still show their slots: a director without a phone, a back colour alone, a day's roster with one doctor.
+    <Fact>
+    Public Sub ShortNameAndRosterFieldsStillShowTheirSlots()
+        Using place As New TestPlace, replies As New Replies
+            place.Execute("UPDATE M09_Name SET linkdivision2 = '90002|小川　二郎', shortname3 = 'Khaki' WHERE namedivision = 'K61' AND namecode = '9002'")
+            place.Execute("UPDATE M09_Name SET shortname3 = 'LightBlue' WHERE namedivision = 'K06' AND namecode = '6030'")
+            place.Execute("UPDATE M01_PersonWork SET workday15 = '10001|春山　一郎|7101' WHERE shiftcode = '6030' AND startdate = '2026/12' AND linkdivision = '2'")
+            Dim journal As PersonWorkReport = OpenJournal(#2026/12/15#, "")
+            Try
+                Assert.Contains("小川　二郎", Head(journal.DataGridView1, 1))
+                Assert.Contains("春山　一郎", Head(journal.DataGridView2, 0))
+                Assert.StartsWith("救急外来患者数：5名", Body(journal.DataGridView2, 0))
+                Assert.DoesNotContain("6030", Head(journal.DataGridView2, 1))
+            Finally
+                CloseJournalForms()
+            End Try
+        End Using
+    End Sub
 End Class

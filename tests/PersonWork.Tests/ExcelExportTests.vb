@@ -228,6 +228,14 @@ Public Class ExcelExportTests
                 Assert.Equal({"№", "氏名", "内線", "部署", ""}, ws.Range("A2:E2").Cells().Select(Function(c) c.GetString()))
                 Assert.Equal({"3", "秋野　三郎", "7103", "小児科", ""}, ws.Range("A5:E5").Cells().Select(Function(c) c.GetString()))
             End Using
+
+            ' The asset list (no title of its own) fills the template's sheet, which keeps its name.
+            replies.SaveAs = Path.Combine(place.Root, "資産.xlsx")
+            Assert.Equal("OK", New ClassExcel().Excel_Print("FacilityAssetsMeisai", "XslPath", "Meiryo UI", 10, "", "", grid, 2))
+            Using wb As New XLWorkbook(replies.SaveAs)
+                Assert.Equal("資産管理一覧表", wb.Worksheet(1).Name)
+                Assert.Equal("秋野　三郎", wb.Worksheet(1).Cell("B5").GetString())
+            End Using
         End Using
     End Sub
 
@@ -408,11 +416,12 @@ Public Class ExcelExportTests
     <Fact>
     Public Sub CsvOutputSilentWritesShiftJisLinesToTheFolder()
         Using place As New TestPlace
-            Dim grid As DataGridView = NewGrid({"氏名", "内線"}, {"春山　一郎", "7101"}, {"夏川　二郎", "7102"})
+            Dim grid As DataGridView = NewGrid({"氏名", "内線"}, {"春山　一郎", "7101"}, {"夏川　二郎", "7102,7150"})
 
             Assert.Equal("OK", New ClassOutput().CSV_Output("人事Silent", grid, "名簿.csv", place.Root))
 
-            Assert.Equal({"氏名,内線", "春山　一郎,7101", "夏川　二郎,7102"},
+            ' A field with a comma is quoted, so it stays one field.
+            Assert.Equal({"氏名,内線", "春山　一郎,7101", "夏川　二郎,""7102,7150"""},
                          File.ReadAllLines(Path.Combine(place.Root, "名簿.csv"), Encoding.GetEncoding("Shift_JIS")))
         End Using
     End Sub

@@ -14,8 +14,9 @@ Public Class JournalEntryTests
     <Fact>
     Public Sub SignedInUserRewritesAnEntryFromTheJournalMenuAndTheJournalShowsIt()
         Using place As New TestPlace, replies As New Replies
-            ' A wrong password is refused; 白雲 then signs in and confirms writing for 春山.
-            replies.SignIns.Enqueue({"1002", "wrong"})
+            ' An empty password is refused, even with no admin password set; 白雲 then signs in and confirms writing for 春山.
+            place.Execute("UPDATE M90_Config SET yobi11 = '' WHERE configname = 'PersonWorkDisp'")
+            replies.SignIns.Enqueue({"1002", ""})
             replies.SignIns.Enqueue({"1002", "pw1002"})
             Dim journal As PersonWorkReport = OpenJournal(#2026/12/15#, "")
             Try
@@ -60,6 +61,15 @@ Public Class JournalEntryTests
                 Assert.Equal({"0|二回目", "9|一回目", "9|救急外来患者数：5名"},
                              place.Query(Slot1).Select(Function(r) CStr(r).Split("|"c)(0) & "|" & CStr(r).Split("|"c)(3).Split(ChrW(13))(0)))
                 ' Slot 2 of the same shift and day keeps its own live row.
+                Assert.Equal({"0|申し送り：病棟の点滴確認済み。"},
+                             place.Query("SELECT delflg || '|' || dayreport FROM M02_PersonWorkReport WHERE startdate = '2026/12/15' AND shiftcode = '6030' AND [number] = 2"))
+
+                ' The shift's name row gone before slot 2's entry opens: the save fails and its entry stays live.
+                place.Execute("DELETE FROM M09_Name WHERE namedivision = 'K06' AND namecode = '6030'")
+                Dim failed As PersonWorkReportEdit = OpenFromMenu(journal, journal.DataGridView2, 1)
+                failed.TxtBody.Text = "三回目"
+                CallHandler(failed, "BtnOK_Click", failed.BtnOK, EventArgs.Empty)
+                Assert.StartsWith("日誌を保存できませんでした。", replies.Messages.Last())
                 Assert.Equal({"0|申し送り：病棟の点滴確認済み。"},
                              place.Query("SELECT delflg || '|' || dayreport FROM M02_PersonWorkReport WHERE startdate = '2026/12/15' AND shiftcode = '6030' AND [number] = 2"))
             Finally

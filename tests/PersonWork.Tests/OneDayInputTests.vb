@@ -16,7 +16,8 @@ Public Class OneDayInputTests
     <Fact>
     Public Sub SignedInUserSetsADoctorAndPhoneAndTheViewShowsIt()
         Using place As New TestPlace, replies As New Replies
-            ' An empty password is refused; the second try signs in user 1002.
+            ' An empty password is refused, even with no admin password set; the second try signs in user 1002.
+            place.Execute("UPDATE M90_Config SET yobi11 = '' WHERE configname = 'PersonWorkDisp'")
             replies.SignIns.Enqueue({"1002", ""})
             replies.SignIns.Enqueue({"1002", "pw1002"})
             replies.ButtonFor = Function(text) If(text.Contains("既に登録済み"), 1, 0)

@@ -12,6 +12,8 @@ Public Class OneDayViewTests
     <Fact>
     Public Sub ShowsEveryShiftOfTheDayAndMovesDayByDay()
         Using place As New TestPlace, replies As New Replies
+            ' (内科's header colours hold a back colour alone.)
+            place.Execute("UPDATE M09_Name SET shortname3 = 'LightBlue' WHERE namedivision = 'K06' AND namecode = '6030'")
             Dim view As New PersonWorkDisp1D
             Try
                 ' Opened on 14 December 2026 as the 1-day input reopens it (offset in days from today).
@@ -101,6 +103,22 @@ Public Class OneDayViewTests
                 Assert.Equal(Color.LightYellow, view.Lbl_Totyoku.BackColor)
                 Assert.Equal(Color.LightSteelBlue, view.Lbl_Nikkin.BackColor)
                 Assert.Equal({Color.Black, Color.Black, Color.Black, Color.Gray}, {nightName.ForeColor, nightHead.ForeColor, view.Lbl_Totyoku.ForeColor, dayName.ForeColor})
+            Finally
+                view.Close()
+            End Try
+        End Using
+    End Sub
+
+    ' Branch: with no shift rows (K06) yet, the view opens with its designer headers and empty slots.
+    <Fact>
+    Public Sub WithoutShiftRowsTheViewOpensEmpty()
+        Using place As New TestPlace, replies As New Replies
+            place.Execute("DELETE FROM M09_Name WHERE namedivision = 'K06'")
+            Dim view As New PersonWorkDisp1D
+            Try
+                view.Show()
+                Assert.Same(view, MainProc.cPersonWorkDisp1D)
+                Assert.Equal(Now.Date.AddDays(If(Now.ToString("HH:mm") < "08:30", -1, 0)).ToString("M月d日(ddd)"), view.LblDate.Text)
             Finally
                 view.Close()
             End Try
