@@ -173,7 +173,7 @@ Public Class ClassDB
     ''' <summary>
     ''' ? の順に値を渡すコマンドを作る（文字列は adVarWChar、それ以外は adInteger）。
     ''' </summary>
-    Friend Function NewCommand(ByVal _cnn As ADODB.Connection, ByVal sql As String, ByVal ParamArray values() As Object) As ADODB.Command
+    Public Function NewCommand(ByVal _cnn As ADODB.Connection, ByVal sql As String, ByVal ParamArray values() As Object) As ADODB.Command
         Dim cmd As New ADODB.Command
         cmd.ActiveConnection = _cnn
         cmd.CommandText = sql

@@ -405,18 +405,9 @@ Public Class PersonWorkReportEdit
             Dim r_clsDB As New DevClassLib.ClassDB
             Try
                 r_clsDB.DB_Connect(Cnn, HiKg, HiKan)
-                Dim cmd As New ADODB.Command
-                cmd.ActiveConnection = Cnn
-                cmd.CommandText = "UPDATE M02_PersonWorkReport SET delflg = '0' " &
-                        "WHERE delflg = '9' AND updatedate = ? AND startdate = ? AND shiftcode = ? AND linkdivision = ? AND [number] = ?"
-                With cmd.Parameters
-                    .Append(cmd.CreateParameter("updatedate", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, wDeleteDate))
-                    .Append(cmd.CreateParameter("startdate", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, R_TargetDate.ToString("yyyy/MM/dd")))
-                    .Append(cmd.CreateParameter("shiftcode", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, If(R_ShiftCode, "")))
-                    .Append(cmd.CreateParameter("linkdivision", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, If(R_LinkDiv, "")))
-                    .Append(cmd.CreateParameter("number", ADODB.DataTypeEnum.adInteger, ADODB.ParameterDirectionEnum.adParamInput, 0, R_UserNo))
-                End With
-                cmd.Execute()
+                r_clsDB.NewCommand(Cnn, "UPDATE M02_PersonWorkReport SET delflg = '0' " &
+                        "WHERE delflg = '9' AND updatedate = ? AND startdate = ? AND shiftcode = ? AND linkdivision = ? AND [number] = ?",
+                        wDeleteDate, R_TargetDate.ToString("yyyy/MM/dd"), If(R_ShiftCode, ""), If(R_LinkDiv, ""), R_UserNo).Execute()
             Catch
             Finally
                 r_clsDB.DB_Disconnect(Cnn)
